@@ -1,0 +1,4 @@
+Partial Friend Class GPEditor
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,32 @@
+using WelnoVex.AirportDesignEditor.Shapes;
+using WelnoVex.AirportDesignEditor.Trackers;
+using WelnoVex.Flightsim.Enumerations;
+using WelnoVex.Flightsim.Scenery.SceneryObject;
+using UMD.HCIL.Piccolo;
+using UMD.HCIL.Piccolo.Nodes;
+
+namespace WelnoVex.AirportDesignEditor.Helpers
+{
+	public static class DrawingServices
+	{
+		public static void CreateShape(SceneryBase sceneryObject)
+		{
+			// Tag must hold an SYRITIAShapeBase or be null, otherwise the cast throws.
+			var oldShape = (SYRITIAShapeBase)sceneryObject.Tag;
+			if (oldShape != null)
+			{
+				// The previous shape is taken off its layer and unlinked, so it does not stay
+				// drawn beside a new one.
+				G.Layers.RemoveShapeFromLayer(oldShape);
+				sceneryObject.Tag = null;
+			}
+			switch (sceneryObject.Type)
+			{
+				case SceneryObjectType.Aerodrome:
+					break;
+				case SceneryObjectType.AerodromeBoundary:
+					break;
+			}
+		}
+	}
+}
