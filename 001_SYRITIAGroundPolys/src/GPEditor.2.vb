@@ -508,7 +508,7 @@ Partial Friend Class GPEditor
             ' Removes the suffix added at load to get the bitmap file name.
             If sText.EndsWith(" (No Def)") Then sText = sText.Substring(0, sText.Length - " (No Def)".Length)
 
-            imageTexture = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & sText & ".bmp")
+            imageTexture = New Bitmap(Application.StartupPath & "/Textures_Dpy/" & sText & ".bmp")
 
             ' SelectedIndex is used as an index into listTexture. This holds only while
             ' cbTexture_Main keeps one item per listTexture entry in the same order, as the load

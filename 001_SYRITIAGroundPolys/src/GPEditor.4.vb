@@ -37,7 +37,7 @@ Partial Friend Class GPEditor
       iTexture -= 1
     Loop
     If iTexture >= 0 Then
-      imageTexture = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & Common.listTexture(iTexture).Name & ".bmp")
+      imageTexture = New Bitmap(Application.StartupPath & "/Textures_Dpy/" & Common.listTexture(iTexture).Name & ".bmp")
       iLineDef = GetStyleIndex(Common.listTexture(iTexture).Name, gpObj.LineType)
       If iLineDef >= 0 AndAlso iLineDef < Common.listTexture(iTexture).LineDefs.Count Then
         Common.CalcLineOffsets(gpObj.LinePosn, gpObj.LineWidth_M, ptCenters, False)

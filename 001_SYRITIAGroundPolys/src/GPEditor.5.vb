@@ -501,9 +501,9 @@ Partial Friend Class GPEditor
             ' Only sender is read there, so a null event argument is accepted.
             tbUV_LostFocus(sender, Nothing)
         Else
-            ' The high bit of GetKeyState is set while the key is held.
-            Dim bCTRL As Boolean = (GetKeyState(Keys.ControlKey) And &H8000) <> 0
-            Dim bSHIFT As Boolean = (GetKeyState(Keys.ShiftKey) And &H8000) <> 0
+            ' ModifierKeys tells which of the keys are held.
+            Dim bCTRL As Boolean = (Control.ModifierKeys And Keys.Control) = Keys.Control
+            Dim bSHIFT As Boolean = (Control.ModifierKeys And Keys.Shift) = Keys.Shift
 
             If bCTRL And e.KeyCode = Keys.Z Then
                 btnUndo_Click(Nothing, Nothing)
@@ -779,6 +779,8 @@ Partial Friend Class GPEditor
 
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+        ' -1 tells the caller the edit was cancelled.
+        fSaved = -1
         Me.Close()
     End Sub
 

@@ -529,7 +529,7 @@ Partial Friend Class GPEditor
                         iCaptured_MouseOffset_Y = CInt(e.Y - vClicked.Y)
 
                         'SEE IF CTRL WAS HELD DOWN (HOTKEY THAT MULTI-SELECTION)
-                        bCTRL = CBool(GetKeyState(Keys.ControlKey) And &H8000) Or (IsFunction() And Not gpObj.Poly(iCaptured_Poly).Vertex(iCaptured).Flag = 0)
+                        bCTRL = (Control.ModifierKeys And Keys.Control) = Keys.Control Or (IsFunction() And Not gpObj.Poly(iCaptured_Poly).Vertex(iCaptured).Flag = 0)
 
                         'SELECT THE VERTEX
                         For Each polygon As Poly In gpObj.Poly
@@ -698,7 +698,7 @@ Partial Friend Class GPEditor
         ElseIf iCaptured < 0 Then
             If bSelectBox Then
                 'SELECT THE VERTICES INSIDE THE BOX
-                bCTRL = CBool(GetKeyState(Keys.ControlKey) And &H8000)
+                bCTRL = (Control.ModifierKeys And Keys.Control) = Keys.Control
 
                 For Each polygon As Poly In gpObj.Poly
                     For Each v As Vertex In polygon.Vertex

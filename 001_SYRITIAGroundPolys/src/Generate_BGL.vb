@@ -842,10 +842,11 @@ Friend Class Generate_BGL
         For i = listTexturesUsed.Count - 1 To 0 Step -1
             FilesList = New List(Of String)
             ' Every file whose name starts with the texture name matches, so the _LM night map is
-            ' copied with its day texture. Paths are lower-cased for the extension tests.
+            ' copied with its day texture. Extensions are lower-cased for the extension tests;
+            ' the rest of the path keeps its case for file systems that heed it.
             For Each s As String In My.Computer.FileSystem.GetFiles(Application.StartupPath & "\Textures", FileIO.SearchOption.SearchTopLevelOnly, _
                                                      listTexturesUsed.Item(i) & "*")
-                FilesList.Add(s.ToLower)
+                FilesList.Add(Path.ChangeExtension(s, Path.GetExtension(s).ToLower))
             Next
             If FilesList.Count > 0 Then
                 For j = FilesList.Count - 1 To 0 Step -1

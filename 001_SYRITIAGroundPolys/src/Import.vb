@@ -613,7 +613,7 @@ Module Import
         newGP.LinePosn.Add(New LatLon((newGP.Poly(iv - 1).Vertex(1).Lat + newGP.Poly(iv - 1).Vertex(2).Lat) / 2, (newGP.Poly(iv - 1).Vertex(1).Lon + newGP.Poly(iv - 1).Vertex(2).Lon) / 2))
 
         If (newGP.Texture <> "") AndAlso Not (newGP.Texture.StartsWith("<")) AndAlso (listTextures_Unavailable.IndexOf(newGP.Texture & ".bmp") < 0) Then
-          bm = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & newGP.Texture & ".bmp")
+          bm = New Bitmap(Application.StartupPath & "/Textures_Dpy/" & newGP.Texture & ".bmp")
           iStart = Math.Max(CInt(bm.Size.Width * 0.01), 1)
           bUOffset = (newGP.Poly(0).Vertex(0).U >= -1) AndAlso (Math.Abs(newGP.Poly(0).Vertex(0).U - newGP.Poly(0).Vertex(1).U) <= iStart) AndAlso (Math.Abs(newGP.Poly(0).Vertex(2).U - newGP.Poly(0).Vertex(3).U) <= iStart)
           If bUOffset = True Then

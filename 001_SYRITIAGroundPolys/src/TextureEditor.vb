@@ -183,7 +183,7 @@ Public Class TextureEditor
 
             ' Using releases the bitmap file; a file opened by Bitmap stays locked until disposed,
             ' which would block the delete path.
-            Using bmp As New System.Drawing.Bitmap(Application.StartupPath & "\Textures_Dpy\" & tx.Name & ".bmp")
+            Using bmp As New System.Drawing.Bitmap(Application.StartupPath & "/Textures_Dpy/" & tx.Name & ".bmp")
                 nTextureWidth_Pixels = bmp.Width
             End Using
             ' The display value is meters divided by kSize. Example: 3.048 m shows as about 10 in
@@ -192,7 +192,7 @@ Public Class TextureEditor
 
             ' handle height and orientation
             nTextureHeight_M = tx.Size_M.Height
-            Using bmp As New System.Drawing.Bitmap(Application.StartupPath & "\Textures_Dpy\" & tx.Name & ".bmp")
+            Using bmp As New System.Drawing.Bitmap(Application.StartupPath & "/Textures_Dpy/" & tx.Name & ".bmp")
                 nTextureHeight_Pixels = bmp.Height
             End Using
 

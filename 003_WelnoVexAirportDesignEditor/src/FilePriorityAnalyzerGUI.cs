@@ -71,7 +71,7 @@ namespace WelnoVex.AirportDesignEditor
             // 5000 becomes about 16404. The result must stay within 0..100000, the range of
             // loadAllRadius, or the Value assignment throws.
             double num = G.Settings.GetValue("GENERAL", "LoadAllRadius", 5000.0);
-            if (DefinedUnits.Dimension == DimensionUnits.Metres)
+            if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 num *= 3.2808399200439453;
             loadAllRadius.Value = (decimal) num;
         }

@@ -6,6 +6,7 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Scenery.SceneryFile;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using WelnoVex.Flightsim.Types;
 using WelnoVex.AirportDesignEditor.Helpers;
 

@@ -10,6 +10,7 @@ using WelnoVex.Flightsim.Common;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery;
+using SceneryObject = WelnoVex.Flightsim.Scenery.SceneryObject;
 
 namespace WelnoVex.AirportDesignEditor
 {
@@ -194,7 +195,7 @@ namespace WelnoVex.AirportDesignEditor
       {
         // This writes the global default at once, not on save, so the change stays even when the
         // dialog is closed with Cancel.
-        G.DefaultProjectSettings.CompileLocation = CompileLocation.None;
+        G.DefaultProjectSettings.CompileLocation = CompileLocation.WithProjectFile;
         if (compileToAddonSceneryButton.Checked)
           compileWithProjectFileButton.Checked = true;
       }
@@ -223,17 +224,17 @@ namespace WelnoVex.AirportDesignEditor
       // writes None.
       switch (xmlValue)
       {
-        case SaveXml.None:
+        case SaveXml.No:
           saveXmlNoButton.Checked = true;
           SetXmlDefaultFolderEnabledState(false);
           break;
 
-        case SaveXml.WithCustomFile:
+        case SaveXml.WithProjectFile:
           saveXmlWithProjectButton.Checked = true;
           SetXmlDefaultFolderEnabledState(false);
           break;
 
-        case SaveXml.WithCompiledFiles:
+        case SaveXml.WithBglFile:
           // currentCompileFolder still holds the loaded value here. The compile switch below
           // raises a handler that calls UpdateXmlFolderFromCompileFolder, which brings the XML
           // folder in line with the final compile folder.
@@ -253,17 +254,17 @@ namespace WelnoVex.AirportDesignEditor
       // CustomFolder, its fallback branch.
       switch (compileValue)
       {
-        case CompileLocation.None:
+        case CompileLocation.WithProjectFile:
           compileWithProjectFileButton.Checked = true;
           SetCompileToFolderEnabledState(false);
           break;
 
-        case CompileLocation.AddonScenery:
+        case CompileLocation.AddonSceneryFolder:
           compileToAddonSceneryButton.Checked = true;
           SetCompileToFolderEnabledState(false);
           break;
 
-        case CompileLocation.CustomFolder:
+        case CompileLocation.ToCustomFolder:
           compileToCustomFolderButton.Checked = true;
           SetCompileToFolderEnabledState(true);
           break;
@@ -364,10 +365,10 @@ namespace WelnoVex.AirportDesignEditor
           break;
 
         case FSVersion.FSX:
-        case FSVersion.Prepar3DV1:
-        case FSVersion.Prepar3DV2:
-        case FSVersion.Prepar3DV3:
-        case FSVersion.Prepar3DV4:
+        case FSVersion.P32:
+        case FSVersion.P33:
+        case FSVersion.P34:
+        case FSVersion.P35:
           U.InRangeValue(radiusFuel, (decimal)G.Settings.GetValue("PARKING", "FUEL", 16.0));
           U.InRangeValue(radiusVehicle, (decimal)G.Settings.GetValue("PARKING", "VEHICLE", 5.0));
 
@@ -471,25 +472,25 @@ namespace WelnoVex.AirportDesignEditor
           groupBox4.Visible = true;
           break;
 
-        case FSVersion.Prepar3DV1:
+        case FSVersion.P32:
           fsxShp2VecPath.Text = G.Settings.GetValue("PATHS", "P32Shp2VecPath", FSEnvironment.VersionFolder);
           fsxBglCompPath.Text = G.Settings.GetValue("PATHS", "P32CompilerPath", FSEnvironment.VersionFolder);
           groupBox4.Visible = true;
           break;
 
-        case FSVersion.Prepar3DV2:
+        case FSVersion.P33:
           fsxShp2VecPath.Text = G.Settings.GetValue("PATHS", "P33Shp2VecPath", FSEnvironment.VersionFolder);
           fsxBglCompPath.Text = G.Settings.GetValue("PATHS", "P33CompilerPath", FSEnvironment.VersionFolder);
           groupBox4.Visible = true;
           break;
 
-        case FSVersion.Prepar3DV3:
+        case FSVersion.P34:
           fsxShp2VecPath.Text = G.Settings.GetValue("PATHS", "P34Shp2VecPath", FSEnvironment.VersionFolder);
           fsxBglCompPath.Text = G.Settings.GetValue("PATHS", "P34CompilerPath", FSEnvironment.VersionFolder);
           groupBox4.Visible = true;
           break;
 
-        case FSVersion.Prepar3DV4:
+        case FSVersion.P35:
           fsxShp2VecPath.Text = G.Settings.GetValue("PATHS", "P35Shp2VecPath", FSEnvironment.VersionFolder);
           fsxBglCompPath.Text = G.Settings.GetValue("PATHS", "P35CompilerPath", FSEnvironment.VersionFolder);
           groupBox4.Visible = true;
@@ -594,7 +595,7 @@ namespace WelnoVex.AirportDesignEditor
 
         foreach (SceneryObject.SceneryBase ob in FSGlobal.SceneryFile.Items)
       {
-        if (ob.Type == WelnoVex.Flightsim.Enumerations.SceneryObjectType.SCNOBJECT_LIBRARY_OBJECT)
+        if (ob.Type == WelnoVex.Flightsim.Enumerations.SceneryObjectType.LibraryObject)
         {
           SYRITIALibraryObject o = (SYRITIALibraryObject)ob.Tag;
           o.Draw(DrawType.Normal);
@@ -614,23 +615,23 @@ namespace WelnoVex.AirportDesignEditor
 
       SaveXml saveXml;
       if (saveXmlWithBglButton.Checked)
-        saveXml = SaveXml.WithCompiledFiles;
+        saveXml = SaveXml.WithBglFile;
       else if (saveXmlWithProjectButton.Checked)
-        saveXml = SaveXml.WithCustomFile;
+        saveXml = SaveXml.WithProjectFile;
       else if (saveXmlToFolderButton.Checked)
         saveXml = SaveXml.ToCustomFolder;
       else
-        saveXml = SaveXml.None;
+        saveXml = SaveXml.No;
 
       CompileLocation compileTo;
       // Any state other than the two named buttons, including no button checked, saves
       // CustomFolder.
       if (compileToAddonSceneryButton.Checked)
-        compileTo = CompileLocation.AddonScenery;
+        compileTo = CompileLocation.AddonSceneryFolder;
       else if (compileWithProjectFileButton.Checked)
-        compileTo = CompileLocation.None;
+        compileTo = CompileLocation.WithProjectFile;
       else
-        compileTo = CompileLocation.CustomFolder;
+        compileTo = CompileLocation.ToCustomFolder;
 
       G.Settings.SetValue("GENERAL", "CompileTo", (int)compileTo);
       G.DefaultProjectSettings.CompileLocation = compileTo;
@@ -732,22 +733,22 @@ namespace WelnoVex.AirportDesignEditor
           G.Settings.SetValue("PATHS", "FsxShp2VecPath", fsxShp2VecPath.Text);
           break;
 
-        case FSVersion.Prepar3DV1:
+        case FSVersion.P32:
           G.Settings.SetValue("PATHS", "P32CompilerPath", fsxBglCompPath.Text);
           G.Settings.SetValue("PATHS", "P32Shp2VecPath", fsxShp2VecPath.Text);
           break;
 
-        case FSVersion.Prepar3DV2:
+        case FSVersion.P33:
           G.Settings.SetValue("PATHS", "P33CompilerPath", fsxBglCompPath.Text);
           G.Settings.SetValue("PATHS", "P33Shp2VecPath", fsxShp2VecPath.Text);
           break;
 
-        case FSVersion.Prepar3DV3:
+        case FSVersion.P34:
           G.Settings.SetValue("PATHS", "P34CompilerPath", fsxBglCompPath.Text);
           G.Settings.SetValue("PATHS", "P34Shp2VecPath", fsxShp2VecPath.Text);
           break;
 
-        case FSVersion.Prepar3DV4:
+        case FSVersion.P35:
           G.Settings.SetValue("PATHS", "P35CompilerPath", fsxBglCompPath.Text);
           G.Settings.SetValue("PATHS", "P35Shp2VecPath", fsxShp2VecPath.Text);
           break;
@@ -798,7 +799,7 @@ namespace WelnoVex.AirportDesignEditor
       // throws.
       if (FSEnvironment.SceneryFile != null)
       {
-        foreach (SYRITIAShapeBase shape in FSEnvironment.SceneryFile.Items.Where(item => item.Type == WelnoVex.Flightsim.Enumerations.SceneryObjectType.SCNOBJECT_BACKGROUND_IMAGE).Select(item => (SYRITIAShapeBase)item.Tag))
+        foreach (SYRITIAShapeBase shape in FSEnvironment.SceneryFile.Items.Where(item => item.Type == WelnoVex.Flightsim.Enumerations.SceneryObjectType.Image).Select(item => (SYRITIAShapeBase)item.Tag))
         {
           shape.Draw(DrawType.Normal);
         }
@@ -918,25 +919,25 @@ namespace WelnoVex.AirportDesignEditor
           fsxShp2VecPath.Text = FSEnvironment.FsxShp2VecRegistryPath;
           break;
 
-        case FSVersion.Prepar3DV1:
+        case FSVersion.P32:
           fsPath.Text = FSEnvironment.P32RegistryPath;
           fsxBglCompPath.Text = FSEnvironment.P32BglCompRegistryPath;
           fsxShp2VecPath.Text = FSEnvironment.P32Shp2VecRegistryPath;
           break;
 
-        case FSVersion.Prepar3DV2:
+        case FSVersion.P33:
           fsPath.Text = FSEnvironment.P33RegistryPath;
           fsxBglCompPath.Text = FSEnvironment.P33BglCompRegistryPath;
           fsxShp2VecPath.Text = FSEnvironment.P33Shp2VecRegistryPath;
           break;
 
-        case FSVersion.Prepar3DV3:
+        case FSVersion.P34:
           fsPath.Text = FSEnvironment.P34RegistryPath;
           fsxBglCompPath.Text = FSEnvironment.P34BglCompRegistryPath;
           fsxShp2VecPath.Text = FSEnvironment.P34Shp2VecRegistryPath;
           break;
 
-        case FSVersion.Prepar3DV4:
+        case FSVersion.P35:
           fsPath.Text = FSEnvironment.P35RegistryPath;
           fsxBglCompPath.Text = FSEnvironment.P35BglCompRegistryPath;
           fsxShp2VecPath.Text = FSEnvironment.P35Shp2VecRegistryPath;

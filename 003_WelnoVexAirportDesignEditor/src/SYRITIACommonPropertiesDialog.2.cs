@@ -3,8 +3,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using WelnoVex.AirportDesignEditor.Helpers;
-using WelnoVex.AirportDesignEditor.Definitions;
-using WelnoVex.Utilities.General.Log;
 namespace WelnoVex.AirportDesignEditor
 {
 	public partial class SYRITIACommonPropertiesDialog : Form
@@ -280,10 +278,10 @@ namespace WelnoVex.AirportDesignEditor
 			codes.BackColor = Color.White;
 			//Show the TeeOffset group only on FSX and P3D
 			if (Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.FSX ||
-				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P3Dv3 ||
-				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P3Dv4 ||
-				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P3Dv5 ||
-				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P3Dv6)
+				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P34 ||
+				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P35 ||
+				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P36 ||
+				Flightsim.Helpers.FSEnvironment.TargetVersion == Flightsim.Enumerations.FSVersion.P37)
 			{
 				tOffsetsGroup.Visible = true;
 			}
@@ -378,7 +376,7 @@ namespace WelnoVex.AirportDesignEditor
             }
             if (sameParkingPushbackDirection)
             {
-                parkingPushbackDirection.SelectedItem = firstParkingItem.Pushback;
+                parkingPushbackDirection.SelectedItem = firstParkingItem.Pushback.ToString();
             }
             else
             {

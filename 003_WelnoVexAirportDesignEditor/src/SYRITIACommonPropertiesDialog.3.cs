@@ -2,17 +2,12 @@ namespace WelnoVex.AirportDesignEditor {
     using System.Linq;
     using WelnoVex.Flightsim.Scenery.SceneryObject;
     using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
-    using WelnoVex.Flightsim.Scenery.SceneryObject.Taxiway;
     using WelnoVex.Flightsim.Enumerations;
     using WelnoVex.Flightsim.Helpers;
-    using WelnoVex.Flightsim.LibraryObject;
-    using WelnoVex.Flightsim.Scenery.SceneryElement.Procedure;
     using WelnoVex.AirportDesignEditor.Helpers;
     using WelnoVex.AirportDesignEditor.Interfaces;
-    using WelnoVex.AirportDesignEditor.Libraries;
     using WelnoVex.AirportDesignEditor.ObjectProperties;
     using WelnoVex.AirportDesignEditor.Shapes;
-    using WelnoVex.AirportDesignEditor.ShapesUnattached;
 
     using System;
     using System.Collections.Generic;
@@ -21,7 +16,6 @@ namespace WelnoVex.AirportDesignEditor {
     using System.Linq;
     using System.Windows.Forms;
 
-    using Codeblast.GeometryHelpers.LatitudeLongitudeTools;
 
     using WelnoVex.Flightsim.Common;
     using WelnoVex.Flightsim.Scenery.SceneryElement;
@@ -70,7 +64,7 @@ namespace WelnoVex.AirportDesignEditor {
 
             // The no-autogen-suppress, no-crash, no-fog and no-shadow flags are only loaded when
             // the target is not Fs9. For Fs9 the checkboxes keep whatever state they had.
-            if (FSEnvironment.TargetVersion != FSVersion.Fs9) {
+            if (FSEnvironment.TargetVersion != FSVersion.FS9) {
                 this.effectNoAutogenSuppressCheckBox.Checked = s.NoAutogenSuppress;
                 this.effectNoCrashDetectCheckBox.Checked = s.NoCrash;
                 this.effectNoFogCheckBox.Checked = s.NoFog;
@@ -109,7 +103,7 @@ namespace WelnoVex.AirportDesignEditor {
             foreach (SceneryBase sceneryBase in s.Items) {
                 if (sceneryBase.Type == SceneryObjectType.Beacon) b = (Beacon)sceneryBase;
             }
-            if (FSEnvironment.TargetVersion != FSVersion.Fs9) {
+            if (FSEnvironment.TargetVersion != FSVersion.FS9) {
                 this.beaconNoAutogenSuppressCheckBox.Checked = s.NoAutogenSuppress;
                 this.beaconNoCrashDetectCheckBox.Checked = s.NoCrash;
                 this.beaconNoFogCheckBox.Checked = s.NoFog;
@@ -170,7 +164,7 @@ namespace WelnoVex.AirportDesignEditor {
             this.windsockPoleHeight.Text = w.PoleHeight.ToString();
             this.windsockSockLength.Text = w.SockLength.ToString();
             this.windsockLighted.Checked = w.Lighted;
-            if (FSEnvironment.TargetVersion != FSVersion.Fs9) {
+            if (FSEnvironment.TargetVersion != FSVersion.FS9) {
                 this.windsockNoAutogenSuppressCheckBox.Checked = s.NoAutogenSuppress;
                 this.windsockNoCrashDetectCheckBox.Checked = s.NoCrash;
                 this.windsockNoFogCheckBox.Checked = s.NoFog;
@@ -215,7 +209,7 @@ namespace WelnoVex.AirportDesignEditor {
         /// Fs9 and the other targets use separate shape poly tabs.
         /// </summary>
         private void LoadShapePoly() {
-            if (FSEnvironment.TargetVersion == FSVersion.Fs9)
+            if (FSEnvironment.TargetVersion == FSVersion.FS9)
                 this.LoadFs9ShapePoly();
             else
                 this.LoadFsxShapePoly();
@@ -341,8 +335,8 @@ namespace WelnoVex.AirportDesignEditor {
             this.setLocationProperties(this.sceneryObject);
             // The lock box is editable only in the Unselected and Selected states. Any other
             // LockStatus shows it disabled and unchecked.
-            this.userLock.Checked = this.sceneryObject.LockStatus == LockStatus.Selected;
-            this.userLock.Enabled = this.sceneryObject.LockStatus == LockStatus.Unselected || this.sceneryObject.LockStatus == LockStatus.Selected;
+            this.userLock.Checked = this.sceneryObject.LockStatus == LockStatus.Locked;
+            this.userLock.Enabled = this.sceneryObject.LockStatus == LockStatus.Unlocked || this.sceneryObject.LockStatus == LockStatus.Locked;
             this.forceSkipCompile.Checked = this.sceneryObject.ForceSkipCompile;
             this.comment.Text = this.sceneryObject.Comment;
             // Shape types without a case here leave only the common fields loaded.
@@ -460,7 +454,7 @@ namespace WelnoVex.AirportDesignEditor {
             // NONE is left out of the path type choices.
             this.taxipathType.Items.Remove("NONE");   //  Shouldn't be allowed
             // VEHICLE paths are not offered for Fs9.
-            if (FSEnvironment.TargetVersion == FSVersion.Fs9) this.taxipathType.Items.Remove("VEHICLE");
+            if (FSEnvironment.TargetVersion == FSVersion.FS9) this.taxipathType.Items.Remove("VEHICLE");
 
             if (FSEnvironment.FsxBased) {
                 this.taxipathDrawDetail.Visible = true;
@@ -487,7 +481,7 @@ namespace WelnoVex.AirportDesignEditor {
             this.taxipathLeftEdgeLine.Items.Remove("SOLID_DASHED"); // can't set those
             this.taxiNameList.Clear();
             foreach (SceneryBase sb in FSEnvironment.CurrentAirport.Items) {
-                if (sb.Type != SceneryObjectType.TaxiwayNames) continue;  // if it is a taxiway name set the list
+                if (sb.Type != SceneryObjectType.TaxiNameCollection) continue;  // if it is a taxiway name set the list
                 // An empty TaxiwayNames set gets one blank name added to the airport data itself.
                 // This keeps at least one entry, so taxi name index 0 is valid.
                 if (sb.Items.Count == 0) {
@@ -528,7 +522,7 @@ namespace WelnoVex.AirportDesignEditor {
                 this.taxipathRunwayID.Text = tp.RunwayID;
             }
             // Validate is given Taxiway as the fallback for the path type.
-            this.taxipathType.Validate(tp.PathType.ToString(), TaxiPathType.Taxiway.ToString());
+            this.taxipathType.Validate(tp.PathType.ToString(), TaxiPathType.Taxi.ToString());
             // Non-runway paths with no taxi name (-1) are set to index 0, the first name. This
             // changes the path object itself, and the blank entry added above makes sure index 0
             // exists.
@@ -561,7 +555,7 @@ namespace WelnoVex.AirportDesignEditor {
         /// runways with primary IDs 27 and 09 give "R09" and "R27" after sorting.
         /// </summary>
         private void LoadTaxipathRunwayIDs(SYRITIATaxipath syritiaTaxipath) {
-            List<Runway> runways = U.PathOnRunway(FSEnvironment.CurrentAirport, syritiaTaxipath);
+            List<Runway> runways = new[] { U.PathOnRunway(FSEnvironment.CurrentAirport, syritiaTaxipath) }.Where(r => r != null).ToList();
             List<string> reciprocalRunwayIDs = new List<string>();
 
             foreach (var runway in runways) {

@@ -3,7 +3,6 @@ namespace WelnoVex.AirportDesignEditor {
 	using System.Windows.Forms;
 	//	
 	using Ookii.Dialogs;
-	using Seterlund.CodeGuard;
 
 	//	The main datastore
 	using WelnoVex.Flightsim;
@@ -86,7 +85,7 @@ namespace WelnoVex.AirportDesignEditor {
 			// one end, the last one in Items wins.
 			foreach (SceneryBase s in airport.Items)
 			{
-				if (s.Type == SceneryObjectType.RunwayStart)
+				if (s.Type == SceneryObjectType.Start)
 				{
 					SO.AirportRecord.Start rwstart = (SO.AirportRecord.Start)s;
 					if (rwstart.RunwayNumber == runway.PrimaryRunwayNumber && rwstart.RunwayDesignator == runway.PrimaryRunwayDesignator)
@@ -425,7 +424,7 @@ namespace WelnoVex.AirportDesignEditor {
 				// Sloped sign values are copied into the shared G.SlopedSignProperties object
 				// rather than into controls on this dialog.
 				G.SlopedSignProperties.Altitude = taxiwaySign.Altitude;
-				G.SlopedSignProperties.AltitudeIsAgl = taxiwaySign.IsAgl;
+				G.SlopedSignProperties.AltitudeIsAgl = taxiwaySign.IsAGL;
 				G.SlopedSignProperties.Bank = taxiwaySign.Bank;
 				G.SlopedSignProperties.ClampBank = taxiwaySign.ClampBank;
 				G.SlopedSignProperties.Pitch = taxiwaySign.Pitch;
@@ -436,7 +435,7 @@ namespace WelnoVex.AirportDesignEditor {
 			// text and the save button unchanged.
 			TaxiSignArgs args = U.ParseTaxisign(taxiwaySign.Label, 0.65);
 
-			if (args.ParseStatus == TaxiSignParseStatus.OK)
+			if (args.ParseStatus == TaxiSignParseStatus.Ok)
 			{
 				taxiSignImage.Image = args.Symbols;
 			}

@@ -5,7 +5,6 @@ using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using LidorSystems.IntegralUI.Menus;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Common;
 using WelnoVex.Flightsim.Enumerations;
@@ -13,7 +12,6 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryFile;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
-using Log = WelnoVex.AirportDesignEditor.Helpers.Log;
 
 namespace WelnoVex.AirportDesignEditor {
     public partial class SYRITIACommonPropertiesDialog {
@@ -260,7 +258,7 @@ namespace WelnoVex.AirportDesignEditor {
             airportIsStock.Checked = a.AirportIsStock;
 
             // The sloped button is offered only when the target is FS2020.
-            setSlopedButton.Visible = FSEnvironment.TargetVersion == FSVersion.FS2020;
+            setSlopedButton.Visible = FSEnvironment.TargetVersion == FSVersion.MSFS;
 
             SceneryFile sceneryFile = (SceneryFile) a.Parent;
             airportRevisedAltitude.Visible = sceneryFile.RevisedAltitude;
@@ -297,10 +295,10 @@ namespace WelnoVex.AirportDesignEditor {
         private void LoadApronEdgeLights( ) {
             // If the light lies outside an apron edge light collection, it is re-parented to the
             // airport's collection; when several exist the last one in the item list wins.
-            if ( this.sceneryObject.Parent.Type != SceneryObjectType.ApronEdgeLightCollection ) {
+            if ( this.sceneryObject.Parent.Type != SceneryObjectType.ApronLightCollection ) {
                 bool found = false;
                 foreach ( Flightsim.Scenery.SceneryObject.SceneryBase s in FSEnvironment.CurrentAirport.Items ) {
-                    if ( s.Type != SceneryObjectType.ApronEdgeLightCollection )
+                    if ( s.Type != SceneryObjectType.ApronLightCollection )
                         continue;
                     found = true;
                     this.sceneryObject.Parent = s;

@@ -92,7 +92,7 @@ namespace WelnoVex.AirportDesignEditor {
       if (deleteNode.SceneryObject == null) return;
       // Deletion is ignored while a drag is in progress, so a shape is never removed while it is
       // being moved.
-      if (G.DragStatus != DragStatusType.IsNotDragging) return;
+      if (G.DragStatus != SYRITIADragStatus.NotDragging) return;
       try {
         DeleteObjectExtracted(deleteNode);
       }
@@ -298,7 +298,7 @@ namespace WelnoVex.AirportDesignEditor {
               return true;
             }
             break;
-          case SceneryObjectType.Taxipath:
+          case SceneryObjectType.TaxiwayPath:
           case SceneryObjectType.VASIAnimation:
           case SceneryObjectType.WindsockAnimation:
           case SceneryObjectType.ParkingPolygon:

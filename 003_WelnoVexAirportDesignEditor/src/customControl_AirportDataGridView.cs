@@ -1,7 +1,6 @@
 using System.Windows.Forms;
 using WelnoVex.Flightsim.Scenery;
 
-using Common.Windows.Forms;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 

@@ -1,6 +1,7 @@
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 
 namespace WelnoVex.AirportDesignEditor
 {

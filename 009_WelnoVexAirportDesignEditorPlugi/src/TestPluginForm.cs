@@ -7,7 +7,6 @@ using WelnoVex.Flightsim.Scenery.SceneryObject;
 using System.IO;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Enumerations;
-using WelnoVex.Flightsim.Scenery.SceneryFormat;
 
 namespace WelnoVex.AirportDesignEditor.Plugins
 {

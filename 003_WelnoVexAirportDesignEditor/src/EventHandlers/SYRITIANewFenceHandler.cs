@@ -8,12 +8,12 @@ using UMD.HCIL.Piccolo.Event;
 using UMD.HCIL.Piccolo.Nodes;
 
 using WelnoVex.Flightsim.Common;
-using WelnoVex.Flightsim.Compilers;
 using WelnoVex.Flightsim.Helpers;
-using WelnoVex.Flightsim.Renderers;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Types;
+using SceneryObject = WelnoVex.Flightsim.Scenery.SceneryObject;
+using SceneryElement = WelnoVex.Flightsim.Scenery.SceneryElement;
 
 using WelnoVex.AirportDesignEditor.DrawProperties;
 using WelnoVex.AirportDesignEditor.Enumerations;
@@ -32,7 +32,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
       protected PLayer drawLayer;
       protected PLayer vertexLayer;
       private SceneryObjectType type;
-      private SYRITIAColorHandler colorSettings;
+      private Repositories.ColorSettingsRepository colorSettings;
       private FSPoint refPoint;
       private SYRITIADrawPropertiesBase drawProperties;
       private SceneryObject.Airport airport;
@@ -88,7 +88,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
 
       public SYRITIANewFenceHandler(PLayer lineLayer, PLayer drawLayer, PLayer vertexLayer, SceneryObjectType type, 
                                                      SceneryObject.Airport airport, FSPoint refPoint,    PointF refOffset,
-                                                         SYRITIAColorHandler colorSettings, UndoRedoManager undoRedoManager, StateGroup group)
+                                                         Repositories.ColorSettingsRepository colorSettings, UndoRedoManager undoRedoManager, StateGroup group)
       {
          this.lineLayer = lineLayer;
          this.lineLayer.AddChild(tempPoly);
@@ -127,7 +127,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
          int lastVertexIndex = handles.Count;
          if (handles.Count > 1)
          {
-            SYRITIAEdge edge = new SYRITIAEdge(handles[lastVertexIndex - 2], handles[lastVertexIndex - 1], lineLayer, syritiaFence);
+            SYRITIAEdge edge = new SYRITIAEdge(handles[lastVertexIndex - 2], handles[lastVertexIndex - 1], syritiaFence);
             lineLayer.AddChild(edge);
             edge.Draw(DrawType.Normal);
          }
@@ -181,7 +181,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
          this.updateMouseCoordinates(e);
          vertex.Position.Latitude.Decimal = mouseLatitude.Decimal;
          vertex.Position.Longitude.Decimal = mouseLongitude.Decimal;
-         v = new SYRITIAVertex(vertex, refPoint, colorSettings, lineLayer);
+         v = new SYRITIAVertex(vertex);
          v.Position = e.Position;
          handles.Add(v);
          lineLayer.AddChild(v);
@@ -195,7 +195,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
          // the layer is still cleared.
          if (handles.Count > 1)
          {
-            syritiaFence = new SYRITIAFence(fence,refPoint, colorSettings, drawLayer, vertexLayer);
+            syritiaFence = new SYRITIAFence(fence);
             drawLayer.AddChild(syritiaFence);
             syritiaFence.LoadVertexList();
             syritiaFence.Draw(DrawType.Normal);

@@ -8,7 +8,6 @@ using UMD.HCIL.Piccolo.Handles;
 using WelnoVex.Flightsim;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Types;
-using WelnoVex.Flightsim.VirtualRadar;
 
 namespace WelnoVex.AirportDesignEditor.EventHandlers
 {

@@ -2,6 +2,7 @@ using System;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Helpers;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 
 namespace WelnoVex.AirportDesignEditor.Helpers
 {

@@ -95,7 +95,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 return new WelnoVex.General.Messaging.MessageArgs()
                 {
                     Message = "No Custom Ground Polys",
-                    Status = WelnoVex.General.Messaging.MessageType.Warning
+                    Status = WelnoVex.General.Messaging.MessageType.Warn
                 };
             }
 
@@ -117,20 +117,20 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // otherwise the configured compiler path, which is empty if the setting is missing.
             switch (FSEnvironment.TargetVersion)
             {
-                case Flightsim.Enumerations.FSVersion.FS2004:
+                case Flightsim.Enumerations.FSVersion.FS9:
                 case Flightsim.Enumerations.FSVersion.FS2002:
                     output.Add(FSEnvironment.VersionFolder); // for XML shapes FS9 or FS2002
                     break;
-                case Flightsim.Enumerations.FSVersion.XP2:
+                case Flightsim.Enumerations.FSVersion.P32:
                     output.Add(G.Settings.GetValue("PATHS", "P32CompilerPath", string.Empty).ToString());
                     break;
-                case Flightsim.Enumerations.FSVersion.XP3:
+                case Flightsim.Enumerations.FSVersion.P33:
                     output.Add(G.Settings.GetValue("PATHS", "P33CompilerPath", string.Empty).ToString());
                     break;
-                case Flightsim.Enumerations.FSVersion.XP4:
+                case Flightsim.Enumerations.FSVersion.P34:
                     output.Add(G.Settings.GetValue("PATHS", "P34CompilerPath", string.Empty).ToString());
                     break;
-                case Flightsim.Enumerations.FSVersion.XP5:
+                case Flightsim.Enumerations.FSVersion.P35:
                     output.Add(G.Settings.GetValue("PATHS", "P35CompilerPath", string.Empty).ToString());
                     break;
                 default:
@@ -158,7 +158,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 if (customGroundObjectCompileCancelled)
                 {
                     result.Message = "Custom Ground Compile canceled";
-                    result.Status = WelnoVex.General.Messaging.MessageType.Information;
+                    result.Status = WelnoVex.General.Messaging.MessageType.Info;
                     return result;
                 }
             }
@@ -185,7 +185,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             else
             {
                 result.Message = "Custom Ground Compile failed";
-                result.Status = WelnoVex.General.Messaging.MessageType.Information;
+                result.Status = WelnoVex.General.Messaging.MessageType.Info;
             }
             return result;
         }

@@ -8,7 +8,6 @@ using WelnoVex.AirportDesignEditor.ObjectProperties;
 using WelnoVex.AirportDesignEditor.Repositories;
 using WelnoVex.Flightsim.Common;
 using WelnoVex.Flightsim.Helpers;
-using WelnoVex.Flightsim.Interfaces;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
 using WelnoVex.General;

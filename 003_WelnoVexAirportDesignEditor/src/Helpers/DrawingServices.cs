@@ -1,5 +1,4 @@
 using WelnoVex.AirportDesignEditor.Shapes;
-using WelnoVex.AirportDesignEditor.Trackers;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using UMD.HCIL.Piccolo;
@@ -22,7 +21,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 			}
 			switch (sceneryObject.Type)
 			{
-				case SceneryObjectType.Aerodrome:
+				case SceneryObjectType.Airport:
 					break;
 				case SceneryObjectType.AerodromeBoundary:
 					break;

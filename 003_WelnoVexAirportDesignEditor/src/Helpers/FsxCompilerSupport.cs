@@ -17,7 +17,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 		public static void SetupBglCompiler()
 		{
 			// this is only releant for FSX;
-			if (FSEnvironment.TargetVersion != FSVersion.Fsx)
+			if (FSEnvironment.TargetVersion != FSVersion.FSX)
 			{
 				return;
 			}

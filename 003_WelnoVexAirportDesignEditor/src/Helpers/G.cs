@@ -262,7 +262,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 // The default grid spacing is 500 m for metric units; for English units it is
                 // 457.2 m, which is 1500 ft.
                 float def_GridSpacing = 500;
-                if (DefinedUnits.Dimension == DimensionUnits.English)
+                if (DefinedUnits.Dimension == DimensionUnits.Feet)
                 {
                     def_GridSpacing = 457.2F; // approx. 1500 feet in meters
                 }
@@ -274,7 +274,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             {
                 // This checks for Metric, while the getter checks for English. Any other unit
                 // value is treated as feet here.
-                if (DefinedUnits.Dimension == DimensionUnits.Metric)
+                if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 {
                     G.Settings.SetValue("UNITS", "gridSpacing", value);
                 }

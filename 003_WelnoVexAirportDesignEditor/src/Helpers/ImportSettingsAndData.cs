@@ -8,7 +8,6 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 	using System.Linq;
 	using System.Windows.Forms;
 	using AMS.Profile;
-	using WelnoVex.Flightsim.Framework;
 	using WelnoVex.Flightsim.Helpers;
 
 	/// <summary>

@@ -42,32 +42,32 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				string registryPath = string.Empty;
 				switch (FSEnvironment.TargetVersion)
 				{
-					case FSVersion.Fs9:
+					case FSVersion.FS9:
 						{
 							registryPath = FSEnvironment.Fs9RegistryPath;
 						}
 						break;
-					case FSVersion.Fsx:
+					case FSVersion.FSX:
 						{
 							registryPath = FSEnvironment.FsxRegistryPath;
 						}
 						break;
-					case FSVersion.P3Dv1:
+					case FSVersion.P32:
 						{
 							registryPath = FSEnvironment.P32RegistryPath;
 						}
 						break;
-					case FSVersion.P3Dv2:
+					case FSVersion.P33:
 						{
 							registryPath = FSEnvironment.P33RegistryPath;
 						}
 						break;
-					case FSVersion.P3Dv3:
+					case FSVersion.P34:
 						{
 							registryPath = FSEnvironment.P34RegistryPath;
 						}
 						break;
-					case FSVersion.P3Dv4:
+					case FSVersion.P35:
 						{
 							registryPath = FSEnvironment.P35RegistryPath;
 						}
@@ -90,28 +90,28 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				string path = defaultPath;
 				switch (FSEnvironment.TargetVersion)
 				{
-					case FSVersion.Fs9:
-					case FSVersion.Fsx:
+					case FSVersion.FS9:
+					case FSVersion.FSX:
 						{
 							path = FSEnvironment.VersionFolder;
 						}
 						break;
-					case FSVersion.P3Dv1:
+					case FSVersion.P32:
 						{
 							path = G.Settings.GetValue("PATHS", "P32CompilerPath", GetFallbackPath(FSEnvironment.P32BglCompRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv2:
+					case FSVersion.P33:
 						{
 							path = G.Settings.GetValue("PATHS", "P33CompilerPath", GetFallbackPath(FSEnvironment.P33BglCompRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv3:
+					case FSVersion.P34:
 						{
 							path = G.Settings.GetValue("PATHS", "P34CompilerPath", GetFallbackPath(FSEnvironment.P34BglCompRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv4:
+					case FSVersion.P35:
 						{
 							path = G.Settings.GetValue("PATHS", "P35CompilerPath", GetFallbackPath(FSEnvironment.P35BglCompRegistryPath));
 						}
@@ -130,33 +130,33 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				string path = defaultPath;
 				switch (FSEnvironment.TargetVersion)
 				{
-					case FSVersion.Fs9:
+					case FSVersion.FS9:
 						{
 							// Fs9 has no Shp2Vec, so an empty path is returned and Shp2VecFound is
 							// false for it.
 							return string.Empty;
 						}
-					case FSVersion.Fsx:
+					case FSVersion.FSX:
 						{
 							path = G.Settings.GetValue("PATHS", "FsxShp2VecPath", GetFallbackPath(FSEnvironment.FsxShp2VecRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv1:
+					case FSVersion.P32:
 						{
 							path = G.Settings.GetValue("PATHS", "P32Shp2VecPath", GetFallbackPath(FSEnvironment.P32Shp2VecRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv2:
+					case FSVersion.P33:
 						{
 							path = G.Settings.GetValue("PATHS", "P33Shp2VecPath", GetFallbackPath(FSEnvironment.P33Shp2VecRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv3:
+					case FSVersion.P34:
 						{
 							path = G.Settings.GetValue("PATHS", "P34Shp2VecPath", GetFallbackPath(FSEnvironment.P34Shp2VecRegistryPath));
 						}
 						break;
-					case FSVersion.P3Dv4:
+					case FSVersion.P35:
 						{
 							path = G.Settings.GetValue("PATHS", "P35Shp2VecPath", GetFallbackPath(FSEnvironment.P35Shp2VecRegistryPath));
 						}

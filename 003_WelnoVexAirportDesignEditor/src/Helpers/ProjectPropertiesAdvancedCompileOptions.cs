@@ -185,7 +185,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         {
             // Hiding does not disable the box, so Save still writes its state for the
             // FSX_SteamEdition target.
-            if (FSEnvironment.TargetVersion == FSVersion.FSX_SteamEdition)
+            if (FSEnvironment.TargetVersion == FSVersion.FSXSE)
             {
                 this.keepCvxFile.Visible = false;
             }

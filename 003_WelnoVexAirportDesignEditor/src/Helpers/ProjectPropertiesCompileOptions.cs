@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using WelnoVex.AirportDesignEditor.Library;
 using WelnoVex.AirportDesignEditor.Dialogs;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Helpers;
@@ -187,7 +186,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 		    // chosen name with the project name.
 		    syncCompileWithProject.Checked = false;
 			compileFileName.Text = System.IO.Path.GetFileNameWithoutExtension(path.Name);
-			G.CurrentProjectSettings.CompileLocation = CompileLocation.Custom;
+			G.CurrentProjectSettings.CompileLocation = CompileLocation.ToCustomFolder;
 			G.CurrentProjectSettings.CustomCompileFolder = path.DirectoryName;
 			customCompileFolder.Text = path.DirectoryName;
 		}

@@ -3,10 +3,8 @@
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.ObjectProperties;
 using WelnoVex.AirportDesignEditor.Shapes;
-using WelnoVex.General.Models;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
-using WelnoVex.Flightsim.Utilities;
 using AMS.Profile;
 using System;
 using System.ComponentModel;

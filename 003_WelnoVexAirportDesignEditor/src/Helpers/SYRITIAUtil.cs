@@ -30,7 +30,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
     /// <summary>
     /// Provides a simple class for sharing data.
     /// </summary>
-    public static class SYRITIAUtil
+    public static partial class U
     {
         /// <summary>
         /// Whether taxi links are drawn with an arrow.
@@ -60,7 +60,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 
             double airportRadius = 0.0d;
             double minimumRunwayHalfLength = 25;
-            if (DefinedUnits.Dimension == DimensionUnits.Metres) minimumRunwayHalfLength = minimumRunwayHalfLength / 3.2808399000448F;
+            if (DefinedUnits.Dimension == DimensionUnits.Meters) minimumRunwayHalfLength = minimumRunwayHalfLength / 3.2808399000448F;
             // Cycle thru the SceneryObjects (should be Runways) and find the range to the farthest end of each runway.
             // Only check runways with half-lengths greater than 'minimumRunwayHalfLength'.
             foreach (SceneryBase sceneryItem in airport.Items)
@@ -70,7 +70,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                     Runway sceneryRunway = (Runway)sceneryItem;
                     double halfLength = sceneryRunway.Length / 2;
                     // User preference may be meters
-                    if (DefinedUnits.Dimension == DimensionUnits.Metres) halfLength = halfLength / 3.2808399000448F;
+                    if (DefinedUnits.Dimension == DimensionUnits.Meters) halfLength = halfLength / 3.2808399000448F;
                     // if half-length of the runway is greater than 'minimumRunwayHalfLength'
                     if (halfLength > minimumRunwayHalfLength)
                     {
@@ -287,10 +287,10 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             {
                 Heading = 0.0d,
                 IsOrphanRunway = true,
-                PrimaryRunwayDesignator = RunwayDesignator.NONE,
+                PrimaryRunwayDesignator = RunwayDesignator.None,
                 PrimaryRunwayNumber = RunwayNumber.RWY36,
                 RunwaySurface = RunwaySurface.Water,
-                SecondaryRunwayDesignator = RunwayDesignator.NONE,
+                SecondaryRunwayDesignator = RunwayDesignator.None,
                 SecondaryRunwayNumber = RunwayNumber.RWY18,
                 Comment = "Rwy For Orphan ILS"
             };
@@ -475,7 +475,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                         {
                             case SceneryObjectType.Com:
                             case SceneryObjectType.DeleteAirport:
-                            case SceneryObjectType.TaxiwayNameCollection:
+                            case SceneryObjectType.TaxiNameCollection:
                                 continue;
                             case SceneryObjectType.Runway:
                                 if (node.Tag != null)
@@ -545,7 +545,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                                 }
                                 continue;
 
-                            case SceneryObjectType.ApronEdgeLights:
+                            case SceneryObjectType.ApronLightCollection:
                                 foreach (SceneryBase item in node.Items)
                                 {
                                     if (item.Tag != null)
@@ -644,7 +644,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             if (airport == null) return null;
             foreach (SceneryBase item in airport.Items)
             {
-                if (item.Type == SceneryObjectType.ApronEdgeLights)
+                if (item.Type == SceneryObjectType.ApronLightCollection)
                 {
                     return (ApronEdgeLightCollection)item;
                 }
@@ -755,8 +755,8 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         public static FSPoint GetFixPosition(Airport airport, Leg leg)
         {
             string fix = leg.FixIdent.ToUpper();
-            if (SYRITIAUtil.UseRecommendedFix(leg)) fix = leg.RecommendedIdent.ToUpper();
-            foreach (Waypoint waypoint in SYRITIAUtil.GetWaypointList(airport))
+            if (U.UseRecommendedFix(leg)) fix = leg.RecommendedIdent.ToUpper();
+            foreach (Waypoint waypoint in U.GetWaypointList(airport))
             {
                 if (waypoint.WaypointIdent.ToUpper() == fix.ToUpper())
                 {
@@ -764,7 +764,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 }
             }
 
-            foreach (SceneryBase navaid in SYRITIAUtil.GetNavaidList(airport))
+            foreach (SceneryBase navaid in U.GetNavaidList(airport))
             {
                 switch (navaid.Type)
                 {
@@ -823,7 +823,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         public static FSPoint GetFixPosition(Airport airport, string fix)
         {
             fix = fix.ToUpper();
-            foreach (Waypoint waypoint in SYRITIAUtil.GetWaypointList(airport))
+            foreach (Waypoint waypoint in U.GetWaypointList(airport))
             {
                 if (waypoint.WaypointIdent.ToUpper() == fix.ToUpper())
                 {
@@ -831,7 +831,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 }
             }
 
-            foreach (SceneryBase navaid in SYRITIAUtil.GetNavaidList(airport))
+            foreach (SceneryBase navaid in U.GetNavaidList(airport))
             {
                 switch (navaid.Type)
                 {
@@ -883,7 +883,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         public static FSPoint GetFixPosition(Airport airport, Approach approach)
         {
             string fix = approach.FixIdent.ToUpper();
-            foreach (Waypoint waypoint in SYRITIAUtil.GetWaypointList(airport))
+            foreach (Waypoint waypoint in U.GetWaypointList(airport))
             {
                 if (waypoint.WaypointIdent.ToUpper() == fix.ToUpper())
                 {
@@ -891,7 +891,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 }
             }
 
-            foreach (SceneryBase navaid in SYRITIAUtil.GetNavaidList(airport))
+            foreach (SceneryBase navaid in U.GetNavaidList(airport))
             {
                 switch (navaid.Type)
                 {
@@ -1167,14 +1167,14 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         {
             List<RunwayData> runways = GetRunwayList(airport);
             double maxLength = 10;
-            if (DefinedUnits.Dimension == DimensionUnits.Metres) maxLength = maxLength * 3.2808399000448F;
+            if (DefinedUnits.Dimension == DimensionUnits.Meters) maxLength = maxLength * 3.2808399000448F;
 
             foreach (RunwayData data in runways)
             {
                 Runway runway = data.Runway;
                 if (runway.Length < maxLength && runway.Width < maxLength && runway.SecondaryRunwayNumber == RunwayNumber.RWY18 && runway.RunwaySurface == RunwaySurface.Water)
                 {
-                    if (runway.SecondaryRunwayDesignator == RunwayDesignator.DASH || runway.SecondaryRunwayDesignator == RunwayDesignator.NONE)
+                    if (runway.SecondaryRunwayDesignator == RunwayDesignator.DASH || runway.SecondaryRunwayDesignator == RunwayDesignator.None)
                     {
                         // we have an orphaned ILS runway
                         return data.Runway;
@@ -1302,7 +1302,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 {
                     Runway runway = (Runway)item;
                     double distanceInFeet = runway.Length / 2;
-                    if (DefinedUnits.Dimension == DimensionUnits.Metres)
+                    if (DefinedUnits.Dimension == DimensionUnits.Meters)
                         distanceInFeet = distanceInFeet / 3.2808399000448F;
                     RunwayData rd = new RunwayData
                     {
@@ -1782,7 +1782,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             double runwayWidth = runway.Width / 2;
             double lengthInFeet = runway.Length / 2;
             // Turn into meters
-            if (DefinedUnits.Dimension == DimensionUnits.Metres)
+            if (DefinedUnits.Dimension == DimensionUnits.Meters)
             {
                 lengthInFeet = lengthInFeet / 3.2808399000448F;
                 runwayWidth = runwayWidth / 3.2808399000448F;
@@ -2486,7 +2486,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 if (sceneryItem.Type == SceneryObjectType.Jetway)
                 {
                     Jetway sceneryJetway = (Jetway)sceneryItem;
-                    bool isOrphan = SYRITIAUtil.IsOrphanJetway(sceneryJetway);
+                    bool isOrphan = U.IsOrphanJetway(sceneryJetway);
                     if (isOrphan)
                     {
                         airport.Items.RemoveAt(pSceneryChild);
@@ -3054,7 +3054,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             libraryRecord.Facing = 0.0d;
             libraryRecord.X = 25.0d;
             libraryRecord.Y = 25.0d;
-            if (DefinedUnits.Dimension == DimensionUnits.Metres)
+            if (DefinedUnits.Dimension == DimensionUnits.Meters)
             {
                 libraryRecord.X *= 3.2808399000448F;
                 libraryRecord.Y *= 3.2808399000448F;
@@ -3156,7 +3156,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             double editorWidth = libraryObjectRecord.X * scale;
             double editorLength = libraryObjectRecord.Y * scale;
 
-            if (DefinedUnits.Dimension == DimensionUnits.Metres)
+            if (DefinedUnits.Dimension == DimensionUnits.Meters)
             {
                 editorWidth = editorWidth * 3.2808399000448F;
                 editorLength = editorLength * 3.2808399000448F;

@@ -13,7 +13,6 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
-using Settings = WelnoVex.AirportDesignEditor.Helpers.SYRITIASettings;
 
 namespace WelnoVex.AirportDesignEditor.Listers {
     /// <summary>
@@ -237,6 +236,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
             }
         }
 
+#if LIBRARY_RECORD_STRUCT // the fuller LibraryRecord class in MainEditor.Listers.cs is built
     struct LibraryRecord {
         public LibraryRecord(string pLibrary, Guid pGuid, string pName)
             {
@@ -255,4 +255,5 @@ namespace WelnoVex.AirportDesignEditor.Listers {
         /// </summary>
         public bool IsStock => Library != "Unknown";
         }
+#endif
 }

@@ -4,13 +4,11 @@ using System.Linq;
 using System.Windows.Forms;
 using BrightIdeasSoftware;
 using WelnoVex.AirportDesignEditor.Enumerations;
-using WelnoVex.AirportDesignEditor.ExtensionMethods;
+using static WelnoVex.AirportDesignEditor.ExtensionMethods;
 using WelnoVex.AirportDesignEditor.Forms;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.AirportDesignEditor.Interfaces;
-using WelnoVex.AirportDesignEditor.MenuHandlers;
 using WelnoVex.AirportDesignEditor.ObjectProperties;
-using WelnoVex.AirportDesignEditor.SceneryMover;
 using WelnoVex.AirportDesignEditor.Shapes;
 using WelnoVex.AirportDesignEditor.UndoRedo;
 using WelnoVex.Flightsim;
@@ -18,8 +16,6 @@ using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
-using WelnoVex.Flightsim.Utilities;
-using WelnoVex.Flightsim.Utilities.MissedApproach;
 using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using TaxiwayPath = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord.TaxiwayPath;
 
@@ -48,7 +44,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                     var fSPropertiesView = (FSPropertiesView) objectList1.SelectedObjects[0];
                     var sceneryObject = fSPropertiesView.SceneryObject;
 
-                    if (sceneryObject.Type != SceneryObjectType.UserImage) {
+                    if (sceneryObject.Type != SceneryObjectType.Image) {
                         return;
                     }
 
@@ -615,7 +611,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                     taxiNameCollection = (AirportRecord.TaxiNameCollection) selected;
                 }
 
-                if (selected.Type == SceneryObjectType.TaxiPathCollection) {
+                if (selected.Type == SceneryObjectType.TaxiwayPathCollection) {
                     taxiPathCollection = (AirportRecord.TaxiPathCollection) selected;
                 }
             }

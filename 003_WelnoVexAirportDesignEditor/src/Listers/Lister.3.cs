@@ -6,27 +6,17 @@ using System.IO;
 using System.Windows.Forms;
 using AMS.Profile;
 using BrightIdeasSoftware;
-using jmDataGridViewComboColumn;
-using WelnoVex.AirportDesignEditor.Backup;
-using WelnoVex.AirportDesignEditor.Drivers;
 using WelnoVex.AirportDesignEditor.Enumerations;
-using WelnoVex.AirportDesignEditor.Forms.Listers.BAC;
 using WelnoVex.AirportDesignEditor.Helpers;
-using WelnoVex.AirportDesignEditor.Models;
 using WelnoVex.AirportDesignEditor.ObjectProperties;
-using WelnoVex.AirportDesignEditor.Overview;
-using WelnoVex.AirportDesignEditor.Prompts.Airport;
 using WelnoVex.AirportDesignEditor.Shapes;
-using WelnoVex.Flightsim.Base;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Interface;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
-using WelnoVex.Flightsim.Simulator;
 using WelnoVex.Flightsim.Types;
-using WelnoVex.Helpers;
 
 namespace WelnoVex.AirportDesignEditor.Listers
 {
@@ -634,10 +624,10 @@ namespace WelnoVex.AirportDesignEditor.Listers
             var msg = "You are about to set the DrawSurface and DrawDetail flags to the default stock values.  This is useful if you have a project or file created by a version of SYRITIA prior to 1.60 that you want to work correctly in Prepar3D v2.  Versions of FS prior to Prepar3D v2 ignore these flags so their setting is not important.  However P3D v2 version will recognize and act on the DrawSurface flag.  ";
 
             // The warning about overwriting flags is added only for these target versions.
-            if (FSEnvironment.TargetVersion == FSVersion.v21 ||
-                FSEnvironment.TargetVersion == FSVersion.v3 ||
-                FSEnvironment.TargetVersion == FSVersion.v4 ||
-                FSEnvironment.TargetVersion == FSVersion.v5)
+            if (FSEnvironment.TargetVersion == FSVersion.P33 ||
+                FSEnvironment.TargetVersion == FSVersion.P34 ||
+                FSEnvironment.TargetVersion == FSVersion.P35 ||
+                FSEnvironment.TargetVersion == FSVersion.P36)
             {
                 msg += "This action will over write any changes you may have made to the flags in this project.  ";
             }

@@ -4,6 +4,7 @@ using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery;
+using SceneryObject = WelnoVex.Flightsim.Scenery.SceneryObject;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -11,7 +12,7 @@ using System.Windows.Forms;
 
 namespace WelnoVex.AirportDesignEditor.Listers
 {
-	public class Lister : Form
+	public partial class Lister : Form
 	{
 		private ListType selectedListType;
 

@@ -11,12 +11,10 @@ namespace WelnoVex.AirportDesignEditor.Listers {
   using WelnoVex.AirportDesignEditor.Enumerations;
   using WelnoVex.Flightsim.Enumerations;
   using WelnoVex.Flightsim.Scenery;
-  using WelnoVex.Flightsim.Scenery.Taxiway;
   using WelnoVex.Flightsim.Scenery.SceneryObject;
   using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
   using WelnoVex.Flightsim.Types;
   using WelnoVex.Flightsim.Common;
-  using WelnoVex.Flightsim.ShapeFile;
   using WelnoVex.Flightsim.SYRITIAExtensions;
   using WelnoVex.Flightsim.Helpers;
   using WelnoVex.AirportDesignEditor.Helpers;
@@ -158,7 +156,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
       List<FSPropertiesView> dataSource = new List<FSPropertiesView>();
 
       foreach (SceneryBase af in FSEnvironment.CurrentAirport.Items) {
-        if (af.Type != SceneryObjectType.JETWAY) continue;
+        if (af.Type != SceneryObjectType.Jetway) continue;
 
         af.GenerateView("Lister");
         FSPropertiesView view = af.GetView("Lister");
@@ -219,21 +217,21 @@ namespace WelnoVex.AirportDesignEditor.Listers {
       objectList1.SmallImageList = smallGpObjectImageList;
       objectList1.AllColumns[0].ImageGetter = (rowObject) => {
         FSPropertiesView view = (FSPropertiesView)rowObject;
-        return view.SceneryObject.Type == SceneryObjectType.GROUND_POLY_LINE ? 1 : 0;
+        return view.SceneryObject.Type == SceneryObjectType.CustomGroundLine ? 1 : 0;
       };
 
       LoadObjectListState();
       List<FSPropertiesView> dataSource = new List<FSPropertiesView>();
 
       foreach (SceneryBase af in FSEnvironment.CurrentAirport.Parent.Items) {
-        if (af.Type != SceneryObjectType.GROUND_POLY_LINE && af.Type != SceneryObjectType.GROUND_POLY) continue;
+        if (af.Type != SceneryObjectType.CustomGroundLine && af.Type != SceneryObjectType.CustomGroundPoly) continue;
 
         af.GenerateView("Lister");
         FSPropertiesView view = af.GetView("Lister");
 
         PropertySpec pspType = new PropertySpec("Type", typeof(string));
         view.Properties.Add(pspType);
-        if (af.Type == SceneryObjectType.GROUND_POLY_LINE) {
+        if (af.Type == SceneryObjectType.CustomGroundLine) {
           view["Type"] = "Line";
         }
         else {
@@ -274,7 +272,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
       List<FSPropertiesView> dataSource = new List<FSPropertiesView>();
 
       foreach (SceneryBase af in FSEnvironment.CurrentAirport.Parent.Items) {
-        if (af.Type == SceneryObjectType.POLYGON || af.Type == SceneryObjectType.AIRPORT_BOUNDARY) {
+        if (af.Type == SceneryObjectType.ShapePolygon || af.Type == SceneryObjectType.AerodromeBoundary) {
           af.GenerateView("Lister");
           FSPropertiesView view = af.GetView("Lister");
 
@@ -326,7 +324,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
 
       foreach (SceneryBase af in FSEnvironment.CurrentAirport.Items) {
 
-        if (af.Type != SceneryObjectType.START) continue;
+        if (af.Type != SceneryObjectType.Start) continue;
         af.GenerateView("Lister");
         FSPropertiesView view = af.GetView("Lister");
 

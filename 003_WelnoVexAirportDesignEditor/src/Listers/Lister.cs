@@ -141,7 +141,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
             case WelnoVex.Flightsim.Enumerations.SceneryObjectType.TaxiwaySign:
                 WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord.TaxiwaySign sign = (WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord.TaxiwaySign)selected;
                 WelnoVex.AirportDesignEditor.Helpers.TaxiSignArgs signArgs = WelnoVex.AirportDesignEditor.Helpers.U.ParseTaxisign(sign.Label, 0.5);
-                taxiSignImage.Image = signArgs.ParseStatus == WelnoVex.AirportDesignEditor.Enumerations.TaxiSignParseStatus.Ok ? signArgs.Symbols : null;
+                taxiSignImage.Image = signArgs.ParseStatus == WelnoVex.Flightsim.Enumerations.TaxiSignParseStatus.Ok ? signArgs.Symbols : null;
                 if (CanCenterOnObject(selected)) {
                     ListSelectionChanged((WelnoVex.AirportDesignEditor.Shapes.SYRITIAShapeBase)selected.Tag, (float)zoomFactor.Value, useZoom.Checked);
                 }
@@ -204,7 +204,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                     }
                 }
                 break;
-            case WelnoVex.Flightsim.Enumerations.SceneryObjectType.Parking:
+            case WelnoVex.Flightsim.Enumerations.SceneryObjectType.TaxiwayParking:
                 break;
             case WelnoVex.Flightsim.Enumerations.SceneryObjectType.CustomGroundPoly:
             case WelnoVex.Flightsim.Enumerations.SceneryObjectType.CustomGroundLine:

@@ -1,4 +1,3 @@
-using FSUIPC;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using System.Collections.Generic;

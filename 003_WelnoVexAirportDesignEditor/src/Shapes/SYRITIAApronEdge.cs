@@ -6,6 +6,7 @@ using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 
 namespace WelnoVex.AirportDesignEditor.Shapes
 {

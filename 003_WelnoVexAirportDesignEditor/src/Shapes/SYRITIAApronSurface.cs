@@ -1,6 +1,7 @@
 using System.Drawing;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
+using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
 using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using UMD.HCIL.Piccolo;

@@ -49,7 +49,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             this.sceneryObject = pImage;
             this.image = pImage;
-            this.SYRITIA = pImage.Name;
+            this.aw = pImage.Name;
             pImage.Tag = this;
 
             this.drawn = false;

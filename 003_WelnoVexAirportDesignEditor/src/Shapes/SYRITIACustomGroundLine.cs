@@ -100,7 +100,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // The wrapper takes the scenery object's name, and the Tag set next links the scenery
             // object back to this wrapper; StartDrag and EndDrag reach each SYRITIAVertex through the
             // Tag of its Vertex in the same way.
-            this.SYRITIA = this.customGroundLine.Name;
+            this.aw = this.customGroundLine.Name;
             this.customGroundLine.Tag = this;
             this.initialize();
         }
@@ -395,9 +395,9 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 // Remove all of the edges and vertices
                 G.Layers.RemoveShapeFromLayer(this);
 
-                foreach (SYRITIAVertex vertex in this.vertexList)
+                foreach (SYRITIAVertex v in this.vertexList)
                 {
-                    G.Layers.RemoveShapeFromLayer(vertex);
+                    G.Layers.RemoveShapeFromLayer(v);
                 }
 
                 this.vertexList.Clear();

@@ -5,7 +5,6 @@ using System.Text;
 using System.Windows.Forms;
 using SYRITIA_GroundPolys;
 using AMS.Profile;
-using Framework.Controls.ProgressBar;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.AirportDesignEditor.Interfaces;
@@ -60,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pCustomGroundPoly;
             customGroundPoly = pCustomGroundPoly;
-            tt = pCustomGroundPoly.Name;
+            aw = pCustomGroundPoly.Name;
 
             // Back-reference from the data object to this shape.
             pCustomGroundPoly.Tag = this;

@@ -136,11 +136,11 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             var vorParentILSLoc = (Vor)dme.Parent;
             // Takes a field of VorName split on spaces with index 999, which is meant to reach the
             // runway part of the name.
-            var rw = Common.NthField(vorParentILSLoc.VorName, " ", 999);
+            var rw = vorParentILSLoc.VorName.NthField(" ", 999);
             var ret = "ILS DME\r\nIdent: " + vorParentILSLoc.Ident
                  + "\r\nRunway: " + rw
                  + "\r\nFreq: " + vorParentILSLoc.Frequency.ToString("###.##MHz");
-            if (vorParentILSLoc.LockStatus == LockStatus.FromStock)
+            if (vorParentILSLoc.LockStatus == LockStatus.StockLocked)
             {
                 ret = ret + "\r\nFrom Stock";
             }
@@ -154,7 +154,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         /// <returns>Short name string.</returns>
         public override string ShortName()
         {
-            return dme.Parent == null ? String.Empty : "ILS DME" + ((Vor)dme.Parent).Ident + @"" + Common.NthField(((Vor)dme.Parent).VorName, " ", 999);
+            return dme.Parent == null ? String.Empty : "ILS DME" + ((Vor)dme.Parent).Ident + @"" + ((Vor)dme.Parent).VorName.NthField(" ", 999);
         }
 
         /// <summary>

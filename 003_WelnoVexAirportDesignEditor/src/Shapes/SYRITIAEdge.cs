@@ -69,8 +69,8 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             {
                 ret = parent.Name() + ret;
                 // The Ctrl+Click hint appears only when the parent's scenery object has
-                // LockStatus.Normal.
-                if (parent.SceneryObject.LockStatus == LockStatus.Normal)
+                // LockStatus.Unlocked.
+                if (parent.SceneryObject.LockStatus == LockStatus.Unlocked)
                 {
                     ret += "\r\nCtrl+Click to Add Vertex";
                 }

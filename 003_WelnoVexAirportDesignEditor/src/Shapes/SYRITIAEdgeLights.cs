@@ -9,6 +9,7 @@ using WelnoVex.AirportDesignEditor.Interfaces;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
+using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Types;
 using UMD.HCIL.Piccolo;
 using UMD.HCIL.Piccolo.Event;

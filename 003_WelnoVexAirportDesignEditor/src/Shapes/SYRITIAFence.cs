@@ -10,6 +10,7 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryElement;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using UMD.HCIL.Piccolo.Event;
 #endregion
 

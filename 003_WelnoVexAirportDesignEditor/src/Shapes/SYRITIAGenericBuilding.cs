@@ -316,7 +316,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 }
             }
             // Deal with Metric
-            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.Metric)
+            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.Meters)
             {
                 drawWidth = drawWidth / 3.28084f;
                 drawLength = drawLength / 3.28084f;

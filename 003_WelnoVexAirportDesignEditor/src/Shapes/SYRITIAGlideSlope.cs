@@ -117,7 +117,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 string n = "ILS Glide Slope\r\n" + "Ident: " + vor.Ident + "\r\n" + "Runway: " + rwy + "\r\nFreq: " +
                         vor.Frequency.ToString("###.##MHz");
                 // Read-only parents are labelled as stock data.
-                if (vor.LockStatus == LockStatus.Readonly)
+                if (vor.LockStatus == LockStatus.StockLocked)
                 {
                     n = n + "\r\nFrom Stock";
                 }
@@ -192,7 +192,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                     p1[2].X = 20;
                     p1[2].Y = 100;
                     AddPolygon(p1);
-                    if (sceneryObject.LockStatus == LockStatus.Full)
+                    if (sceneryObject.LockStatus == LockStatus.Locked)
                     {
                         this.Brush = Helpers.DrawingHelper.SYRITIALockedItemBrush;
                     }

@@ -115,7 +115,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             {
                 double light = guide.Length;
                 // Feet are turned into metres before the metres-to-nautical-miles step.
-                if (DefinedUnits.Dimension == DimensionUnits.Imperial) light = light/3.28084f;
+                if (DefinedUnits.Dimension == DimensionUnits.Feet) light = light/3.28084f;
                 light = light/1852; //light uses NM
                 return "Guide\r\nLength: " + light.ToString("##0.0") + " NM\r\n"
                        + "Heading: " + guide.Heading.ToString("000.0T") + " / "
@@ -160,7 +160,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             lineWidth = (float) guide.Width;
             // Lengths and widths shown in feet are turned into canvas metres. For example, 3.28084
             // ft gives 1.0.
-            if (DefinedUnits.Dimension == DimensionUnits.Imperial) lineWidth /= 3.28084f;
+            if (DefinedUnits.Dimension == DimensionUnits.Feet) lineWidth /= 3.28084f;
             switch (drawType)
             {
                 case DrawType.Hidden:
@@ -194,7 +194,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         private void DrawLines()
         {
             lineLength = (float) guide.Length;
-            if (DefinedUnits.Dimension == DimensionUnits.Imperial) lineLength /= 3.28084f;
+            if (DefinedUnits.Dimension == DimensionUnits.Feet) lineLength /= 3.28084f;
 
             AddLine(0, -lineLength, 0, 0);
             //ends

@@ -9,7 +9,6 @@ using WelnoVex.Flightsim.Scenery.SceneryElement;
 using UMD.HCIL.Piccolo.Event;
 using WelnoVex.Flightsim.Types;
 using WelnoVex.Flightsim.Enumerations;
-using Ionic.Zip;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Common;
 using WelnoVex.AirportDesignEditor.Enumerations;

@@ -150,7 +150,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 			
 			// In metre mode both sizes are divided by the feet-per-metre factor, e.g. 32.8084
 			// becomes 10.
-			if (DefinedUnits.Dimension == DimensionUnits.Metres)
+			if (DefinedUnits.Dimension == DimensionUnits.Meters)
 			{
 				width /= 3.28084f;
 				length /= 3.28084f;

@@ -225,7 +225,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                     p1[3].X = w;
                     p1[3].Y = b;
                     AddPolygon(p1);
-                    if (sceneryObject.LockStatus == LockStatus.Full)
+                    if (sceneryObject.LockStatus == LockStatus.Locked)
                     {
                         this.Brush = Helpers.DrawingHelper.SYRITIALockedItemBrush;
                     }

@@ -174,13 +174,13 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 case LibraryObjectType.StockObject:
                 case LibraryObjectType.UserModel:
                 {
-					sceneryObject.LockStatus      = mainObject.UserLocked ? LockStatus.LockedObject : LockStatus.Unlocked;
+					sceneryObject.LockStatus      = mainObject.UserLocked ? LockStatus.Locked : LockStatus.Unlocked;
                     sceneryObject.SkipCompile     = false;
                     break;
                 }
                 case LibraryObjectType.UnknownLibrary:
                 {
-					sceneryObject.LockStatus      = mainObject.UserLocked ? LockStatus.LockedObject : LockStatus.Unlocked;
+					sceneryObject.LockStatus      = mainObject.UserLocked ? LockStatus.Locked : LockStatus.Unlocked;
                     sceneryObject.SkipCompile     = G.CurrentProjectSettings.CompileUnknownLibraryObjects != CheckState.Checked;
                     break;
                 }
@@ -266,7 +266,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 // metric. The min and max bounds are not converted.
                 ySize = (float)(libraryObjectRecord.Y * libraryObject.Scale);
                 xSize = (float)(libraryObjectRecord.X * libraryObject.Scale);
-                if (DefinedUnits.Dimension == DimensionUnits.Metric)
+                if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 {
                     xSize /= 3.28084f;
                     ySize /= 3.28084f;
@@ -336,7 +336,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 {
                     ChildrenPickable = true;
                     AddPolygon(modelFootprint.PolyList[0].PointFList((float)libraryObject.Scale));
-                    Brush = sceneryObject.LockStatus == LockStatus.LockedObject ? DrawingHelper.SYRITIALockedItemBrush : DrawingHelper.SYRITIASelectedItemBrush;
+                    Brush = sceneryObject.LockStatus == LockStatus.Locked ? DrawingHelper.SYRITIALockedItemBrush : DrawingHelper.SYRITIASelectedItemBrush;
                     if (modelFootprint.PolyList.Length > 1)
                     {
                         for (int i = 1; i < modelFootprint.PolyList.Length; i++)
@@ -387,7 +387,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             {
                 ySize = (float)(libraryObjectRecord.Y * libraryObject.Scale);
                 xSize = (float)(libraryObjectRecord.X * libraryObject.Scale);
-                if (DefinedUnits.Dimension == DimensionUnits.Metric)
+                if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 {
                     xSize /= 3.28084f;
                     ySize /= 3.28084f;
@@ -491,7 +491,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                     }
                     else
                         h = new SYRITIAHandle(layer, this);
-                    Brush = sceneryObject.LockStatus == LockStatus.LockedObject ? DrawingHelper.SYRITIALockedItemBrush : DrawingHelper.SYRITIASelectedItemBrush;
+                    Brush = sceneryObject.LockStatus == LockStatus.Locked ? DrawingHelper.SYRITIALockedItemBrush : DrawingHelper.SYRITIASelectedItemBrush;
                     Pen = new Pen(Brushes.Orange, .05f);
                     ChildrenPickable = true;
                     if (xSize == 0) 
@@ -564,7 +564,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             {
                 double dWidth  = libraryObject.Width;
                 double dlength = libraryObject.Length;
-                if (DefinedUnits.Dimension == DimensionUnits.Metric)
+                if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 {
                     // Converts feet to metres before the area is computed. For example, 10 by 10
                     // ft at scale 1 gives about 9.29 square metres.

@@ -188,7 +188,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                     }
                     // The selected fill depends on lock state. A fully locked item gets the locked
                     // colour.
-                    Brush = sceneryObject.LockStatus == LockStatus.Full ? new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_LOCKED_ITEM)) : new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_SELECTED_ITEM));
+                    Brush = sceneryObject.LockStatus == LockStatus.Locked ? new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_LOCKED_ITEM)) : new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_SELECTED_ITEM));
                     Pen = new Pen(G.ColorSettings.GetColor(SYRITIAColorType.NAVAID_NDB));
                     if (SYRITIAEnvironment.DesignMode == SYRITIADesignMode.Approach)
                     {

@@ -10,6 +10,7 @@ using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Common;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 
@@ -200,10 +201,10 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 				Text = Text + "\r\nAirlines: " + sAirlines;
 			}
 
-			Text = Text + "\r\nIndex: " + ii.ToString();
+			Text = Text + "\r\nIndex: " + Index.ToString();
 			// For the older simulator, a spot with airline codes and an index above 254 is
 			// flagged; the same test draws the red error circle.
-			if (FSEnvironment.TargetVersion == FSVersion.fs2004 && ii > 254 && taxiParking.AirlineCodes != string.Empty)
+			if (FSEnvironment.TargetVersion == FSVersion.FS9 && Index > 254 && taxiParking.AirlineCodes != string.Empty)
 			{
 				Text += "\r\nIndex/Airline Codes Error!";
 			}
@@ -240,7 +241,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 					break;
 				case DrawType.Normal:
 					drawingHelper();
-					if (FSEnvironment.TargetVersion == FSVersion.fs2004 && ii > 254 && taxiParking.AirlineCodes != string.Empty)
+					if (FSEnvironment.TargetVersion == FSVersion.FS9 && Index > 254 && taxiParking.AirlineCodes != string.Empty)
 					{
     					this.AddChild(errorCircle(drawRadius));
 					}
@@ -290,7 +291,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 				AddChild(h);
 				h.Draw(DrawType.Selected);
 
-			if (FSEnvironment.TargetVersion == FSVersion.fs2004 && ii > 254 && taxiParking.AirlineCodes != string.Empty)
+			if (FSEnvironment.TargetVersion == FSVersion.FS9 && Index > 254 && taxiParking.AirlineCodes != string.Empty)
 			{
 				this.AddChild(errorCircle(drawRadius));
 			}

@@ -15,7 +15,6 @@ using WelnoVex.Flightsim.Common;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Interfaces;
 using WelnoVex.AirportDesignEditor.Helpers;
-using WelnoVex.Common.Extensions;
 
 namespace WelnoVex.AirportDesignEditor.Shapes
 {
@@ -397,19 +396,19 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // Left ends are mirrored in x, and the secondary ends are mirrored in y.
             switch (location)
             {
-                case VasiLocation.PrimaryLeft:
+                case VasiLocation.Left:
                     path.AddLine(-(posX + offset), posY, -posX, posY);
                     break;
 
-                case VasiLocation.PrimaryRight:
+                case VasiLocation.Right:
                     path.AddLine(posX + offset, posY, posX, posY);
                     break;
 
-                case VasiLocation.SecondaryRight:
+                case VasiLocation.OppsiteRight:
                     path.AddLine(posX + offset, -posY, posX, -posY);
                     break;
 
-                case VasiLocation.SecondaryLeft:
+                case VasiLocation.OppsiteLeft:
                     path.AddLine(-(posX + offset), -posY, -posX, -posY);
                     break;
             }
@@ -790,7 +789,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
 
             // The designator adds its first letter on a second line under the number.
-            if (runway.PrimaryRunwayDesignator != RunwayDirection.None)
+            if (runway.PrimaryRunwayDesignator != RunwayDesignator.None)
                 primaryIdent += ("\r\n" + runway.PrimaryRunwayDesignator.ToString().Substring(0, 1));
 
             if (runway.Markings.Ident == true)
@@ -818,7 +817,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             markings.AddChild(primaryText);
 
-            if (runway.SecondaryRunwayDesignator != RunwayDirection.None)
+            if (runway.SecondaryRunwayDesignator != RunwayDesignator.None)
                 secondaryIdent += ("\r\n" + runway.SecondaryRunwayDesignator.ToString().Substring(0, 1));
 
             if (runway.Markings.Ident == true)
@@ -902,26 +901,26 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         private void DrawRunwayLights()
         {
-            if (runway.Lighting.EdgeLights != EdgeLightType.None)
+            if (runway.Lighting.EdgeLights != RunwayLightType.None)
                 lights.AddChild(new SYRITIARunwayEdgeLights(runwayWidth, runwayLength, primaryOffsetLength, secondaryOffsetLength, runway.Lighting.EdgeLights, runway.Markings.Precision));
 
-            if (runway.Lighting.CenterLights != CenterLightType.None)
+            if (runway.Lighting.CenterLights != RunwayLightType.None)
                 lights.AddChild(new SYRITIARunwayCenterLights(runwayLength, runwayLength / 2.0f, runway.Lighting.CenterLights, runway.Lighting.CenterRed));
         }
 
         private void DrawVasi()
         {
             if (runway.PrimaryLeftVasi.Active)
-                lights.AddChild(new SYRITIARunwayVasiLights(runway.PrimaryLeftVasi, VasiLocation.PrimaryLeft));
+                lights.AddChild(new SYRITIARunwayVasiLights(runway.PrimaryLeftVasi, VasiLocation.Left));
 
             if (runway.PrimaryRightVasi.Active)
-                lights.AddChild(new SYRITIARunwayVasiLights(runway.PrimaryRightVasi, VasiLocation.PrimaryRight));
+                lights.AddChild(new SYRITIARunwayVasiLights(runway.PrimaryRightVasi, VasiLocation.Right));
 
             if (runway.SecondaryLeftVasi.Active)
-                lights.AddChild(new SYRITIARunwayVasiLights(runway.SecondaryLeftVasi, VasiLocation.SecondaryLeft));
+                lights.AddChild(new SYRITIARunwayVasiLights(runway.SecondaryLeftVasi, VasiLocation.OppsiteLeft));
 
             if (runway.SecondaryRightVasi.Active)
-                lights.AddChild(new SYRITIARunwayVasiLights(runway.SecondaryRightVasi, VasiLocation.SecondaryRight));
+                lights.AddChild(new SYRITIARunwayVasiLights(runway.SecondaryRightVasi, VasiLocation.OppsiteRight));
         }
 
         private PPath DrawChevrons(float length)

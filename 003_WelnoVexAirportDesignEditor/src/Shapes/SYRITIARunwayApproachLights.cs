@@ -41,7 +41,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             switch (this.lightType)
             {
-                case ApproachLightType.NoLights:
+                case ApproachLightType.NoApproachAssistance:
                     break;
                 case ApproachLightType.Odals:
                     this.drawOdals();
@@ -126,7 +126,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             if (this.strobeCount == 0) return;
             // Strobes are skipped entirely when the target is FS9.
-            if (FSEnvironment.TargetVersion == FSVersion.Fs9) return;
+            if (FSEnvironment.TargetVersion == FSVersion.FS9) return;
             this.drawStrobes();
         }
 
@@ -171,7 +171,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
 
             if (this.strobeCount == 0) return;
-            if (FSEnvironment.TargetVersion == FSVersion.Fs9) return;
+            if (FSEnvironment.TargetVersion == FSVersion.FS9) return;
             this.drawStrobes();
         }
 
@@ -330,7 +330,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             if (this.strobeCount == 0) return;
             // On FS9 any strobe count from 1 to 5 is raised to exactly 5; larger counts are kept.
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
         }
 
@@ -359,7 +359,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             if (this.strobeCount == 0) return;
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
         }
 
@@ -388,7 +388,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             this.strobeStart = backspace;
             if (this.strobeCount == 0) return;
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
         }
 
@@ -436,7 +436,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             if (this.strobeCount == 0) return;
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
 
         }
@@ -476,7 +476,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
 
             if (this.strobeCount == 0) return;
-            if (FSEnvironment.TargetVersion == FSVersion.Fs9) return;
+            if (FSEnvironment.TargetVersion == FSVersion.FS9) return;
             this.drawStrobes();
         }
 
@@ -504,7 +504,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
             if (this.strobeCount == 0) return;
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
         }
 
@@ -541,7 +541,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
             if (this.strobeCount == 0) return;
             if (this.strobeCount <= 5 &&
-                FSEnvironment.TargetVersion == FSVersion.Fs9) this.strobeCount = 5;
+                FSEnvironment.TargetVersion == FSVersion.FS9) this.strobeCount = 5;
             this.drawStrobes();
 
         }

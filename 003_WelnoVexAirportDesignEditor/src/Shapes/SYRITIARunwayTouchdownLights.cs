@@ -2,8 +2,6 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using UMD.HCIL.Piccolo.Nodes;
 using WelnoVex.Flightsim.Enumerations;
-using WelnoVex.Flightsim.Headers;
-using WelnoVex.Flightsim.Objects;
 using UMD.HCIL.Piccolo;
 using UMD.HCIL.Piccolo.Util;
 

@@ -2,10 +2,9 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using UMD.HCIL.Piccolo.Nodes;
 using WelnoVex.Flightsim.Enumerations;
-using WelnoVex.Flightsim.Headers;
-using WelnoVex.Flightsim.Objects;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Common;
+using SceneryElement = WelnoVex.Flightsim.Scenery.SceneryElement;
 using UMD.HCIL.Piccolo;
 using UMD.HCIL.Piccolo.Util;
 

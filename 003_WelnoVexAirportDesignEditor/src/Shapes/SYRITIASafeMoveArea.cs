@@ -142,8 +142,8 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 case FSVersion.FSX:
                 case FSVersion.FSXSE:
                 case FSVersion.ESP:
-                case FSVersion.P3D:
-                case FSVersion.P3Dv4:
+                case FSVersion.P32:
+                case FSVersion.P34:
                     // For these simulator targets only a TACAN gets an area, a 29 nautical mile
                     // circle.
                     if (item.Type != SceneryObjectType.Tacan) return;

@@ -84,7 +84,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         /// The normal form has its base on y = 0 and its apex at -height; the inverted form has its
         /// apex at the origin and its base at +height.
         /// </summary>
-        public static PPath Triangle(float width, float height, bool inverted, Brush brush, Pen pen)
+        public static PPath Triangle(float width, float height, bool inverted, Brush brush, Pen pen = null)
         {
             PointF[] p = new PointF[3];
             if (!inverted)

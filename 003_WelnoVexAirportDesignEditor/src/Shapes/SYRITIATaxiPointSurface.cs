@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using Campari.Software.Core;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Common;

@@ -219,7 +219,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         public override string Name()
         {
             string dLength = "Length: ";
-            if (DefinedUnits.Dimension == DimensionUnits.US)
+            if (DefinedUnits.Dimension == DimensionUnits.Feet)
             {
                 // There are 3.28083992004395 feet per metre. For example, 100 m shows as "328.1
                 // ft".

@@ -229,7 +229,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             _widthInMeters = (float)taxipath.Width;
 
-            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.FEET)
+            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.Feet)
             {
                 // Width is held in the display unit; dividing by 3.28084 gives metres, e.g. 75 ft
                 // becomes about 22.9 m.
@@ -556,7 +556,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             float horiz = (float) taxipath.Width/2;
 
-            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.FEET)
+            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.Feet)
             {
                 horiz /= 3.28084f;
             }
@@ -618,7 +618,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             var horiz = (float) taxipath.Width/2;
 
-            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.FEET)
+            if (Flightsim.Common.DefinedUnits.Dimension == Flightsim.Enumerations.DimensionUnits.Feet)
             {
                 horiz /= 3.28084f;
             }
@@ -737,7 +737,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             // These path types leave the pavement fill transparent; others take the colour of
             // their surface type.
-            if (taxipath.PathType == Flightsim.Enumerations.TaxiPathType.TAXI ||
+            if (taxipath.PathType == Flightsim.Enumerations.TaxiPathType.Taxi ||
                 taxipath.PathType == Flightsim.Enumerations.TaxiPathType.TATITAXI ||
                 taxipath.PathType == Flightsim.Enumerations.TaxiPathType.GRASS)
             {

@@ -10,6 +10,7 @@ using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Enumerations;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 
 namespace WelnoVex.AirportDesignEditor.Shapes
 {

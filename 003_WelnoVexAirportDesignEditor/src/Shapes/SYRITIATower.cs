@@ -6,6 +6,7 @@ using WelnoVex.AirportDesignEditor.Enumerations;
 using UMD.HCIL.Piccolo.Nodes;
 using WelnoVex.AirportDesignEditor.Forms;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using WelnoVex.AirportDesignEditor.Shapes;
 using WelnoVex.AirportDesignEditor.Helpers;
 

@@ -243,7 +243,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 var bias_z = v.BiasZ;
                 // Bias values are converted from feet to metres in metric mode, e.g. 32.8084
                 // becomes 10.
-                if (DefinedUnits.Dimension == DimensionUnits.Metric)
+                if (DefinedUnits.Dimension == DimensionUnits.Meters)
                 {
                     bias_x /= 3.28084f;
                     bias_z /= 3.28084f;

@@ -148,7 +148,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
 					// The selected fill comes from the colour settings, not from the shared
 					// brushes the library object uses.
-					Brush = sceneryObject.LockStatus == LockStatus.LockedObject ? 
+					Brush = sceneryObject.LockStatus == LockStatus.Locked ? 
 						new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_LOCKED_ITEM)) : 
 						new SolidBrush(G.ColorSettings.GetColor(SYRITIAColorType.SYRITIA_SELECTED_ITEM));
 

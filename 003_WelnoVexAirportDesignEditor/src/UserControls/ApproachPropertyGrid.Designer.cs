@@ -4,16 +4,14 @@ namespace WelnoVex.AirportDesignEditor.UserControls
     using System.Windows.Forms;
     using System.Drawing;
     using VisualHint.SmartPropertyGrid;
-    using WelnoVex.Logger;
+    using PropertyGrid = VisualHint.SmartPropertyGrid.PropertyGrid;
     using WelnoVex.Flightsim.Enumerations;
     using WelnoVex.Flightsim.Types;
     using WelnoVex.Flightsim.Common;
     using WelnoVex.Flightsim.Scenery.SceneryObject;
     using WelnoVex.Flightsim.Scenery.SceneryElement;
-    using WelnoVex.Flightsim.MenuInfo;
     using WelnoVex.AirportDesignEditor.Helpers;
     using WelnoVex.AirportDesignEditor.Shapes;
-    using WelnoVex.AirportDesignEditor.Operations;
 
     internal class ApproachPropertyGrid : PropertyGrid
     {
@@ -21,7 +19,7 @@ namespace WelnoVex.AirportDesignEditor.UserControls
         private PropertyEnumerator propEnum;
         private SceneryBase currentObject;
         private Leg leg;
-        private SYRITIALeg syritiaLeg;
+        private SYRITIAApproachElement syritiaLeg;
 
         public void Initialize(SceneryBase sceneryObject)
         {
@@ -35,7 +33,7 @@ namespace WelnoVex.AirportDesignEditor.UserControls
 
             switch (sceneryObject.Type)
             {
-                case SceneryObjectType.APPROACH:
+                case SceneryObjectType.Approach:
                     Flightsim.Scenery.SceneryObject.AirportRecord.Approach appr = (Flightsim.Scenery.SceneryObject.AirportRecord.Approach)sceneryObject;
 
                     catEnum = AppendRootCategory(101, "Approach: " + appr.Name);
@@ -61,15 +59,15 @@ namespace WelnoVex.AirportDesignEditor.UserControls
                     propEnum = AppendProperty(catEnum, 164, "Default Turn", sceneryObject, "MapTurnDirection", "Direction that ATC will send aircraft on default (non-published) missed approach");
                     break;
 
-                case SceneryObjectType.APPROACHLEG:
+                case SceneryObjectType.FinalLeg:
                     leg = (Leg)currentObject;
-                    syritiaLeg = leg.Tag != null ? (SYRITIALeg)leg.Tag : null;
+                    syritiaLeg = leg.Tag != null ? (SYRITIAApproachElement)leg.Tag : null;
                     string legName = "Approach Leg: " + leg.LegType.ToString();
                     catEnum = AppendRootCategory(201, legName);
                     displayLegProperties();
                     break;
 
-                case SceneryObjectType.APPROACHDMEARC:
+                case SceneryObjectType.DmeArc:
                     catEnum = AppendRootCategory(301, "DME Arc");
                     propEnum = AppendProperty(catEnum, 302, "Region", sceneryObject, "Region", "Region of DME");
                     propEnum = AppendProperty(catEnum, 303, "Ident", sceneryObject, "Ident", "Ident of associated navaid");
@@ -79,15 +77,15 @@ namespace WelnoVex.AirportDesignEditor.UserControls
                     propEnum = AppendProperty(catEnum, 305, "Distance " + DefinedUnits.Distance.ToString(), sceneryObject, "Distance", "Distance from DME in " + DefinedUnits.Distance.ToString());
                     break;
 
-                case SceneryObjectType.MISSEDAPPROACHLEG:
+                case SceneryObjectType.MissedLeg:
                     leg = (Leg)currentObject;
-                    syritiaLeg = leg.Tag != null ? (SYRITIALeg)leg.Tag : null;
+                    syritiaLeg = leg.Tag != null ? (SYRITIAApproachElement)leg.Tag : null;
                     legName = "Missed Approach Leg: " + leg.LegType.ToString();
                     catEnum = AppendRootCategory(401, legName);
                     displayLegProperties();
                     break;
 
-                case SceneryObjectType.TRANSITION:
+                case SceneryObjectType.Transition:
                     catEnum = AppendRootCategory(501, "Transition");
                     propEnum = AppendProperty(catEnum, 502, "Type", sceneryObject, "TransitionType", "Type of transition");
                     propEnum = AppendProperty(catEnum, 503, "Fix Type", sceneryObject, "FixType", "Type of initial approach fix [IAF]");
@@ -98,7 +96,7 @@ namespace WelnoVex.AirportDesignEditor.UserControls
 
                 case SceneryObjectType.TRANSITIONLEG:
                     leg = (Leg)currentObject;
-                    syritiaLeg = leg.Tag != null ? (SYRITIALeg)leg.Tag : null;
+                    syritiaLeg = leg.Tag != null ? (SYRITIAApproachElement)leg.Tag : null;
                     legName = "Transition Leg: " + leg.LegType.ToString();
                     catEnum = AppendRootCategory(601, legName);
                     displayLegProperties();

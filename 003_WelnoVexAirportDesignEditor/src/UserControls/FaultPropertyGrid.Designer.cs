@@ -5,16 +5,14 @@ namespace WelnoVex.AirportDesignEditor.UserControls
     using System.Windows.Forms;
     using System.Drawing;
     using VisualHint.SmartPropertyGrid;
-    using WelnoVex.Logger;
+    using PropertyGrid = VisualHint.SmartPropertyGrid.PropertyGrid;
     using WelnoVex.Flightsim.Enumerations;
     using WelnoVex.Flightsim.Types;
     using WelnoVex.Flightsim.Common;
     using WelnoVex.Flightsim.Scenery.SceneryObject;
     using WelnoVex.Flightsim.Scenery.SceneryElement;
-    using WelnoVex.Flightsim.MenuInfo;
     using WelnoVex.AirportDesignEditor.Helpers;
     using WelnoVex.AirportDesignEditor.Shapes;
-    using WelnoVex.AirportDesignEditor.Operations;
 
     public class FaultPropertyGrid : PropertyGrid
     {

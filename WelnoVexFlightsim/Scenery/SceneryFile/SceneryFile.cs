@@ -1,5 +1,7 @@
 using System;
 using System.IO;
+using System.Linq;
+using WelnoVex.Flightsim.Types;
 using System.Runtime.Serialization.Formatters.Binary;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
@@ -67,6 +69,17 @@ namespace WelnoVex.Flightsim.Scenery.SceneryFile
                 file.Filename = Path.GetFullPath(filename);
                 return file;
             }
+        }
+
+        // Members below were appended for the lists and the stock airport load.
+
+        /// <summary>The objects the user hid from the map.</summary>
+        public CustomHideList HiddenList { get; set; } = new CustomHideList();
+
+        /// <summary>The file's airport with that ICAO, or null.</summary>
+        public Airport GetSingleAirport(string icao)
+        {
+            return Items.OfType<Airport>().FirstOrDefault(a => string.Equals(a.ICAO, icao, StringComparison.OrdinalIgnoreCase));
         }
     }
 }

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Types;
 
@@ -34,6 +35,17 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
         /// <summary>Magnetic variation in degrees.</summary>
         public double MagVar { get; set; }
 
+        /// <summary>Whether the airport came from the simulator's stock scenery.</summary>
+        public bool AirportIsStock { get; set; }
+
+        /// <summary>The share of AI traffic the airport gets, from 0 to 1.</summary>
+        public double TrafficScalar { get; set; } = 0.7;
+
+        /// <summary>The radius around the reference point inside which the airport's objects lie.</summary>
+        public double AirportTestRadius { get; set; } = 5000;
+
+        public string RegionID { get; set; } = string.Empty;
+
         /// <summary>The airport reference point: the same point as Position.</summary>
         public FSPoint ARP
         {
@@ -50,6 +62,12 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
         {
             get { return Position.Longitude.Decimal; }
             set { Position.Longitude.Decimal = value; }
+        }
+
+        /// <summary>The airport's delete record, or null when it has none (appended with AirportDelete).</summary>
+        public AirportRecord.AirportDelete DeleteAirport
+        {
+            get { return Items.OfType<AirportRecord.AirportDelete>().FirstOrDefault(); }
         }
     }
 }

@@ -28,6 +28,33 @@ namespace UMD.HCIL.Piccolo.Nodes
             set { pen = value; InvalidatePaint(); }
         }
 
+        // The members below are the editor's, not Piccolo's: its shapes set colours by value and
+        // darken them at night (SetBrush with the night flag and ControlPaint's darkening factor).
+        public bool DimColorsAtNight { get; set; } = true;
+
+        public Color BrushColor
+        {
+            get => (Brush as SolidBrush)?.Color ?? Color.Empty;
+            set => Brush = new SolidBrush(value);
+        }
+
+        public Color PenColor
+        {
+            get => pen?.Color ?? Color.Empty;
+            set => Pen = new Pen(value, pen?.Width ?? 1);
+        }
+
+        public float PenWidth
+        {
+            get => pen?.Width ?? 0;
+            set => Pen = new Pen(pen?.Color ?? Color.Black, value);
+        }
+
+        public void SetBrush(Color color, bool night, float factor)
+        {
+            BrushColor = night && DimColorsAtNight ? System.Windows.Forms.ControlPaint.Dark(color, factor) : color;
+        }
+
         public static PPath CreateLine(float x1, float y1, float x2, float y2)
         {
             var p = new PPath();

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using LanneDex;
 using AMS.Profile;
-using jmSDELib;
 
 namespace WelnoVex.AirportDesignEditor.Plugins
 {

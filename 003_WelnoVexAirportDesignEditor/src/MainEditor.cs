@@ -1,0 +1,189 @@
+using System;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using WelnoVex.AirportDesignEditor.Enumerations;
+using WelnoVex.AirportDesignEditor.Helpers;
+using WelnoVex.Flightsim.Helpers;
+using WelnoVex.Flightsim.Scenery.SceneryFile;
+using WelnoVex.Flightsim.Scenery.SceneryObject;
+
+namespace WelnoVex.AirportDesignEditor
+{
+    /// <summary>
+    /// The editor's main window: the menu bar, the map area and the status bar, and the project
+    /// it has open (New, Open, Save, Save As, the recent files).
+    /// </summary>
+    public partial class MainEditor : Form
+    {
+        private readonly MenuStrip menu = new MenuStrip();
+        private readonly StatusStrip statusBar = new StatusStrip();
+        private readonly ToolStripStatusLabel statusLabel = new ToolStripStatusLabel { Spring = true, TextAlign = System.Drawing.ContentAlignment.MiddleLeft };
+        private readonly ToolStripMenuItem fileMenu = new ToolStripMenuItem("&File");
+
+        /// <summary>Where the map is shown.</summary>
+        protected readonly Panel MapArea = new Panel { Dock = DockStyle.Fill, BackColor = System.Drawing.Color.DarkSeaGreen };
+
+        public MainEditor()
+        {
+            Text = ProgramTitle;
+            Size = new System.Drawing.Size(1024, 720);
+            fileMenu.DropDownItems.Add("&New...", null, (s, e) => NewProject());
+            fileMenu.DropDownItems.Add("&Open...", null, (s, e) => OpenProject(null));
+            fileMenu.DropDownItems.Add("&Save", null, (s, e) => SaveProject(false));
+            fileMenu.DropDownItems.Add("Save &As...", null, (s, e) => SaveProject(true));
+            G.MruParentMenuItem = new ToolStripMenuItem("Recent &Files");
+            fileMenu.DropDownItems.Add(G.MruParentMenuItem);
+            fileMenu.DropDownItems.Add(new ToolStripSeparator());
+            fileMenu.DropDownItems.Add("E&xit", null, (s, e) => Close());
+            menu.Items.Add(fileMenu);
+            statusBar.Items.Add(statusLabel);
+            Controls.Add(MapArea);
+            Controls.Add(statusBar);
+            Controls.Add(menu);
+            MainMenuStrip = menu;
+            G.MruList = new MruFiles(G.MruFileListPath, G.MruParentMenuItem, OpenProject);
+            ShowStatus("No project loaded");
+        }
+
+        private static string ProgramTitle
+        {
+            get { return Application.ProductName + " " + Application.ProductVersion + " - " + FSEnvironment.TargetVersion; }
+        }
+
+        public void ShowStatus(string text)
+        {
+            statusLabel.Text = text;
+        }
+
+        /// <summary>A project holding one airport, from what the user gives.</summary>
+        public void NewProject()
+        {
+            using (var dialog = new NewAirportDialog())
+            {
+                if (dialog.ShowDialog(this) != DialogResult.OK) return;
+                var airport = new Airport { ICAO = dialog.Icao, AirportName = dialog.AirportName, Altitude = dialog.Altitude };
+                airport.Latitude = dialog.Latitude;
+                airport.Longitude = dialog.Longitude;
+                var file = new SceneryFile { ProjectName = dialog.Icao };
+                airport.Parent = file;
+                file.Items.Add(airport);
+                G.CurrentProjectSettings = ProjectSettings.Load(string.Empty, G.DefaultProjectSettings);
+                Load(file, ProjectLoadType.NewProject);
+                G.ProjectIsDirty = true;
+            }
+        }
+
+        /// <summary>Opens the project file given, or the one the user picks.</summary>
+        public void OpenProject(string fileName)
+        {
+            if (fileName == null)
+            {
+                GetPathArgs pick = DialogHelper.OpenFile("Open Project", G.DefaultProjectSettings.ProjectFolder, DialogHelper.ProjectFilter);
+                if (pick.Result != DialogResult.OK) return;
+                fileName = pick.SelectedPath;
+            }
+            SceneryFile file = SceneryFile.Open(fileName);
+            FSEnvironment.SceneryFile = file;
+            G.CurrentProjectSettings = ProjectSettings.Load(G.ProjectSettingsFilePath, G.DefaultProjectSettings);
+            Load(file, ProjectLoadType.ExistingProject);
+            G.MruList.Add(file.Filename);
+        }
+
+        /// <summary>Writes the project file and its project settings; asks for a name where needed.</summary>
+        public bool SaveProject(bool askForName)
+        {
+            SceneryFile file = FSEnvironment.SceneryFile;
+            if (file == null) return false;
+            string fileName = file.Filename;
+            if (askForName || string.IsNullOrEmpty(fileName))
+            {
+                GetPathArgs pick = DialogHelper.SaveFile("Save Project", G.CurrentProjectSettings.ProjectFolder,
+                    file.ProjectName + ".ad4", DialogHelper.ProjectFilter);
+                if (pick.Result != DialogResult.OK) return false;
+                fileName = pick.SelectedPath;
+            }
+            file.Save(fileName);
+            G.CurrentProjectSettings.ProjectName = file.ProjectName;
+            G.CurrentProjectSettings.ProjectFolder = file.FileInfo.DirectoryName;
+            G.CurrentProjectSettings.Save(G.ProjectSettingsFilePath);
+            G.ProjectIsDirty = false;
+            G.MruList.Add(file.Filename);
+            Text = ProgramTitle + " - " + file.Filename;
+            ShowStatus("Saved " + file.Filename);
+            return true;
+        }
+
+        private void Load(SceneryFile file, ProjectLoadType loadType)
+        {
+            FSEnvironment.SceneryFile = file;
+            FSEnvironment.CurrentAirport = file.Items.OfType<Airport>().FirstOrDefault();
+            G.ProjectLoadType = loadType;
+            G.ProjectIsDirty = false;
+            Airport airport = FSEnvironment.CurrentAirport;
+            if (airport != null)
+            {
+                SYRITIAEnvironment.AirportAltitude = airport.Altitude;
+                SYRITIAEnvironment.AirportMagVar = airport.MagVar;
+            }
+            Text = ProgramTitle + " - " + (file.Filename ?? file.ProjectName);
+            ShowStatus(airport == null ? "Project has no airport" :
+                string.Format(CultureInfo.InvariantCulture, "{0} {1}  {2:0.000000} {3:0.000000}  {4:0.#}",
+                    airport.ICAO, airport.AirportName, airport.Latitude, airport.Longitude, airport.Altitude));
+        }
+    }
+
+    /// <summary>Asks for the new airport's ICAO, name, position and altitude.</summary>
+    public class NewAirportDialog : Form
+    {
+        private readonly TextBox icao = new TextBox(), name = new TextBox(), latitude = new TextBox(), longitude = new TextBox(), altitude = new TextBox { Text = "0" };
+
+        public NewAirportDialog()
+        {
+            Text = "New Project";
+            FormBorderStyle = FormBorderStyle.FixedDialog;
+            ClientSize = new System.Drawing.Size(300, 190);
+            int y = 10;
+            foreach (var row in new[] { Tuple.Create("ICAO", icao), Tuple.Create("Name", name), Tuple.Create("Latitude", latitude), Tuple.Create("Longitude", longitude), Tuple.Create("Altitude", altitude) })
+            {
+                Controls.Add(new Label { Text = row.Item1, Left = 10, Top = y + 3, Width = 80 });
+                row.Item2.SetBounds(95, y, 190, 20);
+                Controls.Add(row.Item2);
+                y += 28;
+            }
+            var ok = new Button { Text = "OK", Left = 130, Top = y + 5 };
+            var cancel = new Button { Text = "Cancel", Left = 210, Top = y + 5, DialogResult = DialogResult.Cancel };
+            ok.Click += (s, e) => { if (IsValid()) DialogResult = DialogResult.OK; };
+            Controls.Add(ok);
+            Controls.Add(cancel);
+            AcceptButton = ok;
+            CancelButton = cancel;
+        }
+
+        public string Icao { get { return icao.Text.Trim().ToUpperInvariant(); } }
+        public string AirportName { get { return name.Text.Trim(); } }
+        public double Latitude { get { return Number(latitude); } }
+        public double Longitude { get { return Number(longitude); } }
+        public double Altitude { get { return Number(altitude); } }
+
+        private static double Number(TextBox box)
+        {
+            return double.Parse(box.Text, CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>An ICAO of up to four letters or digits, and a position on the earth.</summary>
+        private bool IsValid()
+        {
+            double value;
+            Func<TextBox, double, bool> inRange = (box, limit) =>
+                double.TryParse(box.Text, NumberStyles.Float, CultureInfo.InvariantCulture, out value) && Math.Abs(value) <= limit;
+            string error = Icao.Length == 0 || Icao.Length > 4 || !Icao.All(char.IsLetterOrDigit) ? "The ICAO must be one to four letters or digits."
+                : !inRange(latitude, 90) ? "The latitude must be a number of degrees from -90 to 90."
+                : !inRange(longitude, 180) ? "The longitude must be a number of degrees from -180 to 180."
+                : !inRange(altitude, 20000) ? "The altitude must be a number." : null;
+            if (error != null) MessageBox.Show(this, error, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+            return error == null;
+        }
+    }
+}

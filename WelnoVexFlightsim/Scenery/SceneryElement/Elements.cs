@@ -1,0 +1,157 @@
+using System;
+using System.Drawing;
+using System.IO;
+using WelnoVex.Flightsim.Enumerations;
+using WelnoVex.Flightsim.Scenery.SceneryObject;
+
+namespace WelnoVex.Flightsim.Scenery.SceneryElement
+{
+    /// <summary>
+    /// A picture laid under the airport: Width by Height metres at Position, turned by Heading,
+    /// drawn at Quality percent of its pixels. Giving it a file reads the picture's size, which
+    /// is also its size in metres until one is set.
+    /// </summary>
+    [Serializable]
+    public class BackGroundImage : SceneryObject.SceneryObject
+    {
+        private string filename = string.Empty;
+
+        public BackGroundImage()
+        {
+            Type = SceneryObjectType.Image;
+        }
+
+        public string Filename
+        {
+            get { return filename; }
+            set
+            {
+                filename = value ?? string.Empty;
+                if (!File.Exists(filename)) return;
+                using (var stream = File.OpenRead(filename))
+                using (var picture = Image.FromStream(stream, false, false))
+                {
+                    OriginalWidth = picture.Width;
+                    OriginalHeight = picture.Height;
+                }
+                if (Width <= 0 || Height <= 0)
+                {
+                    Width = OriginalWidth;
+                    Height = OriginalHeight;
+                }
+            }
+        }
+
+        public int OriginalWidth { get; private set; }
+
+        public int OriginalHeight { get; private set; }
+
+        public float Width { get; set; }
+
+        public float Height { get; set; }
+
+        public int Quality { get; set; } = 100;
+    }
+
+    /// <summary>A guide line from Position along Heading, Length long and Width wide.</summary>
+    [Serializable]
+    public class Guide : SceneryObject.SceneryObject
+    {
+        public Guide()
+        {
+            Type = SceneryObjectType.sceneGuideLine;
+        }
+
+        /// <summary>Drawn in approach mode, where the length is shown in nautical miles.</summary>
+        public bool ApproachGuide { get; set; }
+
+        public double Length { get; set; }
+
+        public double Width { get; set; } = 1;
+
+        public Color DisplayColor { get; set; } = Color.Yellow;
+
+        public bool NoEndBars { get; set; }
+    }
+
+    /// <summary>A note on the map.</summary>
+    [Serializable]
+    public class Comment : SceneryObject.SceneryObject
+    {
+        public Comment()
+        {
+            Type = SceneryObjectType.Label;
+        }
+
+        public string Text { get; set; } = string.Empty;
+    }
+
+    /// <summary>
+    /// A drawing aid: X and Y are its sizes (Y the number of sides of a regular polygon), Z the
+    /// degrees of an arc.
+    /// </summary>
+    [Serializable]
+    public class HelperShape : SceneryObject.SceneryObject
+    {
+        public HelperShape()
+        {
+            Type = SceneryObjectType.HelperShape;
+        }
+
+        public HelperShapeType ShapeType { get; set; } = HelperShapeType.Rectangle;
+
+        public double X { get; set; } = 100;
+
+        public double Y { get; set; } = 100;
+
+        public double Z { get; set; } = 90;
+    }
+
+    /// <summary>A marked position on the map.</summary>
+    [Serializable]
+    public class PositionMarker : SceneryObject.SceneryObject
+    {
+        public PositionMarker()
+        {
+            Type = SceneryObjectType.scenePositionMarker;
+        }
+    }
+
+    /// <summary>What fuel a fuel trigger offers; its items are its area's BiasVertex corners.</summary>
+    [Serializable]
+    public class FuelTrigger : SceneryBase
+    {
+        public FuelTrigger()
+        {
+            Type = SceneryObjectType.sceneTrigger2;
+        }
+
+        public FuelAvailability AV073 { get; set; }
+        public FuelAvailability AV087 { get; set; }
+        public FuelAvailability AV100 { get; set; }
+        public FuelAvailability AV130 { get; set; }
+        public FuelAvailability AV145 { get; set; }
+        public FuelAvailability MOGAS { get; set; }
+        public FuelAvailability JET { get; set; }
+        public FuelAvailability JETA { get; set; }
+        public FuelAvailability JETA1 { get; set; }
+        public FuelAvailability JETAP { get; set; }
+        public FuelAvailability JETB { get; set; }
+        public FuelAvailability JET4 { get; set; }
+        public FuelAvailability JET5 { get; set; }
+    }
+
+    /// <summary>A corner given as an offset east (BiasX) and north (BiasZ) of its object, in feet.</summary>
+    [Serializable]
+    public class BiasVertex : SceneryBase
+    {
+        public BiasVertex()
+        {
+            Type = SceneryObjectType.sceneTrigger3;
+        }
+
+        public double BiasX { get; set; }
+
+        public double BiasZ { get; set; }
+    }
+}
