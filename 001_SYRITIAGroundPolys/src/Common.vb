@@ -285,7 +285,8 @@ Module Common
         Dim a As Double = 0
         For i As Integer = 0 To vertices.Count - 1
             Dim j As Integer = (i + 1) Mod vertices.Count
-            a += vertices(i).Lon * vertices(j).Lat - vertices(j).Lon * vertices(i).Lat
+            ' taken from vertex 0, so the small differences are not lost in the large values
+            a += (vertices(i).Lon - vertices(0).Lon) * (vertices(j).Lat - vertices(0).Lat) - (vertices(j).Lon - vertices(0).Lon) * (vertices(i).Lat - vertices(0).Lat)
         Next
         Return a > 0
     End Function
@@ -295,8 +296,9 @@ Module Common
     End Sub
 
     ''' <summary>
-    ''' Ear-clipping triangulation of a simple polygon. Indices are offset by iBase. Returns "" or
-    ''' the reason it failed.
+    ''' Ear-clipping triangulation of a simple polygon of either winding, each triangle clockwise
+    ''' seen from above as the simulator draws it. Indices are offset by iBase. Returns "" or the
+    ''' reason it failed.
     ''' </summary>
     Friend Function MakeTriangles(ByVal vertices As List(Of Vertex), ByVal iBase As Integer, ByRef listTri As List(Of Triangle)) As String
         Dim idx As New List(Of Integer)
@@ -308,22 +310,27 @@ Module Common
         For i = 0 To vertices.Count - 1
             idx.Add(i)
         Next
+        ' Cross products this small are rounding noise: the point is on the line.
+        Dim gp As New GP
+        gp.Poly.Add(New Poly With {.Vertex = vertices})
+        GetLatLonExtremes(gp, -1)
+        Dim eps As Double = 0.000000001 * ((gp.latMax - gp.latMin) ^ 2 + ((gp.lonMax - gp.lonMin) * Math.Cos(gp.latCtr)) ^ 2)
         i = 0
         Do While idx.Count > 3
             a = idx((i + idx.Count - 1) Mod idx.Count) : b = idx(i Mod idx.Count) : c = idx((i + 1) Mod idx.Count)
-            bEar = fSign * CrossProduct_LL(vertices(a), vertices(b), vertices(c)) > 0
+            bEar = fSign * CrossProduct_LL(vertices(a), vertices(b), vertices(c)) > eps
             If bEar Then
                 For Each k As Integer In idx
                     If k <> a AndAlso k <> b AndAlso k <> c AndAlso
-                       fSign * CrossProduct_LL(vertices(a), vertices(b), vertices(k)) >= 0 AndAlso
-                       fSign * CrossProduct_LL(vertices(b), vertices(c), vertices(k)) >= 0 AndAlso
-                       fSign * CrossProduct_LL(vertices(c), vertices(a), vertices(k)) >= 0 Then
+                       fSign * CrossProduct_LL(vertices(a), vertices(b), vertices(k)) >= -eps AndAlso
+                       fSign * CrossProduct_LL(vertices(b), vertices(c), vertices(k)) >= -eps AndAlso
+                       fSign * CrossProduct_LL(vertices(c), vertices(a), vertices(k)) >= -eps Then
                         bEar = False : Exit For
                     End If
                 Next
             End If
             If bEar Then
-                listTri.Add(NewTriangle(a + iBase, b + iBase, c + iBase))
+                listTri.Add(NewTriangle(a + iBase, b + iBase, c + iBase, fSign))
                 idx.RemoveAt(i Mod idx.Count)
                 nGuard = 0
             Else
@@ -335,13 +342,14 @@ Module Common
             End If
             i = i Mod idx.Count
         Loop
-        listTri.Add(NewTriangle(idx(0) + iBase, idx(1) + iBase, idx(2) + iBase))
+        listTri.Add(NewTriangle(idx(0) + iBase, idx(1) + iBase, idx(2) + iBase, fSign))
         Return ""
     End Function
 
-    Private Function NewTriangle(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer) As Triangle
+    Private Function NewTriangle(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer, ByVal fSign As Integer) As Triangle
         Dim t As New Triangle
-        t.VI(0) = a : t.VI(1) = b : t.VI(2) = c
+        ' a, b, c run with the polygon; a counter-clockwise one is turned round.
+        t.VI(0) = a : t.VI(1) = If(fSign > 0, c, b) : t.VI(2) = If(fSign > 0, b, c)
         Return t
     End Function
 
@@ -414,10 +422,6 @@ Module Common
     ''' A poly can be compiled when its UVs are finite and it triangulates.
     ''' </summary>
     Friend Function ValidatePolyUVs(ByVal p As Poly) As Boolean
-        For Each v As Vertex In p.Vertex
-            Console.WriteLine("DBG " & v.Lat & " " & v.Lon & " " & v.U & " " & v.V)
-        Next
-        Console.WriteLine("DBG tri " & MakeTriangles(p.Vertex, 0, New List(Of Triangle)))
         For Each v As Vertex In p.Vertex
             If Single.IsNaN(v.U) Or Single.IsNaN(v.V) Or Single.IsInfinity(v.U) Or Single.IsInfinity(v.V) Then Return False
         Next

@@ -764,6 +764,8 @@ Partial Friend Class GPEditor
         y -= yRef
 
         Dim nRadius As Double = Math.Sqrt(CDbl(x * x + y * y))
+        ' A point on the centre has no angle; 0 keeps it there rather than NaN.
+        If nRadius = 0 Then Return 0
 
         Dim nTheta As Double = Math.Acos(x / nRadius)
 

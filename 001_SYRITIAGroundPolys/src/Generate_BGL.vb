@@ -183,7 +183,9 @@ Friend Class Generate_BGL
         ' settings.
         If sErr <> "" Then
             MsgBox(sErr)
-            Me.Close()
+            ' Closed once the dialog runs: Form_Closed disposes the form, which ShowDialog must not
+            ' meet while it is still being shown.
+            BeginInvoke(New MethodInvoker(AddressOf Close))
         End If
     End Sub
 

@@ -655,15 +655,13 @@ LineStyleAssigned:
       End If
 
       ' Rotate about the reference point: measure distance and heading from it, add nRotate to the
-      ' heading, and place the vertex again. PositionFromDistAndHeading works in degrees, so the
-      ' results are turned back into radians.
+      ' heading, and place the vertex again. The shared PositionFromDistAndHeading takes radians
+      ' and a distance in metres.
       If nRotate <> 0 Then
         For iv = 0 To newGP.Poly.Count - 1
           For v = 0 To newGP.Poly(iv).Vertex.Count - 1
             GreatCircle(nLat_Ref, nLon_Ref, newGP.Poly(iv).Vertex(v).Lat, newGP.Poly(iv).Vertex(v).Lon, nLineWidth1, nLineWidth0, True)
-            PositionFromDistAndHeading(nLat_Ref * 57.295779513082323, nLon_Ref * 57.295779513082323, nLineWidth1 * 6367311.808277457, ((nLineWidth0 + nRotate) * 57.295779513082323) Mod 360, newGP.Poly(iv).Vertex(v).Lat, newGP.Poly(iv).Vertex(v).Lon)
-            newGP.Poly(iv).Vertex(v).Lat *= (Math.PI / 180)
-            newGP.Poly(iv).Vertex(v).Lon *= (Math.PI / 180)
+            PositionFromDistAndHeading(nLat_Ref, nLon_Ref, nLineWidth1 * 6367311.808277457, (nLineWidth0 + nRotate) Mod (2 * Math.PI), newGP.Poly(iv).Vertex(v).Lat, newGP.Poly(iv).Vertex(v).Lon)
           Next
         Next
       End If

@@ -204,7 +204,7 @@ namespace WelnoVex.AirportDesignEditor
                     scanProgressBar.Maximum = message.Value;
                     scanProgressBar.Value = 0;
                     break;
-                case ProgressStatus.Progress:
+                case ProgressStatus.Update:
                     // Pumps pending messages so the bar repaints during the scan, which runs on
                     // the UI thread. scanButton is disabled while this happens.
                     Application.DoEvents();

@@ -32,8 +32,6 @@ namespace WelnoVex.Flightsim.Enumerations
         BoundingPolygon,
         Com,
         ControlTower,
-        CustomCircularGroundPolygon,
-        CustomExistingGroundPolygon,
         CustomGroundLine,
         CustomGroundPoly,
         DefineLib,

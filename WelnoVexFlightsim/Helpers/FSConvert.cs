@@ -9,5 +9,11 @@ namespace WelnoVex.Flightsim.Helpers
         {
             return degrees * Math.PI / 180.0;
         }
+
+        /// <summary>A GUID in the older text form: its 32 hex digits without braces or dashes.</summary>
+        public static string ConvertNewGuid2Old(string guid)
+        {
+            return new Guid(guid).ToString("N").ToUpperInvariant();
+        }
     }
 }

@@ -15,29 +15,25 @@ Public Module Driver
     Public Function Main(args() As String) As Integer
         Dim sData As String() = args.Skip(1).ToArray
         tmr.Start()
-        If Environment.GetEnvironmentVariable("GP_TRACE") <> "" Then AddHandler AppDomain.CurrentDomain.FirstChanceException, Sub(o, e) Console.Error.WriteLine("TRACE " & e.Exception.ToString & vbLf & Environment.StackTrace)
+        Clicks(Environment.GetEnvironmentVariable("GP_CLICKS"))
         Select Case args(0)
-            Case "edit"         'edit <ID> <type> <layer> <n> <lat|lon>... [data]; then the clicks
-                Clicks(Environment.GetEnvironmentVariable("GP_CLICKS"))
+            Case "edit"         'ID, type, layer, vertex count, "lat|lon" each [, the object's data]
                 gp.GP_Create(New DataObject(sData))
-            Case "compile"
-                Clicks("Compile Parameters:btnGo")
+            Case "compile"      'output .bgl, reference, version, compiler folder, objects
                 gp.GP_Compile(New DataObject(sData))
-            Case "import"
+            Case "import"       'the .asm file
                 gp.GP_Import(New DataObject(sData))
             Case "texture"
-                Clicks(Environment.GetEnvironmentVariable("GP_CLICKS"))
                 gp.GP_TextureEdit()
             Case "material"
-                Clicks(Environment.GetEnvironmentVariable("GP_CLICKS"))
                 gp.GP_MaterialEdit()
         End Select
         Return 0
     End Function
 
     ''' <summary>
-    ''' "form:control=text,control,...,form:..." steps: in the open form whose caption starts with form, set
-    ''' a control's text (then leave it, so its LostFocus check runs) or click it.
+    ''' GP_CLICKS "form:control=text,control,...,form:...": in the open form whose caption starts
+    ''' with form, set a control's text (then leave it, so its LostFocus check runs) or click it.
     ''' </summary>
     Private Sub Clicks(ByVal s As String)
         Dim sForm As String = ""
@@ -47,13 +43,6 @@ Public Module Driver
             steps.Enqueue(Function()
                               Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Text.StartsWith(sIn) And x.Visible)
                               If frm Is Nothing Then Return False
-                              If f(0) = "shot" Then     'shot=file.png: a picture of the form
-                                  Using bmp As New Drawing.Bitmap(frm.Width, frm.Height)
-                                      Drawing.Graphics.FromImage(bmp).CopyFromScreen(frm.Location, Drawing.Point.Empty, frm.Size)
-                                      bmp.Save(f(1))
-                                  End Using
-                                  Return True
-                              End If
                               Dim c As Control = frm.Controls.Find(f(0).Split("@"c)(0), True)(0)
                               If f(0).EndsWith("@right") Then
                                   frm.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnMouseDown", BF).Invoke(c, {New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)})))

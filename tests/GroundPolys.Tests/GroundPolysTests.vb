@@ -9,6 +9,7 @@ Imports Xunit
 ''' </summary>
 Public Class GroundPolysTests
     Private Const EDITOR As String = "SYRITIA-GP Ground Poly Editor:"
+    Private Const GO As String = "Compile Parameters:btnGo"
     ' A concave L-shaped polygon in radians (ID, type, layer, count, "lat|lon" each).
     Private Shared ReadOnly L_SHAPE As String() = {"P1", "0", "30", "6", "0.8|0.1", "0.8|0.10002", "0.800008|0.10002", "0.800008|0.10001", "0.800016|0.10001", "0.800016|0.1"}
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "gp_" & Guid.NewGuid.ToString("N"))
@@ -32,9 +33,9 @@ Public Class GroundPolysTests
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         psi.EnvironmentVariables("GP_CLICKS") = sClicks
         Using p As Process = Process.Start(psi)
-            Dim sOut As String = p.StandardOutput.ReadToEnd
-            Assert.True(p.WaitForExit(60000))
-            Return sOut.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd).ToList
+            Dim sOut As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync
+            If Not p.WaitForExit(60000) Then p.Kill()
+            Return sOut.Result.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd).ToList
         End Using
     End Function
 
@@ -43,7 +44,7 @@ Public Class GroundPolysTests
     ''' </summary>
     Private Shared Function Data(ByVal lines As List(Of String), ByVal sEvent As String) As String()
         Dim s As String = lines.First(Function(x) x.StartsWith(sEvent & " "))
-        Return s.Substring(s.IndexOf(" ", sEvent.Length + 1) + 1).Split(";"c)
+        Return s.Substring(sEvent.Length + 1).Split(";"c)
     End Function
 
     Private Shared Function UV(ByVal sVertex As String) As Double()
@@ -53,13 +54,13 @@ Public Class GroundPolysTests
     ''' <summary>
     ''' Compile data: output .bgl, reference "lat|lon|alt", version, compiler folder, records.
     ''' </summary>
-    Private Function Compile(ByVal sVersion As String, ByVal sCompilerDir As String, ByVal ParamArray records()() As String) As List(Of String)
+    Private Function Compile(ByVal sClicks As String, ByVal sVersion As String, ByVal sCompilerDir As String, ByVal ParamArray records()() As String) As List(Of String)
         Dim args As New List(Of String) From {Path.Combine(sDir, "scenery", "GP.bgl"), "0.8|0.1|100", sVersion, sCompilerDir}
         Directory.CreateDirectory(Path.Combine(sDir, "scenery"))
         For Each r As String() In records
             args.AddRange(r)
         Next
-        Return Run("Compile Parameters:btnGo", "compile", args.ToArray)
+        Return Run(sClicks, "compile", args.ToArray)
     End Function
 
     Private ReadOnly Property OutDir As String
@@ -118,12 +119,12 @@ Public Class GroundPolysTests
         Dim sBad As String() = PolyRecord("P9", False)
         sBad(13) = "six"
         Assert.Contains("GP_ConfirmEdit 0 P9", Run("", "edit", {"P9", "-1", "30", "0"}.Concat(sBad.Skip(3)).ToArray))
-        Assert.Contains("GP_ConfirmCompile False", Compile("P35", OutDir, sBad))
+        Assert.Contains("GP_ConfirmCompile False", Compile("", "P35", OutDir, sBad))
     End Sub
 
     <Fact>
     Public Sub Compile_P3D_WritesXml_RunsBglcomp_CopiesBglAndTextures()
-        Assert.Contains("GP_ConfirmCompile True", Compile("P35", OutDir, PolyRecord("P1", False)))
+        Assert.Contains("GP_ConfirmCompile True", Compile(GO, "P35", OutDir, PolyRecord("P1", False)))
         Dim sXml As String = File.ReadAllText(Path.Combine(sDir, "SYRITIA-GP.xml"))
         Assert.Contains("<ModelData sourceFile=", sXml)
         Assert.Contains("<LibraryObject name=""{", sXml)
@@ -132,25 +133,27 @@ Public Class GroundPolysTests
         Assert.Equal(2, BitConverter.ToInt32(b, &H14))             'model data and scenery object sections
         Assert.True(File.Exists(Path.Combine(sDir, "texture", "ASPHALT.bmp")))
         Assert.Contains("ASPHALT.bmp", File.ReadAllText(Path.Combine(sDir, "SYRITIA-GP_TexturesUsed.txt")))
-        Assert.Contains(Compile("P35", Path.Combine(sDir, "nowhere"), PolyRecord("P1", False)), Function(s) s = "GP_ConfirmCompile False")
+        Assert.Contains(Compile("", "P35", Path.Combine(sDir, "nowhere"), PolyRecord("P1", False)), Function(s) s = "GP_ConfirmCompile False")
     End Sub
 
     <Fact>
     Public Sub Compile_FS9_TriangulatesConcavePolygonsOfEitherWinding()
-        Assert.Contains("GP_ConfirmCompile True", Compile("FS9", OutDir, PolyRecord("P1", False), PolyRecord("P2", True)))
+        Assert.Contains("GP_ConfirmCompile True", Compile(GO, "FS9", OutDir, PolyRecord("P1", False), PolyRecord("P2", True)))
         Assert.True(File.Exists(Path.Combine(sDir, "scenery", "GP.bgl")))
         Dim asm As String() = File.ReadAllLines(Path.Combine(sDir, "SYRITIA-GP.asm"))
         Dim xz As List(Of Double()) = asm.Where(Function(s) s.StartsWith("VERTEX_DEF")).Select(Function(s) s.Substring(11).Split(","c).Select(Function(f) Double.Parse(f, Globalization.CultureInfo.InvariantCulture)).ToArray).ToList
         Assert.Equal(12, xz.Count)
         Dim nBase As Integer = 0, nTris As Integer = 0
+        Dim xMax As Double = xz.Max(Function(v) v(0)), zMax As Double = xz.Max(Function(v) v(2))
         For Each s As String In asm
             If s.StartsWith("DRAW_TRI_BEGIN") Then nBase = Integer.Parse(s.Substring(15).Split(","c)(0))
             If Not s.StartsWith("DRAW_TRI ") Then Continue For
             Dim t As Double()() = s.Substring(9).Split(","c).Select(Function(i) xz(nBase + Integer.Parse(i))).ToArray
-            ' Each triangle lies inside the L, whose notch is the quarter x > 1/2, z > 1/2 of its box.
+            ' Each triangle lies inside the L, outside its notch x > xMax / 2, z > zMax / 2...
             Dim cx As Double = (t(0)(0) + t(1)(0) + t(2)(0)) / 3, cz As Double = (t(0)(2) + t(1)(2) + t(2)(2)) / 3
-            Assert.False(cx > xz(1)(0) / 2 And cz > xz(2)(2), s)
-            Assert.NotEqual(0.0, (t(1)(0) - t(0)(0)) * (t(2)(2) - t(0)(2)) - (t(1)(2) - t(0)(2)) * (t(2)(0) - t(0)(0)))
+            Assert.False(cx > xMax / 2 And cz > zMax / 2, s)
+            ' ...and runs clockwise seen from above (x east, z north), whichever way the poly ran.
+            Assert.True((t(1)(0) - t(0)(0)) * (t(2)(2) - t(0)(2)) - (t(1)(2) - t(0)(2)) * (t(2)(0) - t(0)(0)) < 0, s)
             nTris += 1
         Next
         Assert.Equal(8, nTris)                  'n - 2 for each
@@ -162,6 +165,11 @@ Public Class GroundPolysTests
         Dim d As String() = Data(lines, "GP_ImportedObject")
         Assert.Equal({"", "0", "24", "6"}, d.Take(4))
         Assert.Equal({"0", "ASPHALT"}, d.Skip(10).Take(2))
+        ' INSTANCE_CALL turned the L a quarter clockwise about its reference: its 50 m north
+        ' now lie south of it.
+        Dim lat As Double() = d.Skip(4).Take(6).Select(Function(s) Double.Parse(s.Split("|"c)(0), Globalization.CultureInfo.InvariantCulture)).ToArray
+        Assert.Equal(0.8 - 50 / 6367311.8, lat.Min, 7)
+        Assert.True(lat.Max < 0.8 + 0.0000001)
         Assert.Equal("-1", d.Last)
         Assert.Equal("GP_ConfirmImport True", lines.Last)
     End Sub

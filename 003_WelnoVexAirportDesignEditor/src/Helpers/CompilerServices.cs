@@ -4,6 +4,7 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Interface;
 using WelnoVex.Flightsim.Scenery;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using WelnoVex.Flightsim.Scenery.SceneryFile;
 using WelnoVex.Flightsim.Types;
 using System;
 using System.Collections.Generic;
@@ -67,7 +68,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 {
                     // Non-short-circuit | is used here; both comparisons are evaluated, with the
                     // same result as ||.
-                    if (item.Type == Flightsim.Enumerations.SceneryObjectType.CustomCircularGroundPolygon | item.Type == Flightsim.Enumerations.SceneryObjectType.CustomExistingGroundPolygon)
+                    if (item.Type == Flightsim.Enumerations.SceneryObjectType.CustomGroundPoly | item.Type == Flightsim.Enumerations.SceneryObjectType.CustomGroundLine)
                     {
                         ICustomGroundObject gpObject = item as ICustomGroundObject;
                         // Invalid objects are skipped rather than aborting the compile; the user
@@ -250,7 +251,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // Unlike the compile, this counts objects of any compiler and ignores IsValid.
             foreach (var item in FSEnvironment.SceneryFile.Items)
             {
-                if (item.Type == Flightsim.Enumerations.SceneryObjectType.CustomCircularGroundPolygon | item.Type == Flightsim.Enumerations.SceneryObjectType.CustomExistingGroundPolygon)
+                if (item.Type == Flightsim.Enumerations.SceneryObjectType.CustomGroundPoly | item.Type == Flightsim.Enumerations.SceneryObjectType.CustomGroundLine)
                 {
                     return true;
                 }
@@ -275,8 +276,8 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                     G.CurrentProjectSettings.CompileTerrain = true;
                     break;
 
-                case Flightsim.Enumerations.SceneryObjectType.CustomCircularGroundPolygon:
-                case Flightsim.Enumerations.SceneryObjectType.CustomExistingGroundPolygon:
+                case Flightsim.Enumerations.SceneryObjectType.CustomGroundPoly:
+                case Flightsim.Enumerations.SceneryObjectType.CustomGroundLine:
                     G.CurrentProjectSettings.CompileGP = true;
                     break;
 

@@ -172,7 +172,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 			string fileName = FSEnvironment.VersionFolder + "\\signData.dat";
 			// The bitmap is loaded even when the data file is absent. Every sign record shares
 			// this one instance.
-			var bmp = (Bitmap)Image.FromFile(Application.StartupPath + "\\aptSign.bmp");
+			var bmp = (Bitmap)Image.FromFile(Path.Combine(Application.StartupPath, "aptSign.bmp"));
 			if (File.Exists(fileName))
 			{
 				var list = File.ReadAllLines(fileName);

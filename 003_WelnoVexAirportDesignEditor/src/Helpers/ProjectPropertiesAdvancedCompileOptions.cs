@@ -193,17 +193,17 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             {
                 this.keepCvxFile.Visible = true;
             }
-            // Indeterminate loads as an enabled, cleared box and Checked as a checked one.
-            // Unchecked also disables the box, which Save then skips.
+            // NotSet loads as an enabled, cleared box and True as a checked one.
+            // False also disables the box, which Save then skips.
             switch (G.CurrentProjectSettings.CompileUnknownLibraryObjects)
             {
-                case CheckState.Indeterminate:
+                case CheckState.NotSet:
                     this.compileUnknownLibObj.Checked = false;
                     break;
-                case CheckState.Checked:
+                case CheckState.True:
                     this.compileUnknownLibObj.Checked = true;
                     break;
-                case CheckState.Unchecked:
+                case CheckState.False:
                     this.compileUnknownLibObj.Checked = false;
                     this.compileUnknownLibObj.Enabled = false;
                     break;
@@ -214,13 +214,13 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         {
             switch (G.CurrentProjectSettings.KeepRedundantCvxFile)
             {
-                case CheckState.Indeterminate:
+                case CheckState.NotSet:
                     this.keepCvxFile.Checked = false;
                     break;
-                case CheckState.Checked:
+                case CheckState.True:
                     this.keepCvxFile.Checked = true;
                     break;
-                case CheckState.Unchecked:
+                case CheckState.False:
                     this.keepCvxFile.Checked = false;
                     this.keepCvxFile.Enabled = false;
                     break;
@@ -298,11 +298,11 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // is.
             if (this.keepCvxFile.Enabled)
             {
-                G.CurrentProjectSettings.KeepRedundantCvxFile = this.keepCvxFile.Checked ? CheckState.Checked : CheckState.Indeterminate;
+                G.CurrentProjectSettings.KeepRedundantCvxFile = this.keepCvxFile.Checked ? CheckState.True : CheckState.NotSet;
             }
             if (this.compileUnknownLibObj.Enabled)
             {
-                G.CurrentProjectSettings.CompileUnknownLibraryObjects = this.compileUnknownLibObj.Checked ? CheckState.Checked : CheckState.Indeterminate;
+                G.CurrentProjectSettings.CompileUnknownLibraryObjects = this.compileUnknownLibObj.Checked ? CheckState.True : CheckState.NotSet;
             }
             // With no XML button checked, the mode falls back to No.
             SaveXml saveXml;

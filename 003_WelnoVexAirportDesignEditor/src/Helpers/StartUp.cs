@@ -10,7 +10,6 @@ using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
-using WelnoVex.Flightsim.Utilities;
 
 namespace WelnoVex.AirportDesignEditor.Helpers
 {

@@ -25,6 +25,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
 
         private void DisplayList(ListType listType) {
             SetupObjectList();
+            objectList1.SmallImageList = null;
             Text = listType.GetDescription();
             multiEditAllowed = listType != ListType.Comms && listType != ListType.Models && listType != ListType.Runways &&
                                listType != ListType.Approaches && listType != ListType.TaxiDesignators;

@@ -4,7 +4,7 @@ using System.Globalization;
 using System.Resources;
 
 namespace WelnoVex.AirportDesignEditor.Properties {
-    /// <summary>The images embedded from Resources.resx; the sign bitmaps are blank placeholders.</summary>
+    /// <summary>The images embedded from Resources.resx; the sign bitmaps and the help icon are blank placeholders.</summary>
     internal static class Resources {
         private static ResourceManager resourceManager;
 
@@ -16,6 +16,7 @@ namespace WelnoVex.AirportDesignEditor.Properties {
         /// <summary>The PNG bytes of an embedded image as a bitmap; the stream stays open for the bitmap's life, as GDI+ needs.</summary>
         private static Bitmap Picture(string name) => new Bitmap(new MemoryStream((byte[])ResourceManager.GetObject(name, Culture)));
 
+        internal static Bitmap Help1 => Picture("Help1");
         internal static Bitmap signBorhSides => Picture("signBorhSides");
         internal static Bitmap signDash => Picture("signDash");
         internal static Bitmap signDirection => Picture("signDirection");

@@ -181,7 +181,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 case LibraryObjectType.UnknownLibrary:
                 {
 					sceneryObject.LockStatus      = mainObject.UserLocked ? LockStatus.Locked : LockStatus.Unlocked;
-                    sceneryObject.SkipCompile     = G.CurrentProjectSettings.CompileUnknownLibraryObjects != CheckState.Checked;
+                    sceneryObject.SkipCompile     = G.CurrentProjectSettings.CompileUnknownLibraryObjects != CheckState.True;
                     break;
                 }
             }

@@ -30,13 +30,11 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             Heading = heading;
             halfWidth = path.Width / 2;
             if (DefinedUnits.Dimension == DimensionUnits.Feet) halfWidth /= 3.28084;
-            double reach = Math.Max(SyritiaPath?.Length ?? 0, halfWidth * 4);
-            LeftEdge = edge(-90, reach);
-            RightEdge = edge(90, reach);
+            reach = Math.Max(SyritiaPath?.Length ?? 0, halfWidth * 4);
             LinkEndLine = new Line { Start = LeftReferencePoint, End = RightReferencePoint };
         }
 
-        private readonly double halfWidth;
+        private readonly double halfWidth, reach;
 
         public TaxiwayPath Path { get; }
 
@@ -44,9 +42,10 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         public SYRITIATaxipath SyritiaPath => Path?.Tag as SYRITIATaxipath;
 
-        public Line LeftEdge { get; }
+        /// <summary>The edges follow Heading, so a list turned to one link's heading gives them in that frame.</summary>
+        public Line LeftEdge => edge(-90);
 
-        public Line RightEdge { get; }
+        public Line RightEdge => edge(90);
 
         /// <summary>Where the link's own surface ends across its width, left to right; the junction moves its ends.</summary>
         public Line LinkEndLine { get; }
@@ -92,7 +91,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             return FSMath.TerminalPoint(FSMath.TerminalPoint(PointF.Empty, along, Heading), halfWidth, FSMath.BoxBearing(Heading + turn));
         }
 
-        private Line edge(double turn, double reach)
+        private Line edge(double turn)
         {
             return new Line { Start = side(-reach, turn), End = side(reach, turn) };
         }

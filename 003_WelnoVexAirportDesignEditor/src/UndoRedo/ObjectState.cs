@@ -13,12 +13,15 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
     public class ObjectState
     {
         private readonly SceneryBase owner;
+        /// <summary>The surface a taxi point or path draws on its own layer, which leaves and returns with it.</summary>
+        private readonly SYRITIAShapeBase surface;
 
         public ObjectState(SYRITIAShapeBase shape, SYRITIAStateType stateType)
         {
             Shape = shape;
             StateType = stateType;
             owner = shape?.SceneryObject?.Parent;
+            surface = (SYRITIAShapeBase)(shape as SYRITIATaxipath)?.Surface ?? (shape as SYRITIATaxiPoint)?.Surface;
         }
 
         public SYRITIAShapeBase Shape { get; }
@@ -51,6 +54,7 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
             if (item?.Parent != null) item.Parent.RemoveItem(item);
             G.Selection.Remove(Shape);
             G.Layers.RemoveShapeFromLayer(Shape);
+            if (surface != null) G.Layers.RemoveShapeFromLayer(surface);
         }
 
         private void restore()
@@ -61,6 +65,7 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
                 owner.Items.Add(item);
                 item.Parent = owner;
             }
+            if (surface != null) G.Layers.AssignLayer(surface);
             G.Layers.AssignLayer(Shape);
         }
     }

@@ -84,6 +84,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
         public CustomGroundPoly()
         {
             Type = SceneryObjectType.CustomGroundPoly;
+            Compiler = SceneryFile.SceneryFile.FSCompiler.SYRITIA;
         }
 
         public string MainTexture { get; set; } = string.Empty;
@@ -118,6 +119,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
         public CustomGroundLine()
         {
             Type = SceneryObjectType.CustomGroundLine;
+            Compiler = SceneryFile.SceneryFile.FSCompiler.SYRITIA;
         }
 
         public string MainTexture { get; set; } = string.Empty;

@@ -15,7 +15,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryFile
     /// BinaryFormatter, the way the editor also keeps single objects (.gnb files).
     /// </summary>
     [Serializable]
-    public class SceneryFile : SceneryBase
+    public partial class SceneryFile : SceneryBase
     {
         public SceneryFile()
         {

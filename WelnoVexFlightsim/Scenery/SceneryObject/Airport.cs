@@ -46,6 +46,16 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         public string RegionID { get; set; } = string.Empty;
 
+        /// <summary>Reads the airport record: position at 0x0C, magnetic variation at 0x24, ICAO and region at 0x28 and 0x2C, the name sub-record after the 0x38-byte header.</summary>
+        public override void Decompile(byte[] bytes)
+        {
+            BglRecord.Place(this, bytes, 0x0C);
+            MagVar = BitConverter.ToSingle(bytes, 0x24);
+            ICAO = BglRecord.Ident(BitConverter.ToUInt32(bytes, 0x28));
+            RegionID = BglRecord.Ident(BitConverter.ToUInt32(bytes, 0x2C));
+            Name = BglRecord.Name(bytes, 0x38) ?? string.Empty;
+        }
+
         /// <summary>The airport reference point: the same point as Position.</summary>
         public FSPoint ARP
         {

@@ -38,9 +38,9 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
         [field: NonSerialized]
         public object Tag { get; set; }
 
-        public void RemoveItem(SceneryBase item)
+        public bool RemoveItem(SceneryBase item)
         {
-            Items.Remove(item);
+            return Items.Remove(item);
         }
 
         /// <summary>
@@ -107,6 +107,9 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             Items.Insert(index, item);
             return item;
         }
+
+        /// <summary>Which compiler builds the object: the SDK's BGL compiler unless it is one of part 001's ground objects.</summary>
+        public SceneryFile.SceneryFile.FSCompiler Compiler { get; set; }
 
         /// <summary>Reads the object from its BGL record; the kinds that have one override it.</summary>
         public virtual void Decompile(byte[] bytes)

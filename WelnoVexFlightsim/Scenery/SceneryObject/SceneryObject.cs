@@ -16,8 +16,6 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
         // Members below were appended for the placed objects (the BGL SceneryObject record: a
         // position, attitude and flags holding one library object, effect, building or trigger).
 
-        public virtual double Heading { get; set; }
-
         public double Pitch { get; set; }
 
         public double Bank { get; set; }

@@ -9,6 +9,14 @@ namespace TracerX
     /// <summary>Detail levels, least to most: a message is written when its level is at most the root's.</summary>
     public enum TraceLevel { Off, Fatal, Error, Warn, Info, Debug, Verbose }
 
+    /// <summary>The log file's settings: its path.</summary>
+    public class FileLoggingSettings
+    {
+        internal FileLoggingSettings(string fullPath) { FullPath = fullPath; }
+
+        public string FullPath { get; private set; }
+    }
+
     public class Logger
     {
         static readonly Dictionary<string, Logger> loggers = new Dictionary<string, Logger>();
@@ -18,6 +26,9 @@ namespace TracerX
         static readonly string LogFile = Path.ChangeExtension(System.Reflection.Assembly.GetEntryAssembly() != null
             ? System.Reflection.Assembly.GetEntryAssembly().Location
             : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TracerX"), ".log");
+
+        /// <summary>Where the log file is written.</summary>
+        public static readonly FileLoggingSettings FileLogging = new FileLoggingSettings(LogFile);
 
         public static readonly Logger Root = new Logger("Root") { BinaryFileTraceLevel = TraceLevel.Info };
 

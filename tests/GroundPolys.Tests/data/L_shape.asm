@@ -1,6 +1,7 @@
-; FS2004 ground poly, L-shaped
+; FS2004 ground poly, L-shaped (100 x 100 units of 1/2 m), turned a quarter clockwise
 ; Modeling units = 2
 ADDCAT GP_L, 24
+INSTANCE_CALL GP_L, 0, 0, 4000h
 SCALE_AGL 1, 0, 1, 0, 004DB9D9h, 7255h, 041309AFh, 869Bh, 0, 0
 TEXTURE_LIST_BEGIN
 TEXTURE_DEF TEXTURE_BUILDING, 255, 255, 255, 0, 100, "ASPHALT.bmp"
@@ -15,9 +16,9 @@ VERTEX_DEF 0, 0, 100, 0, 1, 0, 0, 5
 VERTEX_LIST_END
 MATERIAL 0, 0 ; ASPHALT
 DRAW_TRI_BEGIN 0, 6
-DRAW_TRI 0, 1, 2
-DRAW_TRI 0, 2, 3
-DRAW_TRI 0, 3, 5
-DRAW_TRI 3, 4, 5
+DRAW_TRI 0, 2, 1
+DRAW_TRI 0, 3, 2
+DRAW_TRI 0, 5, 3
+DRAW_TRI 3, 5, 4
 DRAW_TRI_END
 ; end
