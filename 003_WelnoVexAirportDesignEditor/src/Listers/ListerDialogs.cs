@@ -68,7 +68,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
 
         /// <summary>An empty or repeated designator is refused.</summary>
         protected override bool Save() {
-            var text = name.Text.Trim();
+            var text = name.Text.Trim().ToUpperInvariant();
             if (text.Length == 0 || names.Any(n => n.TaxiName == text)) {
                 MessageBox.Show("Enter a designator that is not in the list yet.", Text);
                 return false;
