@@ -39,12 +39,36 @@ namespace WelnoVex.AirportDesignEditor
             fileMenu.DropDownItems.Add("E&xit", null, (s, e) => Close());
             menu.Items.Add(fileMenu);
             statusBar.Items.Add(statusLabel);
+            InitializeMap();
+            InitializeObjects();
+            InitializeTools();
+            InitializeCompile();
+            InitializePlugins();
             Controls.Add(MapArea);
             Controls.Add(statusBar);
             Controls.Add(menu);
             MainMenuStrip = menu;
             G.MruList = new MruFiles(G.MruFileListPath, G.MruParentMenuItem, OpenProject);
             ShowStatus("No project loaded");
+        }
+
+        /// <summary>Each issue's part of the window joins it here, in its own MainEditor.*.cs file.</summary>
+        partial void InitializeMap();
+        partial void InitializeObjects();
+        partial void InitializeTools();
+        partial void InitializeCompile();
+        partial void InitializePlugins();
+
+        /// <summary>The top-level menu of that name, made on first use, so that each part adds its entries to it.</summary>
+        public ToolStripMenuItem Menu(string text)
+        {
+            ToolStripMenuItem item = menu.Items.OfType<ToolStripMenuItem>().FirstOrDefault(m => m.Text == text);
+            if (item == null)
+            {
+                item = new ToolStripMenuItem(text);
+                menu.Items.Add(item);
+            }
+            return item;
         }
 
         private static string ProgramTitle
@@ -70,7 +94,7 @@ namespace WelnoVex.AirportDesignEditor
                 airport.Parent = file;
                 file.Items.Add(airport);
                 G.CurrentProjectSettings = ProjectSettings.Load(string.Empty, G.DefaultProjectSettings);
-                Load(file, ProjectLoadType.NewProject);
+                LoadProject(file, ProjectLoadType.NewProject);
                 G.ProjectIsDirty = true;
             }
         }
@@ -87,7 +111,7 @@ namespace WelnoVex.AirportDesignEditor
             SceneryFile file = SceneryFile.Open(fileName);
             FSEnvironment.SceneryFile = file;
             G.CurrentProjectSettings = ProjectSettings.Load(G.ProjectSettingsFilePath, G.DefaultProjectSettings);
-            Load(file, ProjectLoadType.ExistingProject);
+            LoadProject(file, ProjectLoadType.ExistingProject);
             G.MruList.Add(file.Filename);
         }
 
@@ -115,7 +139,10 @@ namespace WelnoVex.AirportDesignEditor
             return true;
         }
 
-        private void Load(SceneryFile file, ProjectLoadType loadType)
+        /// <summary>Raised when a project has been made, opened or read into the window.</summary>
+        public event EventHandler ProjectLoaded;
+
+        private void LoadProject(SceneryFile file, ProjectLoadType loadType)
         {
             FSEnvironment.SceneryFile = file;
             FSEnvironment.CurrentAirport = file.Items.OfType<Airport>().FirstOrDefault();
@@ -131,6 +158,7 @@ namespace WelnoVex.AirportDesignEditor
             ShowStatus(airport == null ? "Project has no airport" :
                 string.Format(CultureInfo.InvariantCulture, "{0} {1}  {2:0.000000} {3:0.000000}  {4:0.#}",
                     airport.ICAO, airport.AirportName, airport.Latitude, airport.Longitude, airport.Altitude));
+            if (ProjectLoaded != null) ProjectLoaded(this, EventArgs.Empty);
         }
     }
 
