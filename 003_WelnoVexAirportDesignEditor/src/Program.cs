@@ -32,6 +32,7 @@ namespace WelnoVex.AirportDesignEditor
             var main = new MainEditor();
             string project = args.FirstOrDefault(a => File.Exists(a));
             if (project != null) main.Shown += (s, e) => main.OpenProject(project);
+            if (MainEditor.UpdateCheckDue()) main.Shown += (s, e) => { if (!MainEditor.CheckForUpdate(false)) main.Close(); };
             Application.Run(main);
         }
 

@@ -1,8 +1,10 @@
 // Stand-in for the simulator SDK's BGL compiler (bglcomp.exe) and, under the name bglc.exe, for
-// the FS2004 ASM compiler. It reads the XML (FSData: ModelData, SceneryObject/LibraryObject) or
-// the ASM (ADDCAT, SCALE_AGL, VERTEX_DEF, DRAW_TRI) it is given, writes every error with its line
-// to <source>.log as a compiler log does, ending with "... failed", and on success writes the
-// .bgl in the published layout: a 0x38-byte header, section pointers, subsection headers, data.
+// the FS2004 ASM compiler. It reads the XML (FSData: ModelData, SceneryObject, Airport with its
+// records, Vor, Ndb, Marker, Waypoint, ExclusionRectangle) or the ASM (ADDCAT, SCALE_AGL,
+// VERTEX_DEF, DRAW_TRI) it is given, writes every error with its line to <source>.log as a
+// compiler log does (ERROR lines, WARNING lines, ending with "... failed"), and on success writes
+// the .bgl in the published layout: a 0x38-byte header, section pointers, subsection headers,
+// data; the airport (with its name and runway sub-records) and navaid records in their sections.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -23,6 +25,7 @@ namespace BglComp
         static readonly List<KeyValuePair<Guid, byte[]>> models = new List<KeyValuePair<Guid, byte[]>>();
         static readonly List<Placement> objects = new List<Placement>();
         static int errors;
+        static readonly Airports air = new Airports(Error, Warning);
 
         public static int Main(string[] args)
         {
@@ -34,11 +37,11 @@ namespace BglComp
                 if (source.EndsWith(".asm", StringComparison.OrdinalIgnoreCase)) ReadAsm(source); else ReadXml(source);
             }
             catch (Exception ex) { Error(0, ex.Message); }
-            if (errors == 0 && objects.Count == 0) Error(0, "nothing to compile");
+            if (errors == 0 && objects.Count == 0 && air.Records == 0) Error(0, "nothing to compile");
             if (errors == 0)
             {
                 File.WriteAllBytes(output, WriteBgl());
-                log.Add(string.Format("{0} models, {1} objects written to {2}", models.Count, objects.Count, output));
+                log.Add(string.Format("{0} models, {1} objects, {2} airport and navaid records written to {3}", models.Count, objects.Count, air.Records, output));
             }
             else
             {
@@ -56,10 +59,15 @@ namespace BglComp
             log.Add(string.Format("ERROR: line {0}: {1}", line, message));
         }
 
+        static void Warning(int line, string message)
+        {
+            log.Add(string.Format("WARNING: line {0}: {1}", line, message));
+        }
+
         static void ReadXml(string source)
         {
             var doc = new XmlDocument();
-            try { doc.Load(source); }
+            try { using (var reader = new XmlTextReader(source)) doc.Load(reader); }
             catch (XmlException ex) { Error(ex.LineNumber, ex.Message); return; }
             if (doc.DocumentElement.Name != "FSData") { Error(1, "root element must be FSData"); return; }
             foreach (XmlNode n in doc.DocumentElement.ChildNodes)
@@ -78,6 +86,7 @@ namespace BglComp
                     case "SceneryObject":
                         var p = new Placement();
                         var lib = e["LibraryObject"];
+                        if (lib == null) break; // the other placed objects: Airports.Read
                         if (!Num(e, "lat", -90, 90, ref p.Lat) | !Num(e, "lon", -180, 180, ref p.Lon) | !Num(e, "alt", -1000, 100000, ref p.Alt)) break;
                         if (e.HasAttribute("heading")) Num(e, "heading", 0, 360, ref p.Heading);
                         p.Agl = e.GetAttribute("altitudeIsAgl").Equals("TRUE", StringComparison.OrdinalIgnoreCase);
@@ -88,12 +97,11 @@ namespace BglComp
                         objects.Add(p);
                         break;
                     default:
-                        Error(0, "unknown element " + e.Name);
+                        if (!Airports.Handles(e.Name)) Error(0, "unknown element " + e.Name);
                         break;
                 }
             }
-            foreach (var p in objects)
-                if (!models.Exists(m => m.Key == p.Model)) Error(0, "LibraryObject {" + p.Model + "} has no ModelData");
+            air.Read(source);
         }
 
         static bool Num(XmlElement e, string name, double min, double max, ref double value)
@@ -205,24 +213,16 @@ namespace BglComp
 
         static byte[] WriteBgl()
         {
-            var ms = new MemoryStream(); var w = new BinaryWriter(ms);
-            uint qmid = Qmid(objects[0].Lat, objects[0].Lon);
-            long ft = DateTime.UtcNow.ToFileTimeUtc();
-            // header
-            w.Write(0x19920201u); w.Write(0x38u); w.Write((uint)ft); w.Write((uint)(ft >> 32)); w.Write(0x08051803u); w.Write(2u);
-            for (int i = 0; i < 8; i++) w.Write(qmid);
-            // two section pointers (type, subsection header size flag, subsection count, offset, size), then two 16-byte subsection headers
-            long sectionPtrs = ms.Position;
-            w.Write(new byte[2 * 20 + 2 * 16]);
-            long subHeaders = sectionPtrs + 40;
+            uint qmid = objects.Count > 0 ? Qmid(objects[0].Lat, objects[0].Lon) : Qmid(air.Lat, air.Lon);
+            var sections = new List<Section>();
             // ModelData: per model GUID, offset from the subsection start, size; then the model files
-            long md = ms.Position;
+            var md = new MemoryStream(); var w = new BinaryWriter(md);
             int dataOffset = models.Count * 24;
             foreach (var m in models) { w.Write(m.Key.ToByteArray()); w.Write(dataOffset); w.Write(m.Value.Length); dataOffset += m.Value.Length; }
             foreach (var m in models) w.Write(m.Value);
-            long mdSize = ms.Position - md;
+            if (models.Count > 0) sections.Add(new Section(SECTION_MODELDATA, models.Count, md.ToArray()));
             // SceneryObject: one LibraryObject record each (id 0x0B, size, position, orientation, model GUID, scale)
-            long so = ms.Position;
+            var so = new MemoryStream(); w = new BinaryWriter(so);
             foreach (var p in objects)
             {
                 w.Write((ushort)0x0B); w.Write((ushort)70);
@@ -230,13 +230,34 @@ namespace BglComp
                 w.Write((ushort)(p.Agl ? 1 : 0)); w.Write(0f); w.Write(0f); w.Write((float)p.Heading); w.Write((short)1); w.Write((short)0);
                 w.Write(new byte[16]); w.Write(p.Model.ToByteArray()); w.Write((float)p.Scale);
             }
-            long soSize = ms.Position - so;
-            ms.Position = sectionPtrs;
-            w.Write(SECTION_MODELDATA); w.Write(1u); w.Write(1u); w.Write((uint)subHeaders); w.Write(16u);
-            w.Write(SECTION_SCENERYOBJECT); w.Write(1u); w.Write(1u); w.Write((uint)subHeaders + 16); w.Write(16u);
-            w.Write(qmid); w.Write((uint)models.Count); w.Write((uint)md); w.Write((uint)mdSize);
-            w.Write(qmid); w.Write((uint)objects.Count); w.Write((uint)so); w.Write((uint)soSize);
+            if (objects.Count > 0) sections.Add(new Section(SECTION_SCENERYOBJECT, objects.Count, so.ToArray()));
+            sections.AddRange(air.Sections());
+
+            var ms = new MemoryStream(); w = new BinaryWriter(ms);
+            long ft = DateTime.UtcNow.ToFileTimeUtc();
+            // header
+            w.Write(0x19920201u); w.Write(0x38u); w.Write((uint)ft); w.Write((uint)(ft >> 32)); w.Write(0x08051803u); w.Write((uint)sections.Count);
+            for (int i = 0; i < 8; i++) w.Write(qmid);
+            // section pointers (type, subsection header size flag, subsection count, offset, size), one 16-byte subsection header each, then the data
+            long subHeaders = ms.Position + 20 * sections.Count;
+            long data = subHeaders + 16 * sections.Count;
+            for (int i = 0; i < sections.Count; i++)
+            {
+                w.Write(sections[i].Type); w.Write(1u); w.Write(1u); w.Write((uint)(subHeaders + 16 * i)); w.Write(16u);
+            }
+            foreach (var sec in sections)
+            {
+                w.Write(qmid); w.Write((uint)sec.Count); w.Write((uint)data); w.Write((uint)sec.Data.Length);
+                data += sec.Data.Length;
+            }
+            foreach (var sec in sections) w.Write(sec.Data);
             return ms.ToArray();
         }
+    }
+
+    public class Section
+    {
+        public readonly uint Type; public readonly int Count; public readonly byte[] Data;
+        public Section(uint type, int count, byte[] data) { Type = type; Count = count; Data = data; }
     }
 }

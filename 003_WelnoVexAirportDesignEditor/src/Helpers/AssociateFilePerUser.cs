@@ -161,8 +161,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             var s = new StringBuilder(1000);
             uint iSize = (uint)s.Capacity;
             // The return value is ignored. If the call fails or the path does not exist, the
-            // builder stays empty and an empty string is returned.
-            GetShortPathName(longName, s, iSize);
+            // builder stays empty and an empty string is returned. Without Kernel32 (Mono on
+            // Unix) there are no short names, and the long name is used.
+            try { GetShortPathName(longName, s, iSize); } catch (DllNotFoundException) { return longName; }
             return s.ToString();
         }
 

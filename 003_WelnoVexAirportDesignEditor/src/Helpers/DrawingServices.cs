@@ -1,6 +1,7 @@
 using WelnoVex.AirportDesignEditor.Shapes;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using UMD.HCIL.Piccolo;
 using UMD.HCIL.Piccolo.Nodes;
 
@@ -24,6 +25,24 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				case SceneryObjectType.Airport:
 					break;
 				case SceneryObjectType.AerodromeBoundary:
+					break;
+				case SceneryObjectType.Runway:
+					new SYRITIARunway((AirportRecord.Runway)sceneryObject);
+					break;
+				case SceneryObjectType.ControlTower:
+					new SYRITIATower((AirportRecord.Tower)sceneryObject);
+					break;
+				case SceneryObjectType.TaxiwayParking:
+					new SYRITIAParking((AirportRecord.TaxiwayParking)sceneryObject, G.AirlineSettings);
+					break;
+				case SceneryObjectType.Start:
+					new SYRITIAStart((AirportRecord.Start)sceneryObject);
+					break;
+				case SceneryObjectType.Helipad:
+					new SYRITIAHelipad((AirportRecord.Helipad)sceneryObject);
+					break;
+				case SceneryObjectType.Windsock:
+					new SYRITIAWindsock((SceneryObject)sceneryObject);
 					break;
 			}
 		}

@@ -102,8 +102,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 this.mail = new MailMessage();
 
                 // Port 587 is used together with EnableSsl below, so the connection is upgraded to
-                // TLS before credentials are sent.
-                SmtpClient smtpServer = new SmtpClient(this.smptServer, 587);
+                // TLS before credentials are sent. LOG SmtpServer and SmtpPort may point elsewhere.
+                SmtpClient smtpServer = new SmtpClient(SYRITIAEnvironment.GlobalSettings.GetValue("LOG", "SmtpServer", this.smptServer),
+                    SYRITIAEnvironment.GlobalSettings.GetValue("LOG", "SmtpPort", 587));
 
                 this.mail.From = new MailAddress(this.emailFrom);
 

@@ -2702,7 +2702,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             bool pingable;
             try
             {
-                PingReply pingReply = testPing.Send("www.update-server.example");
+                PingReply pingReply = testPing.Send(SYRITIAEnvironment.GlobalSettings.GetValue("UPDATER", "ServerHost", "www.update-server.example"));
                 pingable = (pingReply != null) && (pingReply.Status == IPStatus.Success);
             }
             catch (Exception ex)
@@ -2769,7 +2769,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                     {
                         string safeUpdaterFile = (updaterFile ?? string.Empty).Replace("\"", string.Empty);
                         string safeUpdateFileName = (updateFileName ?? string.Empty).Replace("\"", string.Empty);
-                        ProcessStartInfo startInfo = new ProcessStartInfo(Application.StartupPath + "\\SYRITIADownloader.exe ")
+                        ProcessStartInfo startInfo = new ProcessStartInfo(Path.Combine(Application.StartupPath, "SYRITIADownloader.exe"))
                         {
                             Arguments =
                                 '"' + safeUpdaterFile + '"' + " " + '"' + safeUpdateFileName + '"' + " " + '"' + updateVer + '"'

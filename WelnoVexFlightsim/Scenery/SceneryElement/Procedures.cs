@@ -9,7 +9,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     /// legs are the items of their approach or transition and are flown in the order they stand.
     /// </summary>
     [Serializable]
-    public class Leg : SceneryBase
+    public partial class Leg : SceneryBase
     {
         public Leg() : this(SceneryObjectType.FinalLeg) { }
 
@@ -76,7 +76,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
 
     /// <summary>A transition to an approach: its legs (and DME arcs) are its items, in order.</summary>
     [Serializable]
-    public class Transition : SceneryBase
+    public partial class Transition : SceneryBase
     {
         public Transition()
         {

@@ -10,7 +10,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     /// ARP), altitude and magnetic variation; its Items are the objects that belong to it.
     /// </summary>
     [Serializable]
-    public class Airport : SceneryObject
+    public partial class Airport : SceneryObject
     {
         public Airport()
         {
@@ -46,7 +46,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         public string RegionID { get; set; } = string.Empty;
 
-        /// <summary>Reads the airport record: position at 0x0C, magnetic variation at 0x24, ICAO and region at 0x28 and 0x2C, the name sub-record after the 0x38-byte header.</summary>
+        /// <summary>Reads the airport record: position at 0x0C, magnetic variation at 0x24, ICAO and region at 0x28 and 0x2C, the name and runway (0x04) sub-records after the 0x38-byte header.</summary>
         public override void Decompile(byte[] bytes)
         {
             BglRecord.Place(this, bytes, 0x0C);
@@ -54,6 +54,13 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             ICAO = BglRecord.Ident(BitConverter.ToUInt32(bytes, 0x28));
             RegionID = BglRecord.Ident(BitConverter.ToUInt32(bytes, 0x2C));
             Name = BglRecord.Name(bytes, 0x38) ?? string.Empty;
+            for (int at = 0x38; at + 6 <= bytes.Length && BitConverter.ToInt32(bytes, at + 2) >= 6; at += BitConverter.ToInt32(bytes, at + 2))
+            {
+                if (BitConverter.ToInt16(bytes, at) != 0x04) continue;
+                var runway = new AirportRecord.Runway { Parent = this };
+                runway.Decompile(bytes.Skip(at).Take(BitConverter.ToInt32(bytes, at + 2)).ToArray());
+                Items.Add(runway);
+            }
         }
 
         /// <summary>The airport reference point: the same point as Position.</summary>

@@ -5,7 +5,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 {
     /// <summary>An airport beacon: the item of its placed SceneryObject.</summary>
     [Serializable]
-    public class Beacon : SceneryBase
+    public partial class Beacon : SceneryBase
     {
         public Beacon()
         {

@@ -97,4 +97,49 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             Name = WaypointIdent;
         }
     }
+
+    public partial class Marker
+    {
+        /// <summary>A marker record: heading at 7, type at 11, position, ident and region.</summary>
+        public override void Decompile(byte[] bytes)
+        {
+            Heading = BitConverter.ToSingle(bytes, 7);
+            MarkerType = (MarkerType)bytes[11];
+            BglRecord.Place(this, bytes, 12);
+            Ident = BglRecord.Ident(BitConverter.ToUInt32(bytes, 24));
+            Region = BglRecord.Ident(BitConverter.ToUInt32(bytes, 28));
+            Name = Ident;
+        }
+    }
+}
+
+namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
+{
+    public partial class Runway
+    {
+        private static readonly RunwaySurface[] Surfaces =
+        {
+            RunwaySurface.Concrete, RunwaySurface.Grass, RunwaySurface.Water, RunwaySurface.Cement, RunwaySurface.Asphalt, RunwaySurface.Unknown,
+            RunwaySurface.Unknown, RunwaySurface.Clay, RunwaySurface.Snow, RunwaySurface.Ice, RunwaySurface.Unknown, RunwaySurface.Unknown,
+            RunwaySurface.Dirt, RunwaySurface.Coral, RunwaySurface.Gravel, RunwaySurface.OilTreated, RunwaySurface.SteelMats, RunwaySurface.Bituminus,
+            RunwaySurface.Brick, RunwaySurface.Macadam, RunwaySurface.Planks, RunwaySurface.Sand, RunwaySurface.Shale, RunwaySurface.Tarmac
+        };
+
+        /// <summary>A runway sub-record: surface, both ends' numbers and designators, position, length, width, heading, pattern altitude.</summary>
+        public override void Decompile(byte[] bytes)
+        {
+            int surface = BitConverter.ToUInt16(bytes, 6);
+            RunwaySurface = surface < Surfaces.Length ? Surfaces[surface] : RunwaySurface.Unknown;
+            BglRecord.Place(this, bytes, 20);
+            Length = BitConverter.ToSingle(bytes, 32);
+            Width = BitConverter.ToSingle(bytes, 36);
+            Heading = BitConverter.ToSingle(bytes, 40);
+            PatternAltitude = BitConverter.ToSingle(bytes, 44);
+            PrimaryRunwayNumber = (RunwayNumber)bytes[8];
+            PrimaryRunwayDesignator = (RunwayDesignator)bytes[9];
+            SecondaryRunwayNumber = (RunwayNumber)bytes[10];
+            SecondaryRunwayDesignator = (RunwayDesignator)bytes[11];
+            Name = RunwayName;
+        }
+    }
 }

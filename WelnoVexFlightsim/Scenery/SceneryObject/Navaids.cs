@@ -88,7 +88,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>The DME of an ILS: an item of the ILS (its Parent).</summary>
     [Serializable]
-    public class DME : SceneryObject
+    public partial class DME : SceneryObject
     {
         public DME()
         {
@@ -110,7 +110,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>The glide slope of an ILS: an item of the ILS (its Parent); Pitch is its angle.</summary>
     [Serializable]
-    public class GlideSlope : SceneryObject
+    public partial class GlideSlope : SceneryObject
     {
         public GlideSlope()
         {
@@ -166,7 +166,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     }
 
     [Serializable]
-    public class Tacan : SceneryObject
+    public partial class Tacan : SceneryObject
     {
         public Tacan()
         {
@@ -197,7 +197,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     }
 
     [Serializable]
-    public class Marker : SceneryObject
+    public partial class Marker : SceneryObject
     {
         public Marker()
         {

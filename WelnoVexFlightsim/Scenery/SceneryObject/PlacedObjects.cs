@@ -10,7 +10,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>A model from a library, by its GUID, drawn Scale times its size.</summary>
     [Serializable]
-    public class LibraryObject : SceneryBase
+    public partial class LibraryObject : SceneryBase
     {
         public LibraryObject()
         {
@@ -35,7 +35,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>A simulator effect (a .fx file) with its parameters.</summary>
     [Serializable]
-    public class Effect : SceneryBase
+    public partial class Effect : SceneryBase
     {
         public Effect()
         {
@@ -49,7 +49,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>A generic building; SizeX and SizeZ are its width and length.</summary>
     [Serializable]
-    public class GenericBuilding : SceneryBase
+    public partial class GenericBuilding : SceneryBase
     {
         public GenericBuilding() : this(SceneryObjectType.FlatRoofBuilding) { }
 
@@ -101,7 +101,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     /// <summary>A trigger: its item says what it triggers (a SceneryElement.FuelTrigger).</summary>
     [Serializable]
-    public class Trigger : SceneryBase
+    public partial class Trigger : SceneryBase
     {
         public Trigger()
         {
@@ -140,7 +140,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     /// the simulator leaves out the kinds of scenery objects it names, or all of them.
     /// </summary>
     [Serializable]
-    public class ExclusionRectangle : SceneryObject
+    public partial class ExclusionRectangle : SceneryObject
     {
         public ExclusionRectangle()
         {

@@ -16,7 +16,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     /// shape for the object and is not saved.
     /// </summary>
     [Serializable]
-    public class SceneryBase
+    public partial class SceneryBase
     {
         public SceneryObjectType Type { get; set; }
 

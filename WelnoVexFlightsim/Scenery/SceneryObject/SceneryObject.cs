@@ -11,7 +11,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     /// objects derive from it.
     /// </summary>
     [Serializable]
-    public class SceneryObject : SceneryBase
+    public partial class SceneryObject : SceneryBase
     {
         // Members below were appended for the placed objects (the BGL SceneryObject record: a
         // position, attitude and flags holding one library object, effect, building or trigger).

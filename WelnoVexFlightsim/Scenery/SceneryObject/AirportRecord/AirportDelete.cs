@@ -7,7 +7,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     /// the scenery removes.
     /// </summary>
     [Serializable]
-    public class AirportDelete : SceneryBase
+    public partial class AirportDelete : SceneryBase
     {
         public AirportDelete()
         {

@@ -6,7 +6,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 {
     /// <summary>A paved area: its Items are its Vertex corners in drawing order.</summary>
     [Serializable]
-    public class Apron : SceneryObject
+    public partial class Apron : SceneryObject
     {
         public Apron() { Type = SceneryObjectType.Apron; }
 
@@ -22,7 +22,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>The airport's apron edge lights: Items are EdgeLights lines; Separation in metres.</summary>
     [Serializable]
-    public class ApronEdgeLightCollection : SceneryObject
+    public partial class ApronEdgeLightCollection : SceneryObject
     {
         public ApronEdgeLightCollection() { Type = SceneryObjectType.ApronLightCollection; }
 
@@ -36,14 +36,14 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>One line of apron edge lights: its Items are Vertex points.</summary>
     [Serializable]
-    public class EdgeLights : SceneryObject
+    public partial class EdgeLights : SceneryObject
     {
         public EdgeLights() { Type = SceneryObjectType.ApronEdgeLights; }
     }
 
     /// <summary>A jetway serving the parking spot with ParkingNumber and GateName; Parking is that spot.</summary>
     [Serializable]
-    public class Jetway : SceneryObject
+    public partial class Jetway : SceneryObject
     {
         public Jetway() { Type = SceneryObjectType.Jetway; }
 
@@ -56,7 +56,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>A start position; RunwayID is the ident of its runway end.</summary>
     [Serializable]
-    public class Start : SceneryObject
+    public partial class Start : SceneryObject
     {
         public Start() { Type = SceneryObjectType.Start; }
 
@@ -72,7 +72,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>A helipad; Length and Width in metres.</summary>
     [Serializable]
-    public class Helipad : SceneryObject
+    public partial class Helipad : SceneryObject
     {
         public Helipad() { Type = SceneryObjectType.Helipad; }
 
@@ -85,14 +85,14 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     }
 
     [Serializable]
-    public class Tower : SceneryObject
+    public partial class Tower : SceneryObject
     {
         public Tower() { Type = SceneryObjectType.ControlTower; }
     }
 
     /// <summary>A windsock; colours are colour names, empty for the default ones. Heights in metres.</summary>
     [Serializable]
-    public class Windsock : SceneryObject
+    public partial class Windsock : SceneryObject
     {
         public Windsock() { Type = SceneryObjectType.Windsock; }
 
@@ -105,7 +105,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>A blast or boundary fence (Type says which): its Items are its Vertex points; Profile names the fence model.</summary>
     [Serializable]
-    public class Fence : SceneryObject
+    public partial class Fence : SceneryObject
     {
         public Fence() : this(SceneryObjectType.Fence) { }
 

@@ -8,7 +8,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     /// and transitions (SceneryElement.Leg, SceneryElement.Transition), in the order flown.
     /// </summary>
     [Serializable]
-    public class Approach : SceneryBase
+    public partial class Approach : SceneryBase
     {
         public Approach()
         {

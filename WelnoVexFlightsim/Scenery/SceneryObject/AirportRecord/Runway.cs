@@ -13,7 +13,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     /// designator sets the secondary end's reciprocal; the idents follow.
     /// </summary>
     [Serializable]
-    public class Runway : SceneryObject
+    public partial class Runway : SceneryObject
     {
         private double heading;
         private RunwayNumber primaryNumber = RunwayNumber.RWY36, secondaryNumber = RunwayNumber.RWY18;

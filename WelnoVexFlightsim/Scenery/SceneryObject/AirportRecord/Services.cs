@@ -12,7 +12,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>One of the airport's radio frequencies.</summary>
     [Serializable]
-    public class Com : SceneryObject
+    public partial class Com : SceneryObject
     {
         public Com()
         {
@@ -33,7 +33,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>The fuels the airport offers.</summary>
     [Serializable]
-    public class Services : SceneryObject
+    public partial class Services : SceneryObject
     {
         public Services()
         {

@@ -6,7 +6,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 {
     /// <summary>A node of the taxiway network; paths name it by Index.</summary>
     [Serializable]
-    public class TaxiwayPoint : SceneryObject
+    public partial class TaxiwayPoint : SceneryObject
     {
         public TaxiwayPoint()
         {
@@ -24,7 +24,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     /// Parking path PathEnd is the parking spot's index. Width in metres.
     /// </summary>
     [Serializable]
-    public class TaxiwayPath : SceneryObject
+    public partial class TaxiwayPath : SceneryObject
     {
         public TaxiwayPath()
         {
@@ -80,7 +80,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>A parking spot: paths of type Parking end at its Index. Radius and tee offsets in metres.</summary>
     [Serializable]
-    public class TaxiwayParking : SceneryObject
+    public partial class TaxiwayParking : SceneryObject
     {
         public TaxiwayParking()
         {
@@ -102,7 +102,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 
     /// <summary>A taxiway's name; paths refer to it by Index.</summary>
     [Serializable]
-    public class TaxiwayName : SceneryObject
+    public partial class TaxiwayName : SceneryObject
     {
         public TaxiwayName()
         {
@@ -120,7 +120,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     }
 
     [Serializable]
-    public class TaxiwaySign : SceneryObject
+    public partial class TaxiwaySign : SceneryObject
     {
         public TaxiwaySign()
         {
