@@ -17,7 +17,7 @@ for project in $(dotnet sln AirportDesignEditor.sln list | tr '\\' / | grep -E '
     # The runner runs from the test's own folder, so that the program's folder (Application.StartupPath)
     # is the one holding the data files the build copied there.
     cp -n "$runnerdir"/* "$(dirname "$dll")/"
-    xvfb-run -a -s "-screen 0 1280x1024x24" mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -parallel none -xml "$xml" || status=1
+    timeout -k 10 600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -parallel none -xml "$xml" || status=1
     if [ -f "$xml" ]; then
         read -r p f < <(python3 -c "import sys,xml.etree.ElementTree as E; a=E.parse(sys.argv[1]).getroot().find('assembly'); print(0, 1) if a is None else print(a.get('passed'), int(a.get('failed'))+int(a.get('errors')))" "$xml")
         passed=$((passed + p)); failed=$((failed + f))

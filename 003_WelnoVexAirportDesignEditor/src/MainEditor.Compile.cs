@@ -73,6 +73,7 @@ namespace WelnoVex.AirportDesignEditor
 
         private static void UpdateCompileFolders(ProjectSettings settings)
         {
+            if (string.IsNullOrEmpty(settings.ProjectName)) settings.ProjectName = FSEnvironment.SceneryFile.ProjectName;
             if (string.IsNullOrEmpty(settings.ProjectFolder) && FSEnvironment.SceneryFile.FileInfo != null)
                 settings.ProjectFolder = FSEnvironment.SceneryFile.FileInfo.DirectoryName;
             settings.CompileFolder = CompileFolder(settings);
@@ -109,10 +110,11 @@ namespace WelnoVex.AirportDesignEditor
                     KeepXml(settings, folder, part.Item1);
                 }
             }
+            string groundObjects = string.Empty;
             if (settings.CompileGP && CompilerServices.ProjectHasCustomGpObjects())
-                log += Environment.NewLine + CompilerServices.CompileCustomGroundObjects(Path.Combine(folder, name + "_GP.bgl")).Message;
+                groundObjects = "; " + CompilerServices.CompileCustomGroundObjects(Path.Combine(folder, name + "_GP.bgl")).Message;
             bool failed = log.Contains("ERROR") || log.Contains("failed");
-            ShowStatus(failed ? "Compile failed" : "Compiled to " + Path.Combine(folder, name + ".bgl"));
+            ShowStatus((failed ? "Compile failed" : "Compiled to " + Path.Combine(folder, name + ".bgl")) + groundObjects);
             if (LogNeedsShowing(log))
                 using (var display = new CompilerErrorDisplay(log)) DialogHelper.ShowDialog(this, display);
             return log;

@@ -50,6 +50,10 @@ namespace WelnoVex.AirportDesignEditor
                 if (font != null) G.Fonts.AddFontFile(font);
             }
             Canvas.AddInputEventListener(new MapInputHandler(this));
+            // The map's context menu: Edit opens the properties dialog on the selection (not after a pan).
+            Canvas.ContextMenuStrip = new ContextMenuStrip();
+            Canvas.ContextMenuStrip.Items.Add("&Edit", null, (s, e) => EditSelection());
+            Canvas.ContextMenuStrip.Opening += (s, e) => e.Cancel = mapPanned || !G.Selection.GotSelected;
             statusBar.Items.Add(mouseLabel);
 
             ToolStripMenuItem edit = Menu("&Edit");
@@ -180,6 +184,19 @@ namespace WelnoVex.AirportDesignEditor
             finishAction();
         }
 
+        private bool mapPanned;
+
+        /// <summary>Opens the properties dialog on the selected object through Shape.Edit, as one undo step.</summary>
+        public void EditSelection()
+        {
+            SYRITIAShapeBase shape = G.Selection.FirstSelected;
+            if (shape == null || G.PropertyDialog == null) return;
+            G.PropertyDialog.Owner = this;
+            StateGroup group = G.Group = new StateGroup();
+            shapeUtilities.Edit(shape, ref group);
+            finishAction();
+        }
+
         public void UndoMap()
         {
             G.Selection.ClearAll();
@@ -250,6 +267,7 @@ namespace WelnoVex.AirportDesignEditor
                 pressed = null;
                 lastCanvas = e.CanvasPosition;
                 panning = e.Button != MouseButtons.Left;
+                editor.mapPanned = false;
                 if (panning || G.CurrentMode != ModeType.Pointer) return;
                 pressed = shapeOf(e.PickedNode);
                 bool add = (e.Modifiers & (Keys.Shift | Keys.Control)) != 0;
@@ -264,8 +282,14 @@ namespace WelnoVex.AirportDesignEditor
                 }
             }
 
+            public override void OnDoubleClick(object sender, PInputEventArgs e)
+            {
+                if (e.Button == MouseButtons.Left && G.CurrentMode == ModeType.Pointer && shapeOf(e.PickedNode)?.IsSelected == true) editor.EditSelection();
+            }
+
             protected override void OnStartDrag(object sender, PInputEventArgs e)
             {
+                editor.mapPanned = panning;
                 if (panning || G.CurrentMode != ModeType.Pointer) return;
                 if (pressed == null)
                 {

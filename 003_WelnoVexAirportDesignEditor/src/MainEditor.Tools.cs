@@ -13,16 +13,17 @@ namespace WelnoVex.AirportDesignEditor
             AddProgramToolMenus();
         }
 
-        /// <summary>Settings: Options and Import; Help: Commands, Send Log and Check for Updates.</summary>
+        /// <summary>Settings: Options and Import; Help: Commands, Send Log, Check for Updates and the last exception recorded.</summary>
         private void AddProgramToolMenus()
         {
             ToolStripMenuItem settings = Menu("&Settings");
             settings.DropDownItems.Add("&Options...", null, (s, e) => ShowOptions());
-            settings.DropDownItems.Add("&Import Settings and Data...", null, (s, e) => ShowTool(new ImportSettingsAndData()));
+            settings.DropDownItems.Add("&Import Settings and Data...", null, (s, e) => { ShowTool(new ImportSettingsAndData()); StartUp.ApplySettings(); });
             ToolStripMenuItem help = Menu("&Help");
             help.DropDownItems.Add("&Commands...", null, (s, e) => ShowTool(new CommandsHelp()));
             help.DropDownItems.Add("Send &Log...", null, (s, e) => ShowTool(new SendLog(false)));
             help.DropDownItems.Add("Check for &Updates...", null, (s, e) => CheckForUpdate(true));
+            help.DropDownItems.Add("Last &Exception...", null, (s, e) => MessageBox.Show(this, LastExceptionLogger.LoadLastEvent(), "Last Exception"));
             AssociateProjectFiles();
         }
 

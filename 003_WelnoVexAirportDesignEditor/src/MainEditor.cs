@@ -44,6 +44,9 @@ namespace WelnoVex.AirportDesignEditor
             InitializeTools();
             InitializeCompile();
             InitializePlugins();
+            InitializeLists();
+            InitializeSceneryFiles();
+            InitializeAirportTools();
             Controls.Add(MapArea);
             Controls.Add(statusBar);
             Controls.Add(menu);
@@ -52,12 +55,15 @@ namespace WelnoVex.AirportDesignEditor
             ShowStatus("No project loaded");
         }
 
-        /// <summary>Each issue's part of the window joins it here, in its own MainEditor.*.cs file.</summary>
+        /// <summary>Each part of the window joins it here, in its own MainEditor.*.cs file.</summary>
         partial void InitializeMap();
         partial void InitializeObjects();
         partial void InitializeTools();
         partial void InitializeCompile();
         partial void InitializePlugins();
+        partial void InitializeLists();
+        partial void InitializeSceneryFiles();
+        partial void InitializeAirportTools();
 
         /// <summary>The top-level menu of that name, made on first use, so that each part adds its entries to it.</summary>
         public ToolStripMenuItem Menu(string text)

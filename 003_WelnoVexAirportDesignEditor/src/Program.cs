@@ -29,6 +29,7 @@ namespace WelnoVex.AirportDesignEditor
             FSEnvironment.VersionFolder = Path.Combine(Application.StartupPath, FSEnvironment.TargetVersion.ToString());
             Application.ThreadException += (s, e) => RecordException(e.Exception);
             StartUp.Run();
+            G.PropertyDialog = new SYRITIACommonPropertiesDialog();
             var main = new MainEditor();
             string project = args.FirstOrDefault(a => File.Exists(a));
             if (project != null) main.Shown += (s, e) => main.OpenProject(project);

@@ -281,7 +281,7 @@ namespace WelnoVex.AirportDesignEditor {
             p.ParkingType = V(parkingType.SelectedItem, p.ParkingType);
             p.Pushback = V(parkingPushbackDirection.SelectedItem, p.Pushback);
             object radius = Num(parkingRadius);
-            if (radius != null) p.Radius = V((double)(decimal)radius / (DefinedUnits.Parking == ParkingUnits.Feet ? FeetPerMeter : 1), p.Radius);
+            if (radius != null) p.Radius = V((double)(decimal)radius / (DefinedUnits.Parking == ParkingUnits.Feet ? 3.2808399f : 1), p.Radius);
             Func<NumericUpDown, object> tee = n => Num(n) == null ? null : (object)((double)n.Value / (feet ? 3.28084 : 1));
             p.TeeOffset1 = V(tee(t1), p.TeeOffset1);
             p.TeeOffset2 = V(tee(t2), p.TeeOffset2);

@@ -271,6 +271,7 @@ namespace WelnoVex.AirportDesignEditor {
                 if (text.Length == 0) { if (!G.Selection.MultipleSelected) return Refuse(n, "A value is needed"); continue; }
                 if (!decimal.TryParse(text, NumberStyles.Number, CultureInfo.CurrentCulture, out d) || d < n.Minimum || d > n.Maximum)
                     return Refuse(n, string.Format("Enter a value from {0} to {1}", n.Minimum, n.Maximum));
+                n.Value = d; // the typed text becomes the value that the save reads
             }
             double a;
             if (altitude.Visible && !altitude.ReadOnly && !double.TryParse(altitude.Text, NumberStyles.Float, CultureInfo.CurrentCulture, out a)) return Refuse(altitude, "A value is needed");

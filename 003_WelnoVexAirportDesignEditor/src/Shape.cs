@@ -63,12 +63,12 @@ namespace WelnoVex.AirportDesignEditor {
       ShapeType beforeEditShapeType = pCurrent.ShapeType;
       // Snapshot the state before the update is recorded, so that undo restores the values from
       // before the dialog edits them.
-      pCurrent.Do(true);
+      current.Do(true);
       /// At this point in time pCurrent may have a new shape type i.e. if pCurrent was a vertex
       /// and the user decided to associate a scenery object then we would be morphing the vertex
       /// into a vertex of the new scenery object class i.e. apron, parking, etc.
-      group.AddItem(new ObjectState(pCurrent, SYRITIAStateType.Update));
-      G.PropertyDialog.LoadProperties(pCurrent, false);
+      group.AddItem(new ObjectState(current, SYRITIAStateType.Update));
+      G.PropertyDialog.LoadProperties(current, false);
       G.PropertyDialog.Show();
       pCurrent.Draw(DrawType.Normal);
       if (pCurrent.Items.Count > 0) {

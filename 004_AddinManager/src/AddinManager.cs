@@ -27,7 +27,7 @@ namespace AddinManager
 			this.Description = "Displays List of Loaded Add-ins ";
 			this.Author = "Example Software";
 			this.Version = Assembly.GetExecutingAssembly().GetName().Version.ToString();
-			this.VersionsSupported = FSVersionsSupported.All;
+			this.VersionsSupported = FSVersionsSupported.Both;
 			this.HostVersion = "1.47.11";
 			this.Silent = false;
 			this.RequiresProKey = false;

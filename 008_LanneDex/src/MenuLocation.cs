@@ -9,6 +9,6 @@ namespace LanneDex
         /// <summary>
         /// None is the last value, so it can mark items with no menu location.
         /// </summary>
-        Main, File, Edit, View, Lock, Lists, Tools, Settings, Help, None
+        Main, File, Edit, View, Lock, Lists, Tools, Settings, Help, Plugin, None
     }
 }

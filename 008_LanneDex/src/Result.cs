@@ -15,6 +15,7 @@ namespace LanneDex
         DrawAirport,
         DrawApproach,
         NoAction,
+        Executed,
         UnknownError
     }
 }

@@ -41,7 +41,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             this.Description = "Display statistics for the current SYRITIA Project";
             this.Author = "WelnoVex Software";
             this.Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
-            this.VersionsSupported = FSVersionsSupported.Fs9_0;
+            this.VersionsSupported = FSVersionsSupported.FS9;
             // Minimum host version, checked in CheckHostVersion. It must stay as three
             // dot-separated integers, or the parsing there throws.
             this.HostVersion = "1.47.11";
@@ -111,7 +111,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             // The single entry goes on the host's Help menu under the plug-in's name.
             PluginMenuItem menu = new PluginMenuItem()
                                    { Name = this.Name,
-                                     HostLocation= MenuLocation.HelpMenu,
+                                     HostLocation= MenuLocation.Help,
                                      Index=-1};
             menuItems.Add(menu);
 
@@ -162,19 +162,19 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             if (sceneryFile == null)
             {
                 ReturnArgs ret2 = new ReturnArgs();
-                ret2.ReturnCode = Result.NoProjectLoaded;
+                ret2.ReturnCode = Result.NoData;
                 ret2.ReturnDescription = "No Project File Loaded";
                 return ret2;
             }
 
             // ShowDialog blocks until the window is closed. The form only reads the file, so the
-            // result is always NoProjectChanges.
+            // result is always NoAction.
             TestPluginForm form = new TestPluginForm(this.SceneryFile);
             form.ShowDialog();
 
             ReturnArgs ret = new ReturnArgs();
 
-            ret.ReturnCode = Result.NoProjectChanges;
+            ret.ReturnCode = Result.NoAction;
             ret.ReturnDescription = string.Empty;
 
             return ret;

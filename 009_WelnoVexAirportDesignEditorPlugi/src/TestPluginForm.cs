@@ -84,7 +84,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             if (sceneryFile == null)
                 textBox1.Text = "There is no project loaded.";
 
-            else if (!File.Exists(sceneryFile.FileInfo.FullName))
+            else if (!File.Exists(sceneryFile.FileInfo?.FullName))
                 textBox1.Text = "Please Save this project before checking statistics";            
             else
             {
@@ -125,19 +125,19 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             {
                 switch(item.Type)
                 {
-                    case SceneryObjectType.sceneBgl_Beacon:
+                    case SceneryObjectType.Beacon:
                         beaconCount++;
                         break;
-                    case SceneryObjectType.sceneCustomGpLine:
+                    case SceneryObjectType.CustomGroundLine:
                         customGPLIneCount++;
                         break;
-                    case SceneryObjectType.sceneCustomGpPoly:
+                    case SceneryObjectType.CustomGroundPoly:
                         customGPPolyCount++;
                         break;
-                    case SceneryObjectType.sceneEffect:
+                    case SceneryObjectType.Effect:
                         effectCount++;
                         break;
-                    case SceneryObjectType.sceneExcRectangle:
+                    case SceneryObjectType.ExclusionRectangle:
                         excRectCount++;
                         break;
                     case SceneryObjectType.sceneGenericBuildingANC:
@@ -152,31 +152,31 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.sceneGuideLine:
                         guideCount++;
                         break;
-                    case SceneryObjectType.sceneHelper:
+                    case SceneryObjectType.HelperShape:
                         helperShapeCount++;
                         break;
-                    case SceneryObjectType.sceneILS:
+                    case SceneryObjectType.Ils:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneImage:
+                    case SceneryObjectType.Image:
                         imageCount++;
                         break;
-                    case SceneryObjectType.sceneLibraryObject:
+                    case SceneryObjectType.LibraryObject:
                         libObjCount++;
                         break;
-                    case SceneryObjectType.sceneMarker:
+                    case SceneryObjectType.Marker:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneModelUser:
+                    case SceneryObjectType.Model:
                         modelCount++;
                         break;
                     case SceneryObjectType.sceneLibraryBuildingX:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneDME:
+                    case SceneryObjectType.Dme:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneVOR:
+                    case SceneryObjectType.Vor:
                         navaidCount++;
                         break;
                     case SceneryObjectType.sceneLibraryBuilding:
@@ -185,7 +185,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.scenePositionMarker:
                         posMarkerCount++;
                         break;
-                    case SceneryObjectType.sceneGenericBuilding:
+                    case SceneryObjectType.GenericBuilding:
                         gnbCount++;
                         break;
                     case SceneryObjectType.sceneGenericBuildingX:
@@ -203,19 +203,19 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.sceneTrigger2:
                         triggerCount++;
                         break;
-                    case SceneryObjectType.sceneTACAN:
+                    case SceneryObjectType.Tacan:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneWaypoint:
+                    case SceneryObjectType.Waypoint:
                         waypointCount++;
                         break;
                     case SceneryObjectType.sceneTrigger3:
                         triggerCount++;
                         break;
-                    case SceneryObjectType.sceneWindsock:
+                    case SceneryObjectType.Windsock:
                         windsockCount++;
                         break;
-                    case SceneryObjectType.sceneAirport:
+                    case SceneryObjectType.Airport:
                         // Airports flagged SkipCompile are left out completely, including every
                         // object inside them.
                         if (!item.SkipCompile)
@@ -242,47 +242,47 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                 switch(obj.Type)
                 {
 
-                    case SceneryObjectType.sceneApproach:
+                    case SceneryObjectType.Approach:
                         approachCount++;
                         break;
 
-                    case SceneryObjectType.sceneApron:
+                    case SceneryObjectType.Apron:
                         apronCount++;
                         break;
 
-                    case SceneryObjectType.sceneBlastFence:
+                    case SceneryObjectType.FenceBlast:
                         blastFenceCount++;
                         break;
 
-                    case SceneryObjectType.sceneBoundaryFence:
+                    case SceneryObjectType.Fence:
                         boundaryFenceCount++;
                         break;
 
-                    case SceneryObjectType.sceneCOM:
+                    case SceneryObjectType.Com:
                         comCount++;
                         break;
 
-                    case SceneryObjectType.sceneHelipad:
+                    case SceneryObjectType.Helipad:
                         helipadCount++;
                         break;
 
-                    case SceneryObjectType.sceneILS:
+                    case SceneryObjectType.Ils:
                         ilsCount++;
                         break;
 
-                    case SceneryObjectType.sceneJetway:
+                    case SceneryObjectType.Jetway:
                         jetwayCount++;
                         break;
 
-                    case SceneryObjectType.sceneVOR:
+                    case SceneryObjectType.Vor:
                         navaidCount++;
                         break;
 
-                    case SceneryObjectType.sceneRunway:
+                    case SceneryObjectType.Runway:
                         runwayCount++;
                         break;
 
-                    case SceneryObjectType.sceneStart:
+                    case SceneryObjectType.Start:
                         startCount++;
                         break;
                     case SceneryObjectType.sceneStartNew:
@@ -290,28 +290,28 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                         break;
                     // For taxi groups the value taken is the number of entries inside the group,
                     // not the group itself.
-                    case SceneryObjectType.sceneTaxiName:
+                    case SceneryObjectType.TaxiNameCollection:
                         taxinameCount = obj.Items.Count;
                         break;
-                    case SceneryObjectType.sceneTaxiParkingNew:
+                    case SceneryObjectType.TaxiwayParkingCollection:
                         parkingCount = obj.Items.Count;
                         break;
-                    case SceneryObjectType.sceneTaxiPath:
+                    case SceneryObjectType.TaxiwayPathCollection:
                         taxilinkCount = obj.Items.Count;
                         break;
-                    case SceneryObjectType.sceneTaxiPoint:
+                    case SceneryObjectType.TaxiwayPointCollection:
                         taxipointCount = obj.Items.Count;
                         break;
-                    case SceneryObjectType.sceneTaxiSign:
+                    case SceneryObjectType.TaxiwaySignCollection:
                         signCount = obj.Items.Count;
                         break;
-                    case SceneryObjectType.sceneNDB:
+                    case SceneryObjectType.Ndb:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneTACAN:
+                    case SceneryObjectType.Tacan:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneWaypoint:
+                    case SceneryObjectType.Waypoint:
                         waypointCount++;
                         break;
                 }

@@ -154,7 +154,7 @@ namespace BglComp
                     case "Waypoint": Waypoint(c, ident); break;
                     case "Ndb": Ndb(c, ident); break;
                     case "Approach": if (c.Attribute("type") == null) Error(c, "attribute type is missing"); break;
-                    case "Services": case "DeleteAirport": case "Tower": case "TaxiwaySign": case "Jetway": break;
+                    case "Services": case "DeleteAirport": case "Tower": case "TaxiwaySign": case "TaxiwayPath": case "Jetway": break;
                     default: Error(c, "element " + c.Name.LocalName + " is not allowed in an Airport"); break;
                 }
             foreach (var p in e.Elements("TaxiwayPath"))
@@ -163,7 +163,7 @@ namespace BglComp
                 int start = (int)Num(p, "start", 0, 65535), end = (int)Num(p, "end", 0, 65535);
                 if (!points.Contains(start) && !parking.Contains(start)) Error(p, "start " + start + " is no TaxiwayPoint");
                 if (toParking ? !parking.Contains(end) : !points.Contains(end)) Error(p, "end " + end + " is no " + (toParking ? "TaxiwayParking" : "TaxiwayPoint"));
-                if (p.Attribute("name") != null && names.Count > 0 && !names.Contains((int)Num(p, "name", 0, 255))) Error(p, "name " + (string)p.Attribute("name") + " is no TaxiName");
+                if ((int?)p.Attribute("name") > 0 && !names.Contains((int)Num(p, "name", 0, 255))) Error(p, "name " + (string)p.Attribute("name") + " is no TaxiName");
             }
             if (runways.Count == 0) warning(((IXmlLineInfo)e).LineNumber, "Airport " + ident + " has no runway");
             Add(0x03, lat, lon, Record(0x3C, w =>

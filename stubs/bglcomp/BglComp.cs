@@ -106,7 +106,7 @@ namespace BglComp
 
         static bool Num(XmlElement e, string name, double min, double max, ref double value)
         {
-            if (double.TryParse(e.GetAttribute(name), NumberStyles.Float, Inv, out value) && value >= min && value <= max) return true;
+            if (double.TryParse(e.GetAttribute(name).TrimEnd('M'), NumberStyles.Float, Inv, out value) && value >= min && value <= max) return true;
             Error(0, string.Format("{0}: attribute {1}=\"{2}\" is missing or out of range", e.Name, name, e.GetAttribute(name)));
             return false;
         }

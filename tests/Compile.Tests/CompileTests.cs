@@ -109,7 +109,7 @@ namespace Compile.Tests
             new MainEditor().ShowCompileDialog();
 
             var xml = XDocument.Load(Path.Combine(folder, "ktst.xml"));
-            Assert.Equal(5, xml.Root.Elements("SceneryObject").Count() - 1);
+            Assert.Equal(6, xml.Root.Elements("SceneryObject").Count());
             var bgl = new SceneryFile(Path.Combine(folder, "ktst.bgl"), FileType.FSX);
             bgl.Decompile(DecompileType.Full);
             var ap = bgl.GetSingleAirport("KTST");
@@ -119,7 +119,7 @@ namespace Compile.Tests
             Assert.Equal(132.5, ap.Altitude, 3);
             Assert.Equal(-15.5, ap.MagVar, 3);
             var rwy = ap.Items.OfType<Runway>().Single();
-            Assert.Equal("17L/35R", rwy.RunwayName);
+            Assert.Equal("18L/36R", rwy.RunwayName);
             Assert.Equal(new[] { 160.0, 2500, 45 }, new[] { rwy.Heading, rwy.Length, rwy.Width });
             Assert.Equal(RunwaySurface.Concrete, rwy.RunwaySurface);
             var vors = bgl.Items.OfType<Vor>().ToList();
@@ -140,13 +140,13 @@ namespace Compile.Tests
         {
             var root = XDocument.Parse(Sample().Code(FSVersion.FSX, FileType.Bgl)).Root;
             Assert.Equal("FSData", root.Name);
-            Assert.Equal(new[] { "Airport", "Vor", "Ndb", "Marker", "Waypoint", "SceneryObject", "ExclusionRectangle" }, root.Elements().Select(e => e.Name.LocalName).Distinct());
+            Assert.Equal(new[] { "Airport", "SceneryObject", "Vor", "Ndb", "Marker", "Waypoint", "ExclusionRectangle" }, root.Elements().Select(e => e.Name.LocalName).Distinct());
             var ap = root.Element("Airport");
             Assert.Equal(new[] { "KTST", "47.45", "-122.31", "132.5M", "-15.5" }, new[] { "ident", "lat", "lon", "alt", "magvar" }.Select(a => (string)ap.Attribute(a)));
             Assert.Equal(new[] { "Services", "DeleteAirport", "Tower", "Runway", "Start", "Com", "Helipad", "Aprons", "ApronEdgeLights", "TaxiwayPoint", "TaxiwayParking",
                 "TaxiName", "TaxiwayPath", "TaxiwaySign", "Approach", "Jetway", "BlastFence" }, ap.Elements().Select(e => e.Name.LocalName).Distinct());
             var rwy = ap.Element("Runway");
-            Assert.Equal(new[] { "17", "LEFT", "CONCRETE", "2500M" }, new[] { "number", "designator", "surface", "length" }.Select(a => (string)rwy.Attribute(a)));
+            Assert.Equal(new[] { "18", "LEFT", "CONCRETE", "2500M" }, new[] { "number", "designator", "surface", "length" }.Select(a => (string)rwy.Attribute(a)));
             Assert.Equal(new[] { "Markings", "Lights", "Ils" }, rwy.Elements().Select(e => e.Name.LocalName));
             Assert.Equal(new[] { "GlideSlope", "Dme" }, rwy.Element("Ils").Elements().Select(e => e.Name.LocalName));
             Assert.Equal(3, ap.Element("Aprons").Element("Apron").Elements("Vertex").Count());

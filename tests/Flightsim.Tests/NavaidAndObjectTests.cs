@@ -247,7 +247,7 @@ namespace Flightsim.Tests
             BitConverter.GetBytes(0x34).CopyTo(bgl, 0x4C + 12);
             BitConverter.GetBytes((short)0x3C).CopyTo(bgl, 0x5C);
             BitConverter.GetBytes(0x34).CopyTo(bgl, 0x5C + 2);
-            BitConverter.GetBytes(packed << 5).CopyTo(bgl, 0x5C + 0x28);
+            BitConverter.GetBytes(packed).CopyTo(bgl, 0x5C + 0x28);
             return bgl;
         }
 
@@ -279,7 +279,7 @@ namespace Flightsim.Tests
                 Assert.True(controller.MatchingFiles()[1].Enabled && controller.MatchingFiles()[1].ContainsAirport);
                 Assert.Equal(Path.Combine(root, "Gone", "scenery"), missing);
 
-                controller.Scan(new SceneryScanArgs { ScanIdent = "LSZH", IncludeInActiveSceneryAreas = true, IncludeStockFolders = true });
+                controller.Scan(new SceneryScanArgs { ScanIdent = "LSZH", IncludeInActiveSceneryAreas = true, IncludePreLoadFiles = true });
                 Assert.Equal(new[] { 4, 3, 2, 1 }, controller.MatchingFiles().Select(r => r.Layer).ToArray());
                 Assert.True(controller.MatchingFiles()[3].IsStock);
                 Assert.False(controller.MatchingFiles()[1].LayerIsActive);

@@ -149,7 +149,7 @@ namespace Tools.Tests
                     Assert.Contains("To: userlog@logs.example", message);
                     string name = Path.GetFileName(TracerX.Logger.FileLogging.FullPath);
                     string attachment = message.Substring(message.IndexOf("attachment; filename=" + name, StringComparison.OrdinalIgnoreCase));
-                    attachment = string.Concat(attachment.Split(new[] { "\r\n" }, StringSplitOptions.None).SkipWhile(l => l.Length > 0).Skip(1).TakeWhile(l => l.Length > 0));
+                    attachment = string.Concat(attachment.Split(new[] { Environment.NewLine }, StringSplitOptions.None).SkipWhile(l => l.Length > 0).Skip(1).TakeWhile(l => l.Length > 0));
                     Assert.Contains("send-log marker", Encoding.UTF8.GetString(Convert.FromBase64String(attachment)));
                 }
                 finally

@@ -163,7 +163,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // The return value is ignored. If the call fails or the path does not exist, the
             // builder stays empty and an empty string is returned. Without Kernel32 (Mono on
             // Unix) there are no short names, and the long name is used.
-            try { GetShortPathName(longName, s, iSize); } catch (DllNotFoundException) { return longName; }
+            try { GetShortPathName(longName, s, iSize); } catch (TypeLoadException) { return longName; }
             return s.ToString();
         }
 

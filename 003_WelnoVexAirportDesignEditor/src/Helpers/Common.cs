@@ -14,11 +14,13 @@ namespace WelnoVex.AirportDesignEditor
             return fields[Math.Max(0, Math.Min(n, fields.Length) - 1)];
         }
 
-        /// <summary>The colour with the transparency given in percent (0 opaque, 100 invisible).</summary>
+        /// <summary>
+        /// The colour with the transparency given as its alpha (0 invisible, 255 opaque), as the
+        /// shapes keep it: a surface's colour alpha, or 255 for an opaque ground polygon.
+        /// </summary>
         public static Color UpdateTransparency(this Color color, int transparency)
         {
-            int percent = Math.Max(0, Math.Min(100, transparency));
-            return Color.FromArgb(255 * (100 - percent) / 100, color);
+            return Color.FromArgb(Math.Max(0, Math.Min(255, transparency)), color);
         }
     }
 }

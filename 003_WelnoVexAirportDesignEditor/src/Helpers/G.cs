@@ -58,6 +58,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // Nudge steps run from 0.01 to 10; with the meter units the comment below gives, that
             // is 10 mm to 10 m.
             NudgeFactorList = new List<double> { 0.01, 0.1, 0.5, 1, 2.5, 5, 10 };
+            LibraryObjectDrawProperties = new LibraryObjectDrawProperties();
             ParkingDrawProperties = new ParkingDrawProperties();
             ReferenceOffset = new PointF();
             ReferencePoint = new FSPoint();

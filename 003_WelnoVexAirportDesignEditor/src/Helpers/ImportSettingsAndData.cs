@@ -145,7 +145,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 			record.SetupCheckbox(this.importParkingSpecs);
 			this.pathDictionary.Add(record.FriendlyName, record);
 			
-			record = new PathRecord(this.sourceVersionFolder, this.destinationVersionFolder, "taxilinkDefaults.dat", false, "Taxilink Defaults");
+			record = new PathRecord(this.sourceVersionFolder, this.destinationVersionFolder, "taxiLinkDefaults.dat", false, "Taxilink Defaults");
 			record.SetupCheckbox(this.importTaxiLinkDefaults);
 			this.pathDictionary.Add(record.FriendlyName, record);
 
@@ -184,7 +184,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 		}
 		
 		private void SetupThumbnailOptions() {
-			sourceSettingsPath = Path.Combine(sourceVersionFolder, "settings.ini");
+			sourceSettingsPath = Path.Combine(sourceVersionFolder, "Settings.ini");
 
 			if (!File.Exists(sourceSettingsPath)) {
 				this.importThumbnailFolder.Checked = false;

@@ -1,5 +1,7 @@
 using ASToFra.ObjectModel3D;
 using ASToFra.ObjectReader;
+using WelnoVex.Flightsim.Enumerations;
+using WelnoVex.Flightsim.Scenery.SceneryFile;
 
 namespace WelnoVex.AirportDesignEditor.Helpers
 {
@@ -7,9 +9,13 @@ namespace WelnoVex.AirportDesignEditor.Helpers
     {
         static public void ReadWriteOldBglFiles(string source, string destination)
         {
-            // The scenery is only read from source. Destination is not used here.
+            // The FS9 reader gives the file's section directory; the model's reader turns the
+            // records into objects, and the project goes to destination.
             BGL9Reader reader = new BGL9Reader();
             Scenery scenery = reader.Read(source);
+            var file = new SceneryFile(source, FileType.Bgl);
+            file.Decompile(DecompileType.Full);
+            file.Save(destination);
         }
     }
 }

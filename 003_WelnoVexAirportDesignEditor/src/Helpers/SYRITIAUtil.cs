@@ -2052,6 +2052,23 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// <param name="newReferencePoint">The new reference point.</param>
         public static void MoveAirport(Airport pAirport, FSPoint newReferencePoint)
         {
+            // Each placed object keeps its east and north offset in metres from the reference point.
+            FSPoint oldReferencePoint = new FSPoint(pAirport.Latitude, pAirport.Longitude);
+            foreach (SceneryBase item in placedItems(pAirport))
+                item.Position = FSCoordMath.IncrementCoordinatesByOffsetXY(newReferencePoint, new PointD {
+                    X = FSCoordMath.XOffsetBetweenTwoLongitudes(oldReferencePoint, item.Position, FSEnvironment.CoordMathMethod),
+                    Y = FSCoordMath.YOffsetBetweenTwoLatitudes(oldReferencePoint, item.Position, FSEnvironment.CoordMathMethod) }, FSEnvironment.CoordMathMethod);
+            pAirport.Position = new FSPoint(newReferencePoint.Latitude.Decimal, newReferencePoint.Longitude.Decimal);
+        }
+
+        /// <summary>The node's descendants that are placed on the earth (an unset position is 0, 0).</summary>
+        private static IEnumerable<SceneryBase> placedItems(SceneryBase node)
+        {
+            foreach (SceneryBase item in node.Items)
+            {
+                if (item.Position.Latitude.Decimal != 0 || item.Position.Longitude.Decimal != 0) yield return item;
+                foreach (SceneryBase child in placedItems(item)) yield return child;
+            }
         }
         /// <summary>
         /// Stocks the position by navaid key.
@@ -2503,6 +2520,12 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// <param name="rotationPoint"><para>The point about which the file should be rotated</para></param>
         public static void RotateAirport(SceneryFile pSceneryFile, double angle, FSPoint rotationPoint)
         {
+            // Positions turn clockwise about the point; headings turn with them, vertices have none.
+            foreach (SceneryBase item in placedItems(pSceneryFile))
+            {
+                item.Position = FSCoordMath.TerminalCoordinatesByBearingOffset(rotationPoint, item.Position, angle, FSEnvironment.CoordMathMethod);
+                if (!(item is Vertex)) item.Heading = FSMath.BoxBearing(item.Heading + angle);
+            }
         }
         /// <summary>
         /// Determines whether [has ils] [the specified airport].
@@ -3071,7 +3094,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         {
             SDELog.LogMethod("SYRITIAUtil", "GetLibraryObjectImage", LogLevel.Diagnostic);
             string imagePath = GetLibraryObjectImagePath(guid);
-            return imagePath != string.Empty ? (Bitmap)Image.FromFile(imagePath) : (Bitmap)Image.FromFile(Application.StartupPath + "\\na.bmp");
+            return imagePath != string.Empty ? (Bitmap)Image.FromFile(imagePath) : (Bitmap)Image.FromFile(Path.Combine(Application.StartupPath, "na.bmp"));
         }
         /// <summary>
         /// Creates a string object using the path stored in the index.
@@ -3383,11 +3406,11 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// <summary>
         /// The SYRITIA object list item.
         /// </summary>
-        private static Dictionary<Guid, FSLibraryObjectRecord> syritiaObjectList = new Dictionary<Guid, FSLibraryObjectRecord>();
+        private static Dictionary<Guid, FSLibraryObjectRecord> syritiaObjectList = G.SyritiaObjectDictionary;
         /// <summary>
         /// The stock library list item.
         /// </summary>
-        private static Dictionary<Guid, FSLibraryObjectRecord> stockObjectList = new Dictionary<Guid, FSLibraryObjectRecord>();
+        private static Dictionary<Guid, FSLibraryObjectRecord> stockObjectList = FSGlobal.StockObjectList;
 
         /// <summary>
         /// The thumbnail index.

@@ -22,6 +22,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         public static void Run()
         {
             Directory.CreateDirectory(FSEnvironment.VersionFolder);
+            Directory.CreateDirectory(Path.Combine(FSEnvironment.VersionFolder, "Thumbs"));
             G.Settings = new Ini(Path.Combine(FSEnvironment.VersionFolder, "Settings.ini"));
             SYRITIAEnvironment.GlobalSettings = new Ini(Path.Combine(Application.StartupPath, "Settings.ini"));
             G.MruFileListPath = Path.Combine(FSEnvironment.VersionFolder, "mru.txt");

@@ -92,7 +92,7 @@ namespace WelnoVex.AirportDesignEditor.Listers
 
             for (var i = max - 1; i >= 0; i--)
             {
-                if (FSEnvironment.CurrentAirport.Items[i].Type == SceneryObjectType.RunwayRecord)
+                if (FSEnvironment.CurrentAirport.Items[i].Type == SceneryObjectType.Runway)
                 {
                     FSEnvironment.CurrentAirport.Items.RemoveAt(i);
                 }
@@ -177,7 +177,7 @@ namespace WelnoVex.AirportDesignEditor.Listers
                     // is marked dirty directly.
                     G.ProjectIsDirty = true;
                     // The list is rebuilt so it shows the new indices.
-                    objectList1.BuildList();
+                    DisplayList(selectedListType);
 
                     Cursor = Cursors.Default;
 

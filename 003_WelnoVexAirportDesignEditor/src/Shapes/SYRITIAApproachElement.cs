@@ -43,6 +43,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         public SYRITIAApproachElement(SceneryBase approachElement, FSPoint startPosition)
         {
             sceneryObject = approachElement;
+            approachElement.Tag = this;
             start = startPosition;
             drawn = false;
             IsDraggable = false;

@@ -127,6 +127,8 @@ namespace WelnoVex.AirportDesignEditor.UserControls
             }
 
             G.CurrentProjectSettings.CompileAirport = true;
+            G.ProjectIsDirty = true;
+            if (syritiaLeg != null) syritiaLeg.Draw(Enumerations.DrawType.Normal);
 
             base.OnPropertyChanged(e);
         }

@@ -13,6 +13,7 @@ using WelnoVex.Flightsim.Scenery.SceneryFile;
 using WelnoVex.Flightsim.Enumerations;
 using AirportRecord = WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 using AMS.Profile;
+using WelnoVex.AirportDesignEditor;
 
 namespace ExtendedCompile
 {

@@ -7,6 +7,7 @@ using WelnoVex.Flightsim.Helpers;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
 using WelnoVex.Flightsim.Types;
 using WelnoVex.General.Messaging;
+using WelnoVex.General.Progress;
 
 namespace WelnoVex.Flightsim.Scenery.Scanners
 {
@@ -33,7 +34,8 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
     /// Scans the scenery areas that scenery.cfg (FSEnvironment.SceneryConfigPath) lists for the
     /// BGL files (and the ones disabled as .adedis) that hold an airport, or scenery objects near
     /// the open airport, and lists them by priority: the highest layer first. An area's Local
-    /// folder is taken relative to the folder of scenery.cfg; an area under "Scenery\" is stock.
+    /// folder is taken relative to the folder of scenery.cfg; an area under "Scenery\" is stock, and
+    /// Scenery\World is the pre-load area. Progress goes to ProgressController, one step an area.
     /// </summary>
     public class SceneryInformationController
     {
@@ -60,11 +62,16 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
             var messages = new MessageService();
             var root = Path.GetDirectoryName(Path.GetFullPath(config));
             var near = args.ScanType != SceneryScanType.AirportWithIdent ? FSEnvironment.CurrentAirport : null;
-            foreach (var area in ReadAreas(config))
+            var areas = ReadAreas(config).ToList();
+            ProgressController.Report(ProgressStatus.Start, areas.Count);
+            for (int i = 0; i < areas.Count; i++)
             {
+                var area = areas[i];
+                ProgressController.Report(ProgressStatus.Update, i + 1);
                 var local = area.Local.Replace('\\', Path.DirectorySeparatorChar);
+                var isPreLoad = area.Local.TrimEnd('\\').Equals("Scenery\\World", StringComparison.OrdinalIgnoreCase);
                 var isStock = area.Local.StartsWith("Scenery\\", StringComparison.OrdinalIgnoreCase);
-                if ((isStock && !args.IncludeStockFolders) || (!area.Active && !args.IncludeInActiveSceneryAreas)) continue;
+                if ((isPreLoad ? !args.IncludePreLoadFiles : isStock && !args.IncludeStockFolders) || (!area.Active && !args.IncludeInActiveSceneryAreas)) continue;
                 var folder = Path.Combine(Path.IsPathRooted(local) ? local : Path.Combine(root, local), "scenery");
                 if (!Directory.Exists(folder))
                 {
@@ -90,6 +97,7 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
                     }
                 }
             }
+            ProgressController.Report(ProgressStatus.End, areas.Count);
             matchingFiles.Sort((a, b) => b.Layer != a.Layer ? b.Layer.CompareTo(a.Layer) : string.CompareOrdinal(a.FullPath, b.FullPath));
             return messages;
         }
@@ -160,7 +168,7 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
             }
         }
 
-        /// <summary>The ICAO idents of the airport records (the packed ident at 0x28, shifted by 5).</summary>
+        /// <summary>The ICAO idents of the airport records, as Airport.Decompile reads them.</summary>
         public List<string> AirportIdents()
         {
             var idents = new List<string>();
@@ -168,8 +176,10 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
                 for (int at = block.Key; at + 0x2C <= Math.Min(bytes.Length, block.Key + block.Value);)
                 {
                     int size = BitConverter.ToInt32(bytes, at + 2);
-                    idents.Add(BglRecord.Ident(BitConverter.ToUInt32(bytes, at + 0x28) >> 5));
-                    if (size <= 0) break;
+                    if (size < 0x2C || at + size > bytes.Length) break;
+                    var airport = new Airport();
+                    airport.Decompile(bytes.Get(at, size));
+                    idents.Add(airport.ICAO);
                     at += size;
                 }
             return idents;

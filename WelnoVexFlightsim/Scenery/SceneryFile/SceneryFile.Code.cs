@@ -49,7 +49,8 @@ namespace WelnoVex.Flightsim.Scenery.SceneryFile
             start.UseShellExecute = false;
             start.RedirectStandardOutput = start.RedirectStandardError = true;
             start.CreateNoWindow = true;
-            start.WorkingDirectory = outDir;
+            // Mono maps a file's backslashes (MONO_IOMAP), not those of a process's folder.
+            start.WorkingDirectory = outDir.Replace('\\', Path.DirectorySeparatorChar);
             using (var process = Process.Start(start))
             {
                 var printed = process.StandardOutput.ReadToEndAsync();

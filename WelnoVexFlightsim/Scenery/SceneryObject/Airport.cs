@@ -46,7 +46,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         public string RegionID { get; set; } = string.Empty;
 
-        /// <summary>Reads the airport record: position at 0x0C, magnetic variation at 0x24, ICAO and region at 0x28 and 0x2C, the name and runway (0x04) sub-records after the 0x38-byte header.</summary>
+        /// <summary>Reads the airport record: position at 0x0C, magnetic variation at 0x24, ICAO and region at 0x28 and 0x2C, the name, runway (0x04) and delete (0x33) sub-records after the 0x38-byte header.</summary>
         public override void Decompile(byte[] bytes)
         {
             BglRecord.Place(this, bytes, 0x0C);
@@ -56,10 +56,11 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             Name = BglRecord.Name(bytes, 0x38) ?? string.Empty;
             for (int at = 0x38; at + 6 <= bytes.Length && BitConverter.ToInt32(bytes, at + 2) >= 6; at += BitConverter.ToInt32(bytes, at + 2))
             {
-                if (BitConverter.ToInt16(bytes, at) != 0x04) continue;
-                var runway = new AirportRecord.Runway { Parent = this };
-                runway.Decompile(bytes.Skip(at).Take(BitConverter.ToInt32(bytes, at + 2)).ToArray());
-                Items.Add(runway);
+                int id = BitConverter.ToInt16(bytes, at);
+                if (id != 0x04 && id != 0x33) continue;
+                SceneryBase child = id == 0x04 ? (SceneryBase)new AirportRecord.Runway { Parent = this } : new AirportRecord.AirportDelete { Parent = this };
+                child.Decompile(bytes.Skip(at).Take(BitConverter.ToInt32(bytes, at + 2)).ToArray());
+                Items.Add(child);
             }
         }
 
@@ -81,10 +82,10 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             set { Position.Longitude.Decimal = value; }
         }
 
-        /// <summary>The airport's delete record, or null when it has none (appended with AirportDelete).</summary>
+        /// <summary>The airport's delete record; one that deletes nothing when it has none.</summary>
         public AirportRecord.AirportDelete DeleteAirport
         {
-            get { return Items.OfType<AirportRecord.AirportDelete>().FirstOrDefault(); }
+            get { return Items.OfType<AirportRecord.AirportDelete>().FirstOrDefault() ?? new AirportRecord.AirportDelete(); }
         }
     }
 }

@@ -82,7 +82,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             var fuel = services.GetType().GetProperties().Where(p => p.PropertyType == typeof(FuelAvailability))
                 .Select(p => new { Type = p.Name.StartsWith("AV") ? p.Name.Substring(2).TrimStart('0') : p.Name, Value = (FuelAvailability)p.GetValue(services) })
                 .Where(f => f.Value != FuelAvailability.UNKNOWN);
-            return fuel.Select(f => E("Fuel", "type", f.Type, "availability", f.Value.ToString())).ToList() is var list && list.Count > 0 ? E("Services", list) : null;
+            return fuel.Select(f => E("Fuel", "type", f.Type, "availability", f.Value)).ToList() is var list && list.Count > 0 ? E("Services", list) : null;
         }
 
         public static string Fix(FixType t)
@@ -165,7 +165,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
             if (VorType == VorType.NAV || Parent is Runway)
                 return new[] { X.E("Ils", X.Place(this), "heading", Heading, "frequency", Frequency, "end", End(), "range", Range > 0 ? X.M(Range) : null,
                     "magvar", MagVar, "ident", Ident, "width", Width, "name", VorName, "backCourse", Backcourse, Glideslope?.ToXml(), dme) };
-            return new[] { X.E("Vor", X.Place(this), "type", VorType.ToString(), "frequency", Frequency, "range", Range > 0 ? X.M(Range) : null,
+            return new[] { X.E("Vor", X.Place(this), "type", VorType, "frequency", Frequency, "range", Range > 0 ? X.M(Range) : null,
                 "magvar", MagVar, "region", RegionID, "ident", Ident, "name", VorName, "dme", DmePresent, "dmeOnly", DmeOnly, "nav", !DmeOnly, dme) };
         }
 
@@ -196,7 +196,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Ndb", X.Place(this), "type", NdbType.ToString(), "frequency", Frequency, "range", Range > 0 ? X.M(Range) : null,
+            return new[] { X.E("Ndb", X.Place(this), "type", NdbType, "frequency", Frequency, "range", Range > 0 ? X.M(Range) : null,
                 "magvar", MagVar, "region", Region, "ident", Ident, "name", NdbName) };
         }
     }
@@ -214,7 +214,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Marker", X.Place(this), "type", MarkerType.ToString(), "heading", Heading, "region", Region, "ident", Ident) };
+            return new[] { X.E("Marker", X.Place(this), "type", MarkerType, "heading", Heading, "region", Region, "ident", Ident) };
         }
     }
 
@@ -222,7 +222,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Waypoint", X.Place(this, false), "waypointType", WaypointType.ToString(), "magvar", MagVar,
+            return new[] { X.E("Waypoint", X.Place(this, false), "waypointType", WaypointType, "magvar", MagVar,
                 "waypointRegion", Region, "waypointIdent", WaypointIdent) };
         }
     }
@@ -270,7 +270,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Beacon", "type", Beacon_Type.ToString(), "baseType", BeaconBase_Type.ToString()) };
+            return new[] { X.E("Beacon", "type", Beacon_Type, "baseType", BeaconBase_Type) };
         }
     }
 
@@ -300,19 +300,19 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
             return new[] { X.E("Runway", X.Place(this), "surface", X.Surface(RunwaySurface), "heading", Heading, "length", X.M(Length), "width", X.M(Width),
                 "number", X.Number(PrimaryRunwayNumber), "designator", X.Designator(PrimaryRunwayDesignator),
                 "patternAltitude", X.M(PatternAltitude), "primaryTakeoff", PrimaryTakeoff != YesNo.NO, "primaryLanding", PrimaryLanding != YesNo.NO,
-                "primaryPattern", PrimaryPattern.ToString(), "secondaryTakeoff", SecondaryTakeoff != YesNo.NO, "secondaryLanding", SecondaryLanding != YesNo.NO,
-                "secondaryPattern", SecondaryPattern.ToString(), "primaryMarkingBias", X.M(PrimaryMarkingBias), "secondaryMarkingBias", X.M(SecondaryMarkingBias),
+                "primaryPattern", PrimaryPattern, "secondaryTakeoff", SecondaryTakeoff != YesNo.NO, "secondaryLanding", SecondaryLanding != YesNo.NO,
+                "secondaryPattern", SecondaryPattern, "primaryMarkingBias", X.M(PrimaryMarkingBias), "secondaryMarkingBias", X.M(SecondaryMarkingBias),
                 X.E("Markings", "alternateThreshold", m.AlternateThreshold, "alternateTouchdown", m.AlternateTouchdown, "alternateFixedDistance", m.AlternateFixedDistance,
                     "alternatePrecision", m.AlternatePrecision, "leadingZeroIdent", m.LeadingZeroIdent, "noThresholdEndArrows", m.NoThresholdEndArrows,
                     "edges", m.Edges, "threshold", m.Threshold, "fixedDistance", m.FixedDistance, "touchdown", m.Touchdown, "dashes", m.Dashes, "ident", m.Ident,
                     "precision", m.Precision, "edgePavement", m.EdgePavement, "singleEnd", m.SingleEnd, "primaryClosed", m.PrimaryClosed,
                     "secondaryClosed", m.SecondaryClosed, "primaryStol", m.PrimaryStol, "secondaryStol", m.SecondaryStol),
-                X.E("Lights", "center", Lighting.CenterLights.ToString(), "edge", Lighting.EdgeLights.ToString(), "centerRed", Lighting.CenterRed),
+                X.E("Lights", "center", Lighting.CenterLights, "edge", Lighting.EdgeLights, "centerRed", Lighting.CenterRed),
                 Extension("OffsetThreshold", PrimaryOffsetThreshold, SecondaryOffsetThreshold),
                 Extension("BlastPad", PrimaryExtension, SecondaryExtension, RunwayExtensionType.Blastpad),
                 Extension("Overrun", PrimaryExtension, SecondaryExtension, RunwayExtensionType.Overrun),
-                new[] { PrimaryApproachLights, SecondaryApproachLights }.Where(a => a.Active).Select(a => X.E("ApproachLights", "end", a.End.ToString(),
-                    "system", a.LightType == ApproachLightType.NoApproachAssistance ? "NONE" : a.LightType.ToString(), "strobes", a.StrobeCount,
+                new[] { PrimaryApproachLights, SecondaryApproachLights }.Where(a => a.Active).Select(a => X.E("ApproachLights", "end", a.End,
+                    "system", a.LightType == ApproachLightType.NoApproachAssistance ? "NONE" : a.LightType, "strobes", a.StrobeCount,
                     "reil", a.REIL, "touchdown", a.Touchdown, "endLights", a.EndLights)),
                 Vasi("PRIMARY", "LEFT", PrimaryLeftVasi), Vasi("PRIMARY", "RIGHT", PrimaryRightVasi),
                 Vasi("SECONDARY", "LEFT", SecondaryLeftVasi), Vasi("SECONDARY", "RIGHT", SecondaryRightVasi),
@@ -322,13 +322,13 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         private static IEnumerable<XElement> Extension(string name, RunwayExtension primary, RunwayExtension secondary, RunwayExtensionType? type = null)
         {
             return new[] { primary, secondary }.Where(x => x.Active && x.Length > 0 && (type == null || x.ExtensionType == type))
-                .Select(x => X.E(name, "end", x.End.ToString(), "length", X.M(x.Length)));
+                .Select(x => X.E(name, "end", x.End, "length", X.M(x.Length)));
         }
 
         private static XElement Vasi(string end, string side, Vasi v)
         {
             return v == null || !v.Active || v.VasiType == VasiType.None ? null
-                : X.E("Vasi", "end", end, "type", v.VasiType.ToString().Replace("_", ""), "side", side, "biasX", X.M(v.BiasX),
+                : X.E("Vasi", "end", end, "type", v.VasiType.ToString().Replace("_", "").ToUpperInvariant(), "side", side, "biasX", X.M(v.BiasX),
                       "biasZ", X.M(v.BiasZ), "spacing", X.M(v.Spacing), "pitch", v.Pitch);
         }
     }
@@ -337,7 +337,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Start", "type", StartType.ToString(), X.Place(this), "heading", Heading,
+            return new[] { X.E("Start", "type", StartType, X.Place(this), "heading", Heading,
                 "number", X.Number(RunwayNumber), "designator", X.Designator(RunwayDesignator)) };
         }
     }
@@ -346,7 +346,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Com", "frequency", Frequency, "type", ComType.ToString(), "name", ComName) };
+            return new[] { X.E("Com", "frequency", Frequency, "type", ComType, "name", ComName) };
         }
     }
 
@@ -375,7 +375,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         protected override IEnumerable<XElement> XmlElements()
         {
             return new[] { X.E("Helipad", X.Place(this), "surface", X.Surface(Surface), "heading", Heading, "length", X.M(Length), "width", X.M(Width),
-                "type", HelipadType == HelipadType.Normal ? "H" : HelipadType == HelipadType.ClosedOffshore ? "CIRCLE" : HelipadType.ToString(),
+                "type", HelipadType == HelipadType.Normal ? "H" : HelipadType == HelipadType.ClosedOffshore ? "CIRCLE" : HelipadType,
                 "closed", Closed, "transparent", Transparent) };
         }
     }
@@ -441,7 +441,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Jetway", "gateName", GateName.ToString(), "parkingNumber", ParkingNumber,
+            return new[] { X.E("Jetway", "gateName", GateName, "parkingNumber", ParkingNumber,
                 X.E("SceneryObject", X.Place(this), "altitudeIsAgl", IsAGL, "pitch", Pitch, "bank", Bank, "heading", Heading,
                     X.E("LibraryObject", "name", GUID.ToString("B").ToUpperInvariant(), "scale", Scale))) };
         }
@@ -453,7 +453,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         {
             string type = PointType == TaxiwayPointType.HoldShort ? "HOLD_SHORT" : PointType == TaxiwayPointType.ILS ? "ILS_HOLD_SHORT"
                 : PointType == TaxiwayPointType.HdShrtNotDrwn ? "HOLD_SHORT_NO_DRAW" : PointType == TaxiwayPointType.ILSNotDrawn ? "ILS_HOLD_SHORT_NO_DRAW" : "NORMAL";
-            return new[] { X.E("TaxiwayPoint", "index", Index, "type", type, "orientation", Orientation.ToString(), X.Place(this, false)) };
+            return new[] { X.E("TaxiwayPoint", "index", Index, "type", type, "orientation", Orientation, X.Place(this, false)) };
         }
     }
 
@@ -462,8 +462,8 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         protected override IEnumerable<XElement> XmlElements()
         {
             return new[] { X.E("TaxiwayParking", "index", Index, X.Place(this, false), "heading", Heading, "radius", X.M(Radius),
-                "type", ParkingType.ToString(), "name", ParkingName.ToString(), "number", Number,
-                "airlineCodes", AirlineCodes.Length > 0 ? AirlineCodes : null, "pushBack", Pushback.ToString(),
+                "type", ParkingType, "name", ParkingName, "number", Number,
+                "airlineCodes", AirlineCodes.Length > 0 ? AirlineCodes : null, "pushBack", Pushback,
                 "teeOffset1", TeeOffset1, "teeOffset2", TeeOffset2, "teeOffset3", TeeOffset3, "teeOffset4", TeeOffset4) };
         }
     }
@@ -481,10 +481,10 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         protected override IEnumerable<XElement> XmlElements()
         {
             bool runway = PathType == TaxiPathType.Runway;
-            return new[] { X.E("TaxiwayPath", "type", PathType.ToString(), "start", PathStart, "end", PathEnd, "width", X.M(Width),
+            return new[] { X.E("TaxiwayPath", "type", PathType, "start", PathStart, "end", PathEnd, "width", X.M(Width),
                 "weightLimit", 0, "surface", X.Surface(Surface), "drawSurface", DrawSurface, "drawDetail", DrawDetail,
-                "centerLine", CenterLine, "centerLineLighted", CenterLineLighted, "leftEdge", LeftEdge.ToString(), "leftEdgeLighted", LeftEdgeLighted,
-                "rightEdge", RightEdge.ToString(), "rightEdgeLighted", RightEdgeLighted,
+                "centerLine", CenterLine, "centerLineLighted", CenterLineLighted, "leftEdge", LeftEdge == TaxiPathLine.None ? "NONE" : "SOLID", "leftEdgeLighted", LeftEdgeLighted,
+                "rightEdge", RightEdge == TaxiPathLine.None ? "NONE" : "SOLID", "rightEdgeLighted", RightEdgeLighted,
                 "number", runway ? X.Number(RunwayNumber) : null, "designator", runway ? X.Designator(RunwayDesignator) : null,
                 "name", runway ? null : (object)TaxiNameIndex) };
         }
@@ -495,7 +495,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         protected override IEnumerable<XElement> XmlElements()
         {
             return new[] { X.E("TaxiwaySign", X.Place(this, false), "heading", Heading, "label", Label,
-                "size", "SIZE" + Size.ToString().Substring(1), "justification", Justification.ToString()) };
+                "size", "SIZE" + Size.ToString().Substring(1), "justification", Justification) };
         }
     }
 
@@ -504,7 +504,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
         protected override IEnumerable<XElement> XmlElements()
         {
             var legs = Items.OfType<Leg>().ToList();
-            return new[] { X.E("Approach", "type", ApproachType.ToString(), "runway", X.Number(RunwayNumber), "designator", X.Designator(RunwayDesignator),
+            return new[] { X.E("Approach", "type", ApproachType, "runway", X.Number(RunwayNumber), "designator", X.Designator(RunwayDesignator),
                 "suffix", Suffix.Length > 0 ? Suffix : null, "gpsOverlay", GpsOverlay, "fixType", X.Fix(FixType), "fixRegion", Region, "fixIdent", FixIdent,
                 "altitude", X.M(ApproachAltitude), "heading", Heading, "missedAltitude", X.M(MissedAltitude),
                 Items.OfType<Transition>().SelectMany(t => t.ToXml()),
@@ -528,12 +528,12 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     {
         protected override IEnumerable<XElement> XmlElements()
         {
-            return new[] { X.E("Leg", "type", LegType.ToString(), "fixType", X.Fix(FixType), "fixRegion", Region, "fixIdent", FixIdent,
-                "flyOver", FlyOver, "turnDirection", TurnDirection.ToString(), "recommendedType", X.Fix(RecommendedType),
+            return new[] { X.E("Leg", "type", LegType, "fixType", X.Fix(FixType), "fixRegion", Region, "fixIdent", FixIdent,
+                "flyOver", FlyOver, "turnDirection", TurnDirection, "recommendedType", X.Fix(RecommendedType),
                 "recommendedRegion", RecommendedType == FixType.None ? null : RecommendedRegion, "recommendedIdent", RecommendedType == FixType.None ? null : RecommendedIdent,
                 "theta", Theta, "rho", X.M(Rho), CourseType == CourseType.True ? "trueCourse" : "magneticCourse", Course,
                 LegBasis == LegBasis.TIME ? "time" : "distance", LegBasis == LegBasis.TIME ? Time : Distance,
-                "altitudeDescriptor", AltitudeDescriptor == AltitudeDescriptor.None ? null : AltitudeDescriptor == AltitudeDescriptor.Plus ? "+" : AltitudeDescriptor == AltitudeDescriptor.Minus ? "-" : AltitudeDescriptor.ToString(),
+                "altitudeDescriptor", AltitudeDescriptor == AltitudeDescriptor.None ? null : AltitudeDescriptor == AltitudeDescriptor.Plus ? "+" : AltitudeDescriptor == AltitudeDescriptor.Minus ? "-" : AltitudeDescriptor,
                 "altitude1", X.M(Altitude1), "altitude2", X.M(Altitude2)) };
         }
     }
@@ -543,7 +543,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
         protected override IEnumerable<XElement> XmlElements()
         {
             var arc = Items.OfType<DMEArc>().FirstOrDefault();
-            return new[] { X.E("Transition", "transitionType", TransitionType.ToString(), "fixType", X.Fix(FixType), "fixRegion", Region, "fixIdent", FixIdent,
+            return new[] { X.E("Transition", "transitionType", TransitionType, "fixType", X.Fix(FixType), "fixRegion", Region, "fixIdent", FixIdent,
                 "altitude", X.M(Altitude),
                 arc != null ? X.E("DmeArc", "radial", arc.Radial, "distance", X.M(arc.Distance), "dmeRegion", arc.Region, "dmeIdent", arc.Ident) : null,
                 Approach.Legs("TransitionLegs", Items.OfType<Leg>().Where(l => !(l is DMEArc)))) };

@@ -169,14 +169,36 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         public bool ExcludeWindsocks { get; set; }
 
-        /// <summary>The object stands inside the rectangle and is of a kind it excludes.</summary>
+        /// <summary>
+        /// Reads an exclusion record (section 0x2E): after the WORD id and DWORD size, the west
+        /// longitude, north latitude, east longitude and south latitude (packed BGL form) at 0x06,
+        /// and a WORD of flags at 0x16, bit 0 up: all, beacons, effects, extrusion bridges, generic
+        /// buildings, library objects, taxiway signs, triggers, windsocks.
+        /// </summary>
+        public override void Decompile(byte[] bytes)
+        {
+            Types.FSPoint northWest = new Types.FSPoint(), southEast = new Types.FSPoint();
+            northWest.Longitude.Bgl = BitConverter.ToInt32(bytes, 0x06);
+            northWest.Latitude.Bgl = BitConverter.ToInt32(bytes, 0x0A);
+            southEast.Longitude.Bgl = BitConverter.ToInt32(bytes, 0x0E);
+            southEast.Latitude.Bgl = BitConverter.ToInt32(bytes, 0x12);
+            Position = new Types.FSPoint((northWest.Latitude.Decimal + southEast.Latitude.Decimal) / 2, (northWest.Longitude.Decimal + southEast.Longitude.Decimal) / 2);
+            ExcludeHeight = (northWest.Latitude.Decimal - southEast.Latitude.Decimal) * 111120.0;
+            ExcludeWidth = (southEast.Longitude.Decimal - northWest.Longitude.Decimal) * 111120.0 * Math.Cos(Position.Latitude.Radians);
+            int flags = BitConverter.ToUInt16(bytes, 0x16);
+            Func<int, bool> bit = n => (flags & (1 << n)) != 0;
+            ExcludeAll = bit(0); ExcludeBeacons = bit(1); ExcludeEffects = bit(2); ExcludeExtrusionBridges = bit(3); ExcludeGenericBuildings = bit(4);
+            ExcludeLibraryObjects = bit(5); ExcludeTaxiwaySigns = bit(6); ExcludeTriggers = bit(7); ExcludeWindsocks = bit(8);
+        }
+
+        /// <summary>The object stands inside the rectangle and is of a kind it excludes (all: any placed object, not airports or navaids).</summary>
         public bool Excludes(SceneryBase item)
         {
             var halfY = ExcludeHeight / 2 / 111120.0;
             var halfX = ExcludeWidth / 2 / (111120.0 * Math.Cos(Position.Latitude.Radians));
             if (Math.Abs(item.Position.Latitude.Decimal - Position.Latitude.Decimal) > halfY
                 || Math.Abs(item.Position.Longitude.Decimal - Position.Longitude.Decimal) > halfX) return false;
-            if (ExcludeAll) return true;
+            if (ExcludeAll) return item.GetType() == typeof(SceneryObject);
             var kinds = new HashSet<SceneryObjectType>(new[] { item.Type }.Concat(item.Items.Select(i => i.Type)));
             return (ExcludeBeacons && kinds.Contains(SceneryObjectType.Beacon))
                    || (ExcludeEffects && kinds.Contains(SceneryObjectType.Effect))

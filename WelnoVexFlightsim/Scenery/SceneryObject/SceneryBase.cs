@@ -118,16 +118,18 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         [NonSerialized] private Dictionary<string, FSPropertiesView> views;
 
-        /// <summary>Makes the named view: each readable property of the object with its value.</summary>
+        /// <summary>Makes the named view, or refills the one made before: each readable property of the object with its value.</summary>
         public void GenerateView(string viewName)
         {
-            var view = new FSPropertiesView { SceneryObject = this };
+            views = views ?? new Dictionary<string, FSPropertiesView>();
+            FSPropertiesView view;
+            bool refill = views.TryGetValue(viewName, out view);
+            if (!refill) views[viewName] = view = new FSPropertiesView { SceneryObject = this };
             foreach (var p in GetType().GetProperties().Where(p => p.CanRead && p.GetIndexParameters().Length == 0))
             {
-                view.Properties.Add(new PropertyBagLib.PropertySpec(p.Name, p.PropertyType));
+                if (!refill) view.Properties.Add(new PropertyBagLib.PropertySpec(p.Name, p.PropertyType));
                 view[p.Name] = p.GetValue(this);
             }
-            (views = views ?? new Dictionary<string, FSPropertiesView>())[viewName] = view;
         }
 
         /// <summary>The view GenerateView made under viewName, made now if there is none.</summary>

@@ -18,8 +18,11 @@ namespace Kjs.AppLife.Update.Controller
         public bool UseHostAssemblyVersion { get; set; }
     }
 
-    public class UpdateNotifyIconDisplay : Component
+    public class UpdateNotifyIconDisplay : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
+
         public UpdateNotifyIconDisplay(IContainer container) { if (container != null) container.Add(this); }
 
         public string ApplicationName { get; set; }

@@ -253,8 +253,11 @@ namespace UMD.HCIL.Piccolo.Nodes
 
         public PImage() { }
 
-        /// <summary>Loads the image file; a missing or unreadable file throws as Image.FromFile does.</summary>
-        public PImage(string fileName) : this(Image.FromFile(fileName)) { }
+        /// <summary>
+        /// Loads the image file; a missing or unreadable file throws as Image.FromFile does. It is
+        /// read through a stream, so that the editor's backslash paths are mapped as other files are.
+        /// </summary>
+        public PImage(string fileName) : this(Image.FromStream(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(fileName)))) { }
 
         public PImage(Image image)
         {

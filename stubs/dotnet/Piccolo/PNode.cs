@@ -209,7 +209,7 @@ namespace UMD.HCIL.Piccolo
         /// <summary>The rectangle that holds the given rectangle once it is transformed.</summary>
         internal static RectangleF transform(Matrix m, RectangleF r)
         {
-            if (r.IsEmpty) return r;
+            if (r == RectangleF.Empty) return r;
             var pts = new[] { r.Location, new PointF(r.Right, r.Top), new PointF(r.Right, r.Bottom), new PointF(r.Left, r.Bottom) };
             m.TransformPoints(pts);
             float x0 = float.MaxValue, y0 = float.MaxValue, x1 = float.MinValue, y1 = float.MinValue;
@@ -253,8 +253,8 @@ namespace UMD.HCIL.Piccolo
             foreach (var child in children)
             {
                 var c = child.FullBounds;
-                if (c.IsEmpty) continue;
-                r = r.IsEmpty ? c : RectangleF.Union(r, c);
+                if (c == RectangleF.Empty) continue;
+                r = r == RectangleF.Empty ? c : RectangleF.Union(r, c);
             }
             return r;
         }
@@ -369,7 +369,7 @@ namespace UMD.HCIL.Piccolo
         /// <summary>Whether a point in local coordinates touches the node, within two pixels.</summary>
         internal virtual bool HitTest(PointF point, float pixel)
         {
-            if (bounds.IsEmpty) return false;
+            if (bounds == RectangleF.Empty) return false;
             var r = bounds;
             r.Inflate(2 * pixel, 2 * pixel);
             return r.Contains(point);

@@ -38,7 +38,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             // The reported plugin version follows this assembly's version rather than a fixed
             // string.
             this.Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString();
-            this.VersionsSupported = FSVersionsSupported.FSXCompatible;
+            this.VersionsSupported = FSVersionsSupported.FSX;
             this.HostVersion = "1.47.11";
             this.Silent = false;
             this.RequiresProKey = false;
@@ -104,9 +104,9 @@ namespace WelnoVex.AirportDesignEditor.Plugins
             extendedCompileForm.ShowDialog();
 
             ReturnArgs retVal = new ReturnArgs();
-            // Always reports NoChange, whatever the dialog did, so the host is not told that the
+            // Always reports NoAction, whatever the dialog did, so the host is not told that the
             // scenery file was modified.
-            retVal.ReturnCode = Result.NoChange;
+            retVal.ReturnCode = Result.NoAction;
             retVal.ReturnDescription = string.Empty; ;
 
             
