@@ -49,7 +49,7 @@ namespace WelnoVex.AirportDesignEditor
             { "Approach", p => newApproach(p) },
             { "Generic Building", p => placed(SceneryObjectType.GenericBuilding, p, new FlatRoofBuilding()) },
             { "Effect", p => placed(SceneryObjectType.Effect, p, new Effect { EffectName = "fx_beacon" }) },
-            { "Trigger", p => placed(SceneryObjectType.sceneTrigger, p, new Trigger { Items = { new FuelTrigger() } }) },
+            { "Trigger", p => placed(SceneryObjectType.Trigger, p, newTrigger()) },
             { "Comment", p => new Comment { Position = p, Text = "Comment" } },
             { "Helper Shape", p => new HelperShape { Position = p } },
             { "Position Marker", p => new PositionMarker { Position = p } },
@@ -78,7 +78,7 @@ namespace WelnoVex.AirportDesignEditor
             }
             var library = new ToolStripMenuItem("&Library Object");
             objects.DropDownItems.Add(library);
-            // The library objects loaded at start, stock models first.
+            // The library objects loaded at start: the editor's list, then the stock models.
             EventHandler fill = (s, e) =>
             {
                 library.DropDownItems.Clear();
@@ -92,7 +92,22 @@ namespace WelnoVex.AirportDesignEditor
             fill(null, EventArgs.Empty);
             library.DropDownOpening += fill;
             Canvas.AddInputEventListener(new AddInputHandler(this));
-            ProjectLoaded += (s, e) => startFenceHandler();
+            // The grid at G.GridSpacing, under the airport; drawn again for each project loaded.
+            var grid = new ToolStripMenuItem("&Grid") { CheckOnClick = true };
+            grid.CheckedChanged += (s, e) => showGrid(grid.Checked);
+            Menu("&View").DropDownItems.Add(grid);
+            ProjectLoaded += (s, e) =>
+            {
+                startFenceHandler();
+                showGrid(grid.Checked);
+            };
+        }
+
+        private static void showGrid(bool show)
+        {
+            if (G.Layers == null) return;
+            if (show) G.Grid.DrawGrid();
+            else G.Layers.RemoveShapeFromLayer(G.Grid);
         }
 
         private void startAdding(string kind)
@@ -137,13 +152,16 @@ namespace WelnoVex.AirportDesignEditor
         {
             string kind = currentKind();
             if (kind == null || FSEnvironment.CurrentAirport == null) return;
+            // While adding, a press selects nothing, so that the double click that ends a drawing
+            // does not open the properties of what lies under it.
+            G.Selection.ClearAll();
             FSPoint at = U.GetCurrentMouseCoordinates(e);
             G.Group = new StateGroup();
             if (kind == "Background Image...")
             {
                 GetPathArgs pick = DialogHelper.OpenFile("Background Image", G.DefaultProjectSettings.ProjectFolder, "Images|*.png;*.jpg;*.jpeg;*.bmp;*.gif");
                 if (pick.Result == DialogResult.OK) AddObject(NewBackgroundImage(pick.SelectedPath, at));
-                addKind = null;
+                doneAdding(kind);
             }
             else if (kind == "Taxiway")
             {
@@ -170,7 +188,7 @@ namespace WelnoVex.AirportDesignEditor
                 Func<FSPoint, SceneryBase> make = addLibraryObject;
                 if (make == null && PointKinds.ContainsKey(kind)) make = PointKinds[kind];
                 if (make != null) AddObject(make(at));
-                if (G.CurrentMode == ModeType.Pointer) addKind = null;
+                if (G.CurrentMode == ModeType.Pointer) doneAdding(kind);
             }
             finishAdd();
         }
@@ -182,8 +200,7 @@ namespace WelnoVex.AirportDesignEditor
             G.Group = new StateGroup();
             if (kind != "Taxiway" && DrawnKinds.ContainsKey(kind)) finishDrawing(kind);
             stopDrawing();
-            addKind = null;
-            G.CurrentMode = ModeType.Pointer;
+            doneAdding(kind);
             finishAdd();
         }
 
@@ -201,8 +218,14 @@ namespace WelnoVex.AirportDesignEditor
                 item.Parent.RemoveItem(item);
                 G.Group = new StateGroup();
             }
+            doneAdding(kind);
+        }
+
+        private void doneAdding(string kind)
+        {
             addKind = null;
             G.CurrentMode = ModeType.Pointer;
+            ShowStatus(kind.TrimEnd('.') + " added");
         }
 
         private void finishAdd()
@@ -255,12 +278,11 @@ namespace WelnoVex.AirportDesignEditor
             var jetway = item as Jetway;
             if (jetway != null)
             {
-                // A jetway serves the nearest parking spot, which lists it among its items.
+                // A jetway serves the nearest parking spot.
                 jetway.Parking = collection(airport, SceneryObjectType.TaxiwayParkingCollection).Items.OfType<TaxiwayParking>()
                     .OrderBy(p => FSMath.Distance(p.Position, item.Position)).FirstOrDefault();
                 if (jetway.Parking != null)
                 {
-                    jetway.Parking.Items.Add(jetway);
                     jetway.ParkingNumber = jetway.Parking.Number;
                     jetway.GateName = jetway.Parking.ParkingName;
                 }
@@ -288,9 +310,8 @@ namespace WelnoVex.AirportDesignEditor
                 case SceneryObjectType.TaxiwaySign: return collection(airport, SceneryObjectType.TaxiwaySignCollection);
                 case SceneryObjectType.ApronEdgeLights: return collection(airport, SceneryObjectType.ApronLightCollection);
                 case SceneryObjectType.Ils:
-                    // An ILS belongs to the runway it stands nearest to.
-                    return U.GetRunwayList(airport).Count == 0 ? (SceneryBase)airport
-                        : airport.Items.OfType<Runway>().OrderBy(r => FSMath.Distance(r.Position, item.Position)).First();
+                    // An ILS belongs to the runway whose end it stands nearest to.
+                    return airport.Items.OfType<Runway>().OrderBy(r => endDistance(r, item.Position)).FirstOrDefault() ?? (SceneryBase)airport;
                 case SceneryObjectType.Runway: case SceneryObjectType.Start: case SceneryObjectType.Helipad:
                 case SceneryObjectType.ControlTower: case SceneryObjectType.Windsock: case SceneryObjectType.Jetway:
                 case SceneryObjectType.Apron: case SceneryObjectType.Approach: case SceneryObjectType.Fence:
@@ -355,7 +376,8 @@ namespace WelnoVex.AirportDesignEditor
                 case "Guide":
                     if (points.Count < 2) return null;
                     var args = new NewGuideEventArgs { Location = points[0], Length = new FSDimension(mapDistance(points[0], points[1])), Heading = mapBearing(points[0], points[1]) };
-                    return new Guide { Position = args.Location, Length = args.Length.Meters, Heading = args.Heading };
+                    // The guide keeps its length in the units the editor shows.
+                    return new Guide { Position = args.Location, Length = args.Length.Value, Heading = args.Heading };
                 case "Apron": item = new Apron(); break;
                 case "Edge Lights": item = new EdgeLights(); break;
                 case "Custom Ground Polygon": item = new CustomGroundPoly(); break;
@@ -366,6 +388,14 @@ namespace WelnoVex.AirportDesignEditor
                 item.AddItem("Vertex").Position = new FSPoint(p.Latitude.Decimal, p.Longitude.Decimal);
             item.Centroid();
             return item;
+        }
+
+        /// <summary>Metres on the map from the point to the nearer end of the runway.</summary>
+        private static double endDistance(Runway runway, FSPoint at)
+        {
+            PointF c = CoordinateTransforms.CoordinatesToOffsetXY(runway, FSEnvironment.CoordMathMethod), p = CoordinateTransforms.CoordinatesToOffsetXY(at, FSEnvironment.CoordMathMethod);
+            double h = runway.Heading * Math.PI / 180, dx = Math.Sin(h) * runway.Length / 2, dy = -Math.Cos(h) * runway.Length / 2;
+            return Math.Min(Math.Sqrt(Math.Pow(p.X - c.X - dx, 2) + Math.Pow(p.Y - c.Y - dy, 2)), Math.Sqrt(Math.Pow(p.X - c.X + dx, 2) + Math.Pow(p.Y - c.Y + dy, 2)));
         }
 
         /// <summary>Metres between two points as the map places them.</summary>
@@ -388,6 +418,18 @@ namespace WelnoVex.AirportDesignEditor
             ils.Dme = new DME { Position = new FSPoint(at.Latitude.Decimal, at.Longitude.Decimal) };
             ils.Glideslope = new GlideSlope { Position = new FSPoint(at.Latitude.Decimal, at.Longitude.Decimal) };
             return ils;
+        }
+
+        /// <summary>A fuel trigger over a square of 60 feet about its place.</summary>
+        private static Trigger newTrigger()
+        {
+            var fuel = new FuelTrigger();
+            foreach (var corner in new[] { new PointF(-30, -30), new PointF(30, -30), new PointF(30, 30), new PointF(-30, 30) })
+                fuel.Items.Add(new BiasVertex { BiasX = corner.X, BiasZ = corner.Y, Parent = fuel });
+            var trigger = new Trigger();
+            fuel.Parent = trigger;
+            trigger.Items.Add(fuel);
+            return trigger;
         }
 
         private static Approach newApproach(FSPoint at)

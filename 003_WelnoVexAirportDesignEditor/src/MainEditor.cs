@@ -96,7 +96,8 @@ namespace WelnoVex.AirportDesignEditor
                 var airport = new Airport { ICAO = dialog.Icao, AirportName = dialog.AirportName, Altitude = dialog.Altitude };
                 airport.Latitude = dialog.Latitude;
                 airport.Longitude = dialog.Longitude;
-                var file = new SceneryFile { ProjectName = dialog.Icao };
+                // An unsaved project is named "new" until Save names it after its file (005's ECUtil reads it so).
+                var file = new SceneryFile { ProjectName = "new" };
                 airport.Parent = file;
                 file.Items.Add(airport);
                 G.CurrentProjectSettings = ProjectSettings.Load(string.Empty, G.DefaultProjectSettings);
@@ -129,8 +130,9 @@ namespace WelnoVex.AirportDesignEditor
             string fileName = file.Filename;
             if (askForName || string.IsNullOrEmpty(fileName))
             {
+                string suggested = file.ProjectName == "new" && FSEnvironment.CurrentAirport != null ? FSEnvironment.CurrentAirport.ICAO : file.ProjectName;
                 GetPathArgs pick = DialogHelper.SaveFile("Save Project", G.CurrentProjectSettings.ProjectFolder,
-                    file.ProjectName + ".ad4", DialogHelper.ProjectFilter);
+                    suggested + ".ad4", DialogHelper.ProjectFilter);
                 if (pick.Result != DialogResult.OK) return false;
                 fileName = pick.SelectedPath;
             }

@@ -140,16 +140,16 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.ExclusionRectangle:
                         excRectCount++;
                         break;
-                    case SceneryObjectType.sceneGenericBuildingANC:
+                    case SceneryObjectType.GenericBuildingANC:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneTrigger:
+                    case SceneryObjectType.Trigger:
                         triggerCount++;
                         break;
-                    case SceneryObjectType.sceneGenericBuildingGROUND:
+                    case SceneryObjectType.GenericBuildingGROUND:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneGuideLine:
+                    case SceneryObjectType.GuideLine:
                         guideCount++;
                         break;
                     case SceneryObjectType.HelperShape:
@@ -170,7 +170,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.Model:
                         modelCount++;
                         break;
-                    case SceneryObjectType.sceneLibraryBuildingX:
+                    case SceneryObjectType.LibraryBuildingX:
                         gnbCount++;
                         break;
                     case SceneryObjectType.Dme:
@@ -179,28 +179,28 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.Vor:
                         navaidCount++;
                         break;
-                    case SceneryObjectType.sceneLibraryBuilding:
+                    case SceneryObjectType.LibraryBuilding:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.scenePositionMarker:
+                    case SceneryObjectType.PositionMarker:
                         posMarkerCount++;
                         break;
                     case SceneryObjectType.GenericBuilding:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneGenericBuildingX:
+                    case SceneryObjectType.GenericBuildingX:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneTerrainPoly:
+                    case SceneryObjectType.TerrainPoly:
                         terrainPolyCount++;
                         break;
-                    case SceneryObjectType.sceneTerrainVector:
+                    case SceneryObjectType.TerrainVector:
                         terrainVectorCount++;
                         break;
-                    case SceneryObjectType.sceneGenericBuildingGROUND2:
+                    case SceneryObjectType.GenericBuildingGROUND2:
                         gnbCount++;
                         break;
-                    case SceneryObjectType.sceneTrigger2:
+                    case SceneryObjectType.Trigger2:
                         triggerCount++;
                         break;
                     case SceneryObjectType.Tacan:
@@ -209,7 +209,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.Waypoint:
                         waypointCount++;
                         break;
-                    case SceneryObjectType.sceneTrigger3:
+                    case SceneryObjectType.Trigger3:
                         triggerCount++;
                         break;
                     case SceneryObjectType.Windsock:
@@ -285,7 +285,7 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     case SceneryObjectType.Start:
                         startCount++;
                         break;
-                    case SceneryObjectType.sceneStartNew:
+                    case SceneryObjectType.StartNew:
                         startCount++;
                         break;
                     // For taxi groups the value taken is the number of entries inside the group,

@@ -1,8 +1,7 @@
 namespace WelnoVex.Flightsim.Enumerations
 {
     /// <summary>
-    /// What a SceneryBase is (SceneryBase.Type). One name for each kind of object; the names
-    /// that begin with "scene" are kinds that only the statistics plug-in names.
+    /// What a SceneryBase is (SceneryBase.Type). One name for each kind of object.
     /// </summary>
     public enum SceneryObjectType
     {
@@ -112,19 +111,19 @@ namespace WelnoVex.Flightsim.Enumerations
         Windsock,
         WindsockAnimation,
         Wnb,
-        sceneGenericBuildingANC,
-        sceneGenericBuildingGROUND,
-        sceneGenericBuildingGROUND2,
-        sceneGenericBuildingX,
-        sceneGuideLine,
-        sceneLibraryBuilding,
-        sceneLibraryBuildingX,
-        scenePositionMarker,
-        sceneStartNew,
-        sceneTerrainPoly,
-        sceneTerrainVector,
-        sceneTrigger,
-        sceneTrigger2,
-        sceneTrigger3
+        GenericBuildingANC,
+        GenericBuildingGROUND,
+        GenericBuildingGROUND2,
+        GenericBuildingX,
+        GuideLine,
+        LibraryBuilding,
+        LibraryBuildingX,
+        PositionMarker,
+        StartNew,
+        TerrainPoly,
+        TerrainVector,
+        Trigger,
+        Trigger2,
+        Trigger3
     }
 }

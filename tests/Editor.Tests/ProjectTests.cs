@@ -49,7 +49,7 @@ namespace Editor.Tests
             Assert.Equal(47.4502, airport.Latitude, 6);
             Assert.Equal(-122.3088, airport.Longitude, 6);
             Assert.Equal(132.5, airport.Altitude, 6);
-            Assert.Equal("KTST", G.CurrentProjectSettings.ProjectName);
+            Assert.Equal("ktst", G.CurrentProjectSettings.ProjectName);
             Assert.Contains(file, G.MruList.Files);
         }
     }

@@ -117,7 +117,6 @@ namespace Objects.Tests
         [MemberData(nameof(PointKinds))]
         public void PointObjectIsPlacedByAClickUndoneAndSaved(string kind)
         {
-            if (kind == "Jetway") click(at(0, 0)); // nothing chosen: a click adds nothing
             var before = all(FSEnvironment.SceneryFile).ToList();
             if (kind == "Library Object")
             {
@@ -241,9 +240,13 @@ namespace Objects.Tests
             menu("Runway");
             click(at(-500, 0));
             click(at(500, 0));
+            // A second runway whose middle is nearer the ILS than the first one's, but not its ends.
+            menu("Runway");
+            click(at(150, 150));
+            click(at(450, 450));
             menu("ILS");
             click(at(600, 0));
-            Runway runway = airport.Items.OfType<Runway>().Single();
+            Runway runway = airport.Items.OfType<Runway>().First();
             Vor ils = runway.Items.OfType<Vor>().Single();
             Assert.Equal(SceneryObjectType.Ils, ils.Type);
             Assert.True(onMap(ils) && onMap(ils.Dme) && onMap(ils.Glideslope));
@@ -266,7 +269,7 @@ namespace Objects.Tests
             Assert.Empty(runway.Items.OfType<Vor>());
             Assert.False(onMap(dme) || onMap(ils.Glideslope));
             undo();
-            Vor read = reopen().Items.OfType<Airport>().Single().Items.OfType<Runway>().Single().Items.OfType<Vor>().Single();
+            Vor read = reopen().Items.OfType<Airport>().Single().Items.OfType<Runway>().First().Items.OfType<Vor>().Single();
             Assert.NotNull(read.Dme);
             Assert.NotNull(read.Glideslope);
             Assert.True(onMap(read.Glideslope));
@@ -312,7 +315,7 @@ namespace Objects.Tests
             click(at(0, 0));
             click(at(0, -200));
             Guide guide = FSEnvironment.SceneryFile.Items.OfType<Guide>().Single();
-            Assert.Equal(200, guide.Length, 0);
+            Assert.Equal(200, new FSDimension { Value = guide.Length }.Meters, 0);
             Assert.Equal(0, guide.Heading, 1);
 
             string picture = Path.Combine(Path.GetDirectoryName(file), "picture.png");
@@ -325,7 +328,7 @@ namespace Objects.Tests
             Assert.Equal(ShapeType.Image, shape(image).ShapeType);
             SceneryFile read = reopen();
             Assert.Equal(picture, read.Items.OfType<BackGroundImage>().Single().Filename);
-            Assert.Equal(200, read.Items.OfType<Guide>().Single().Length, 0);
+            Assert.Equal(guide.Length, read.Items.OfType<Guide>().Single().Length, 3);
         }
 
         [Fact]

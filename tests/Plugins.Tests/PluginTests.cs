@@ -112,7 +112,7 @@ namespace Plugins.Tests
 }}
 ", i, p)));
             CompilerResults result = new CSharpCodeProvider().CompileAssemblyFromSource(new CompilerParameters(new[] { "System.dll",
-                typeof(IPlugin).Assembly.Location, typeof(SceneryFile).Assembly.Location }, Path.Combine(folder, "DropIn.dll")), source);
+                typeof(IPlugin).Assembly.Location, typeof(SceneryFile).Assembly.Location }, Path.Combine(folder, Path.GetFileName(folder) + ".dll")), source);
             Assert.False(result.Errors.HasErrors, string.Join("\n", result.Errors.Cast<CompilerError>()));
             return folder;
         }
@@ -212,6 +212,8 @@ namespace Plugins.Tests
         {
             Project(true);
             main = new MainEditor();
+            // Opened as the user opens it, so that its objects have their shapes on the map.
+            main.OpenProject(Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kplg.ad4"));
             string folder = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "bgl");
             Directory.CreateDirectory(folder);
             var outputs = new List<string>();
@@ -219,7 +221,6 @@ namespace Plugins.Tests
             var closer = new Timer { Interval = 50 };
             closer.Tick += (s, e) =>
             {
-                Console.Error.WriteLine(string.Join(";", Application.OpenForms.Cast<Form>().Select(f => f.GetType().Name + ":" + f.Text + ":" + f.Visible)));
                 foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList())
                 {
                     if (form is CompilerOutput) { outputs.Add(All(form).OfType<RichTextBox>().First().Text); form.Close(); }
@@ -227,13 +228,13 @@ namespace Plugins.Tests
                     {
                         compiling = true;
                         ((ComboBox)form.Controls["splitOption"]).SelectedIndex = 3;
-                        ((Button)form.Controls["compile"]).PerformClick();
+                        form.BeginInvoke((Action)((Button)form.Controls["compile"]).PerformClick);
                     }
                     else if (!saving && All(form).OfType<Button>().Any(b => b.Text == "Save"))
                     {
                         saving = true;
                         All(form).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = Path.Combine(folder, "KPLG.bgl");
-                        All(form).OfType<Button>().First(b => b.Text == "Save").PerformClick();
+                        form.BeginInvoke((Action)All(form).OfType<Button>().First(b => b.Text == "Save").PerformClick);
                     }
                 }
             };

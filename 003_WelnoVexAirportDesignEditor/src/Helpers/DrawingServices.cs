@@ -105,7 +105,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				case SceneryObjectType.MissedLeg:
 				case SceneryObjectType.TRANSITIONLEG:
 				case SceneryObjectType.DmeArc:
-					// A leg is drawn from its fix; the approach's first fix where the leg names none.
+					// A leg is drawn from the end of the leg before it (legStart) to its own fix.
 					var element = new SYRITIAApproachElement(sceneryObject, legStart(sceneryObject));
 					sceneryObject.Tag = element;
 					G.Layers.AssignLayer(element);
@@ -126,7 +126,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				case SceneryObjectType.GenericBuilding:
 					if (sceneryObject is SceneryObject) new SYRITIAGenericBuilding((SceneryObject)sceneryObject);
 					break;
-				case SceneryObjectType.sceneTrigger:
+				case SceneryObjectType.Trigger:
 					if (sceneryObject is SceneryObject) new SYRITIATrigger((SceneryObject)sceneryObject);
 					break;
 				case SceneryObjectType.ShapePolygon:
@@ -138,13 +138,13 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				case SceneryObjectType.Label:
 					new SYRITIAComment((Comment)sceneryObject);
 					break;
-				case SceneryObjectType.sceneGuideLine:
+				case SceneryObjectType.GuideLine:
 					new SYRITIAGuide((Guide)sceneryObject);
 					break;
 				case SceneryObjectType.HelperShape:
 					new SYRITIAHelperShape((HelperShape)sceneryObject);
 					break;
-				case SceneryObjectType.scenePositionMarker:
+				case SceneryObjectType.PositionMarker:
 					new SYRITIAPositionMarker((PositionMarker)sceneryObject);
 					break;
 				case SceneryObjectType.CustomGroundPoly:
@@ -184,7 +184,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 			var approach = leg.Parent as AirportRecord.Approach ?? leg.Parent?.Parent as AirportRecord.Approach;
 			var airport = approach?.Parent as Airport;
 			if (airport == null) return new FSPoint();
-			return U.GetFixPosition(airport, (Leg)leg) ?? U.GetFixPosition(airport, approach) ?? new FSPoint();
+			// A leg starts at the fix of the leg before it in its list; the first at its own fix.
+			var previous = leg.Parent.Items.TakeWhile(l => l != leg).OfType<Leg>().LastOrDefault() ?? (Leg)leg;
+			return U.GetFixPosition(airport, previous);
 		}
 	}
 }

@@ -306,19 +306,19 @@ namespace ExtendedCompile
             {
                 switch (item.Type)
                 {
-                    case SceneryObjectType.TaxiwaySign:
+                    case SceneryObjectType.TaxiwaySignCollection:
                         OutputAirport.Items.Add(item);
                         break;
-                    case SceneryObjectType.TaxiwayName:
+                    case SceneryObjectType.TaxiNameCollection:
                         OutputAirport.Items.Add(item);
                         break;
-                    case SceneryObjectType.TaxiwayParking:
+                    case SceneryObjectType.TaxiwayParkingCollection:
                         OutputAirport.Items.Add(item);
                         break;
-                    case SceneryObjectType.TaxiwayPath:
+                    case SceneryObjectType.TaxiwayPathCollection:
                         OutputAirport.Items.Add(item);
                         break;
-                    case SceneryObjectType.TaxiwayPoint:
+                    case SceneryObjectType.TaxiwayPointCollection:
                         OutputAirport.Items.Add(item);
                         break;
                     case SceneryObjectType.TaxiwayPointOld:
@@ -388,15 +388,15 @@ namespace ExtendedCompile
                         break;
                     case SceneryObjectType.ApronLightCollection:
                         break;
-                    case SceneryObjectType.TaxiwayName:
+                    case SceneryObjectType.TaxiNameCollection:
                         break;
-                    case SceneryObjectType.TaxiwayParking:
+                    case SceneryObjectType.TaxiwayParkingCollection:
                         break;
-                    case SceneryObjectType.TaxiwayPath:
+                    case SceneryObjectType.TaxiwayPathCollection:
                         break;
-                    case SceneryObjectType.TaxiwayPoint:
+                    case SceneryObjectType.TaxiwayPointCollection:
                         break;
-                    case SceneryObjectType.TaxiwaySign:
+                    case SceneryObjectType.TaxiwaySignCollection:
                         break;
                     default:
                         OutputAirport.Items.Add(item);
@@ -473,7 +473,7 @@ namespace ExtendedCompile
             var points = new List<SceneryBase>();
             // Only the first TaxiwayParking item is used; its children are the parking spots, and
             // the break stops any later collection from being merged in.
-            foreach (var item in InputAirport.Items.Where(item => item.Type == SceneryObjectType.TaxiwayParking))
+            foreach (var item in InputAirport.Items.Where(item => item.Type == SceneryObjectType.TaxiwayParkingCollection))
             {
                 points.AddRange(item.Items);
                 break;
@@ -505,7 +505,7 @@ namespace ExtendedCompile
         public static void CheckTaxiDesignators()
         {
             var points = new List<SceneryBase>();
-            foreach (var item in InputAirport.Items.Where(item => item.Type == SceneryObjectType.TaxiwayPath))
+            foreach (var item in InputAirport.Items.Where(item => item.Type == SceneryObjectType.TaxiwayPathCollection))
             {
                 points.AddRange(item.Items);
                 break;

@@ -59,7 +59,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     {
         public Guide()
         {
-            Type = SceneryObjectType.sceneGuideLine;
+            Type = SceneryObjectType.GuideLine;
         }
 
         /// <summary>Drawn in approach mode, where the length is shown in nautical miles.</summary>
@@ -113,7 +113,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     {
         public PositionMarker()
         {
-            Type = SceneryObjectType.scenePositionMarker;
+            Type = SceneryObjectType.PositionMarker;
         }
     }
 
@@ -123,7 +123,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     {
         public FuelTrigger()
         {
-            Type = SceneryObjectType.sceneTrigger2;
+            Type = SceneryObjectType.Trigger2;
         }
 
         public FuelAvailability AV073 { get; set; }
@@ -147,7 +147,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
     {
         public BiasVertex()
         {
-            Type = SceneryObjectType.sceneTrigger3;
+            Type = SceneryObjectType.Trigger3;
         }
 
         public double BiasX { get; set; }

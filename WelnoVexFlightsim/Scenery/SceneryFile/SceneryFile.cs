@@ -49,11 +49,11 @@ namespace WelnoVex.Flightsim.Scenery.SceneryFile
 
         /// <summary>
         /// Writes the project to filename and makes it the project's file. A project without a
-        /// name takes the file's name.
+        /// name, or still named "new" (unsaved), takes the file's name.
         /// </summary>
         public void Save(string filename)
         {
-            if (string.IsNullOrEmpty(Name)) Name = Path.GetFileNameWithoutExtension(filename);
+            if (string.IsNullOrEmpty(Name) || Name.ToLowerInvariant() == "new") Name = Path.GetFileNameWithoutExtension(filename);
             using (var stream = File.Create(filename))
             {
                 new BinaryFormatter().Serialize(stream, this);

@@ -117,10 +117,10 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
     public partial class SceneryObject
     {
-        /// <summary>The placed object (its items a library object, effect, building, trigger or beacon): a SceneryObject element.</summary>
+        /// <summary>The placed object (its items a library object, effect, building, trigger or beacon): a SceneryObject element; a plain collection (taxi points, signs...) is a group.</summary>
         protected override IEnumerable<XElement> XmlElements()
         {
-            if (GetType() != typeof(SceneryObject)) return base.XmlElements();
+            if (GetType() != typeof(SceneryObject) || Type.ToString().EndsWith("Collection")) return base.XmlElements();
             return new[] { Placed(base.XmlElements()) };
         }
 

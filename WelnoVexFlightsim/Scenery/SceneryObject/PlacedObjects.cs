@@ -105,7 +105,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
     {
         public Trigger()
         {
-            Type = SceneryObjectType.sceneTrigger;
+            Type = SceneryObjectType.Trigger;
         }
 
         public double TriggerHeight { get; set; }
@@ -205,7 +205,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
                    || (ExcludeGenericBuildings && item.Items.Any(i => i is GenericBuilding))
                    || (ExcludeLibraryObjects && kinds.Contains(SceneryObjectType.LibraryObject))
                    || (ExcludeTaxiwaySigns && (kinds.Contains(SceneryObjectType.TaxiwaySign) || kinds.Contains(SceneryObjectType.Signs)))
-                   || (ExcludeTriggers && (kinds.Contains(SceneryObjectType.sceneTrigger) || item.Items.Any(i => i is Trigger)))
+                   || (ExcludeTriggers && (kinds.Contains(SceneryObjectType.Trigger) || item.Items.Any(i => i is Trigger)))
                    || (ExcludeWindsocks && kinds.Contains(SceneryObjectType.Windsock));
         }
     }
