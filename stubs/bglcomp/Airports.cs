@@ -3,8 +3,9 @@
 // approaches, jetways and fences), Vor, Ndb, Marker, Waypoint, ExclusionRectangle and the placed
 // objects other than library objects as the compiler's schema gives them, reports each fault with
 // its line, and writes the records in the published BGL layout: the airport record (0x3C) with its
-// name (0x19) and runway (0x04) sub-records in section 0x03, VOR/ILS (0x13), NDB (0x17), marker
-// (0x18) and waypoint (0x22) records in sections of their own.
+// name (0x19), runway (0x04), delete (0x33), apron (0x37), taxiway point (0x1A), parking (0x3D),
+// taxi name (0x1D) and taxiway path (0x1C) sub-records in section 0x03, VOR/ILS (0x13), NDB (0x17),
+// marker (0x18), waypoint (0x22) and exclusion (section 0x2E) records in sections of their own.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -50,8 +51,9 @@ namespace BglComp
                     case "Waypoint": Waypoint(e, ""); break;
                     case "Tacan": Num(e, "lat", -90, 90); Num(e, "lon", -180, 180); Ident(e, "ident", 5, true); break;
                     case "ExclusionRectangle":
-                        if (Num(e, "latitudeMinimum", -90, 90) > Num(e, "latitudeMaximum", -90, 90) || Num(e, "longitudeMinimum", -180, 180) > Num(e, "longitudeMaximum", -180, 180))
-                            Error(e, "the minimum lies beyond the maximum");
+                        double south = Num(e, "latitudeMinimum", -90, 90), north = Num(e, "latitudeMaximum", -90, 90), west = Num(e, "longitudeMinimum", -180, 180), east = Num(e, "longitudeMaximum", -180, 180);
+                        if (south > north || west > east) Error(e, "the minimum lies beyond the maximum");
+                        Add(0x2E, north, west, Record(0x2E, w => { Place(w, north, west, null); Place(w, south, east, null); w.Write((ushort)Flags(e, ExcludeFlags)); }));
                         break;
                     case "SceneryObject": if (e.Element("LibraryObject") == null) Placed(e); break;
                 }
@@ -166,14 +168,100 @@ namespace BglComp
                 if ((int?)p.Attribute("name") > 0 && !names.Contains((int)Num(p, "name", 0, 255))) Error(p, "name " + (string)p.Attribute("name") + " is no TaxiName");
             }
             if (runways.Count == 0) warning(((IXmlLineInfo)e).LineNumber, "Airport " + ident + " has no runway");
+            var subs = e.Elements("DeleteAirport").Select(d => Record(0x33, w => { w.Write((ushort)Flags(d, DeleteFlags)); w.Write(0); }))
+                .Concat(e.Elements("Aprons").Elements("Apron").Select(Apron)).Concat(Taxiways(e).Where(r => r != null)).ToList();
             Add(0x03, lat, lon, Record(0x3C, w =>
             {
                 w.Write((byte)runways.Count); w.Write((byte)e.Elements("Com").Count()); w.Write((byte)e.Elements("Start").Count());
                 w.Write((byte)e.Elements("Approach").Count()); w.Write((byte)e.Elements("Aprons").Elements().Count()); w.Write((byte)e.Elements("Helipad").Count());
                 Place(w, lat, lon, alt); Place(w, lat, lon, alt); w.Write((float)magvar); w.Write(Pack(ident)); w.Write(Pack(region));
                 w.Write(0); w.Write(0); w.Write(Name((string)e.Attribute("name")));
-                foreach (var r in runways) w.Write(r);
+                foreach (var r in runways.Concat(subs)) w.Write(r);
             }));
+        }
+
+        static readonly string[] DeleteFlags = new[] { "Approaches", "ApronLights", "Aprons", "Frequencies", "Helipads", "Runways", "Starts", "Taxiways",
+            "BlastFences", "BoundaryFences", "ControlTowers", "Jetways" }.Select(f => "deleteAll" + f).ToArray();
+        static readonly string[] ExcludeFlags = new[] { "All", "Beacon", "Effect", "ExtrusionBridge", "GenericBuilding", "Library", "TaxiwaySign", "Trigger", "Windsock" }
+            .Select(f => "exclude" + f + "Objects").ToArray();
+        static readonly string[] PointTypes = { "", "NORMAL", "HOLD_SHORT", "", "ILS_HOLD_SHORT", "HOLD_SHORT_NO_DRAW", "ILS_HOLD_SHORT_NO_DRAW" };
+        static readonly string[] PathTypes = { "", "TAXI", "RUNWAY", "PARKING", "PATH", "CLOSED", "VEHICLE" };
+        static readonly string[] ParkingTypes = { "NONE", "RAMP_GA", "RAMP_GA_SMALL", "RAMP_GA_MEDIUM", "RAMP_GA_LARGE", "RAMP_CARGO", "RAMP_MIL_CARGO",
+            "RAMP_MIL_COMBAT", "GATE_SMALL", "GATE_MEDIUM", "GATE_HEAVY", "DOCK_GA", "FUEL", "VEHICLES" };
+        static readonly string[] ParkingNames = new[] { "NONE", "PARKING", "N_PARKING", "NE_PARKING", "E_PARKING", "SE_PARKING", "S_PARKING", "SW_PARKING",
+            "W_PARKING", "NW_PARKING", "GATE", "DOCK" }.Concat(Enumerable.Range('A', 26).Select(c => "GATE_" + (char)c)).ToArray();
+        static readonly string[] Edges = { "NONE", "SOLID", "DASHED", "SOLID_DASHED" };
+
+        static bool Flag(XElement e, string name) { return ((string)e.Attribute(name) ?? "").ToUpperInvariant() == "TRUE"; }
+
+        /// <summary>One bit per attribute that is TRUE, bit 0 for the first.</summary>
+        static int Flags(XElement e, string[] names) { return Enumerable.Range(0, names.Length).Sum(i => Flag(e, names[i]) ? 1 << i : 0); }
+
+        int RunwayNumber(XElement e)
+        {
+            string n = ((string)e.Attribute("number") ?? "").ToUpperInvariant();
+            int number, compass = Array.IndexOf(Compass, n);
+            if (compass >= 0) return 37 + compass;
+            if (!int.TryParse(n, out number) || number < 1 || number > 36) { Error(e, "attribute number=\"" + n + "\" must be 01 to 36 or a compass direction"); number = 36; }
+            return number;
+        }
+
+        /// <summary>The apron sub-record (0x37): surface, vertex count, then each vertex's longitude and latitude.</summary>
+        byte[] Apron(XElement e)
+        {
+            int surface = Choice(e, "surface", Surfaces);
+            var vertices = e.Elements("Vertex").Select(v => new[] { Num(v, "lat", -90, 90), Num(v, "lon", -180, 180) }).ToList();
+            return Record(0x37, w => { w.Write((byte)surface); w.Write((ushort)vertices.Count); foreach (var v in vertices) Place(w, v[0], v[1], null); });
+        }
+
+        /// <summary>
+        /// The taxiway sub-records, each a WORD count of fixed-size entries whose place is their
+        /// index (gaps are left as empty entries): taxiway points (0x1A), parking spots (0x3D),
+        /// taxi names (0x1D) and taxiway paths (0x1C).
+        /// </summary>
+        IEnumerable<byte[]> Taxiways(XElement e)
+        {
+            Func<string, Action<BinaryWriter, XElement>, byte[]> list = (name, entry) =>
+            {
+                var items = e.Elements(name).GroupBy(c => (int)Num(c, "index", 0, 65535, -1)).Where(g => g.Key >= 0).ToDictionary(g => g.Key, g => g.First());
+                return items.Count == 0 ? null : Record((ushort)(name == "TaxiwayPoint" ? 0x1A : name == "TaxiwayParking" ? 0x3D : 0x1D), w =>
+                {
+                    w.Write((ushort)(items.Keys.Max() + 1));
+                    for (int i = 0; i <= items.Keys.Max(); i++) entry(w, items.ContainsKey(i) ? items[i] : null);
+                });
+            };
+            yield return list("TaxiwayPoint", (w, p) =>
+            {
+                if (p == null) { w.Write(new byte[12]); return; }
+                w.Write((byte)Choice(p, "type", PointTypes, 1)); w.Write((byte)(((string)p.Attribute("orientation") ?? "").ToUpperInvariant() == "REVERSE" ? 1 : 0));
+                w.Write((ushort)0); Place(w, Num(p, "lat", -90, 90), Num(p, "lon", -180, 180), null);
+            });
+            yield return list("TaxiwayParking", (w, p) =>
+            {
+                if (p == null) { w.Write(new byte[36]); return; }
+                var codes = ((string)p.Attribute("airlineCodes") ?? "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).Select(c => c.Trim()).ToList();
+                w.Write(Choice(p, "name", ParkingNames, 1) | Choice(p, "pushBack", new[] { "NONE", "LEFT", "RIGHT", "BOTH" }, 0) << 6
+                        | Choice(p, "type", ParkingTypes) << 8 | ((int)Num(p, "number", 0, 3999, 0)) << 12 | codes.Count << 24);
+                w.Write((float)Num(p, "radius", 0.1, 1000)); w.Write((float)Num(p, "heading", 0, 360, 0));
+                for (int t = 1; t <= 4; t++) w.Write((float)Num(p, "teeOffset" + t, 0, 50, 0));
+                Place(w, Num(p, "lat", -90, 90), Num(p, "lon", -180, 180), null);
+                foreach (var c in codes) w.Write(Encoding.ASCII.GetBytes(c.PadRight(4, '\0').Substring(0, 4)));
+            });
+            yield return list("TaxiName", (w, n) => w.Write(Encoding.ASCII.GetBytes(((string)n?.Attribute("name") ?? "").PadRight(8, '\0').Substring(0, 8))));
+            var paths = e.Elements("TaxiwayPath").ToList();
+            if (paths.Count > 0) yield return Record(0x1C, w =>
+            {
+                w.Write((ushort)paths.Count);
+                foreach (var p in paths)
+                {
+                    int type = Choice(p, "type", PathTypes), runway = type == 2 ? RunwayNumber(p) : (int)Num(p, "name", 0, 255, 0);
+                    w.Write((ushort)Num(p, "start", 0, 65535)); w.Write((ushort)((int)Num(p, "end", 0, 4095) | (type == 2 ? Choice(p, "designator", Designators, 0) << 12 : 0)));
+                    w.Write((byte)(type | (Flag(p, "drawSurface") ? 0x20 : 0) | (Flag(p, "drawDetail") ? 0x40 : 0))); w.Write((byte)runway);
+                    w.Write((byte)((Flag(p, "centerLine") ? 1 : 0) | (Flag(p, "centerLineLighted") ? 2 : 0) | Choice(p, "leftEdge", Edges, 0) << 2 | (Flag(p, "leftEdgeLighted") ? 0x10 : 0)
+                                   | Choice(p, "rightEdge", Edges, 0) << 5 | (Flag(p, "rightEdgeLighted") ? 0x80 : 0)));
+                    w.Write((byte)Choice(p, "surface", Surfaces, 4)); w.Write((float)Num(p, "width", 0.1, 1000)); w.Write((float)Num(p, "weightLimit", 0, 1e9, 0)); w.Write(0);
+                }
+            });
         }
 
         byte[] Runway(XElement e, string airport)
@@ -181,10 +269,7 @@ namespace BglComp
             double lat = Num(e, "lat", -90, 90), lon = Num(e, "lon", -180, 180), alt = Num(e, "alt", -500, 10000);
             double heading = Num(e, "heading", 0, 360), length = Num(e, "length", 1, 100000), width = Num(e, "width", 1, 10000), pattern = Num(e, "patternAltitude", 0, 10000, 0);
             int surface = Choice(e, "surface", Surfaces);
-            string n = ((string)e.Attribute("number") ?? "").ToUpperInvariant();
-            int number, compass = Array.IndexOf(Compass, n);
-            if (compass >= 0) number = 37 + compass;
-            else if (!int.TryParse(n, out number) || number < 1 || number > 36) { Error(e, "attribute number=\"" + n + "\" must be 01 to 36 or a compass direction"); number = 36; }
+            int number = RunwayNumber(e);
             int designator = Choice(e, "designator", Designators, 0);
             int second = number <= 36 ? (number + 17) % 36 + 1 : (number - 37 + 4) % 8 + 37;
             int secondDesignator = designator == 1 ? 2 : designator == 2 ? 1 : designator;

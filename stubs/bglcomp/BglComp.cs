@@ -4,7 +4,8 @@
 // VERTEX_DEF, DRAW_TRI) it is given, writes every error with its line to <source>.log as a
 // compiler log does (ERROR lines, WARNING lines, ending with "... failed"), and on success writes
 // the .bgl in the published layout: a 0x38-byte header, section pointers, subsection headers,
-// data; the airport (with its name and runway sub-records) and navaid records in their sections.
+// data; the airport (with its name, runway, delete, apron and taxiway sub-records), navaid and
+// exclusion records in their sections.
 using System;
 using System.Collections.Generic;
 using System.Globalization;

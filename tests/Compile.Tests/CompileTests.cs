@@ -136,6 +136,43 @@ namespace Compile.Tests
         }
 
         [Fact]
+        public void TaxiwayNetworkApronDeleteAndExclusionReadBackFromTheBgl()
+        {
+            string folder = NewFolder();
+            var file = Sample();
+            var network = file.Items.OfType<Airport>().First().Items.OfType<TaxiPathCollection>().First();
+            Add(network, new TaxiwayPoint { Index = 3, PointType = TaxiwayPointType.HoldShort }, 47.452, -122.312);
+            Add(network, new TaxiwayPath { PathStart = 3, PathEnd = 1, TaxiNameIndex = 1, Width = 15 });
+            string log = file.CompileBgl(Path.Combine(editor.VersionFolder, "bglcomp.exe"), folder, file.Code(FSVersion.FSX, FileType.Bgl), "net");
+            Assert.DoesNotContain("ERROR", log);
+            var bgl = new SceneryFile(Path.Combine(folder, "net.bgl"), FileType.FSX);
+            bgl.Decompile(DecompileType.Full);
+            var ap = bgl.GetSingleAirport("KTST");
+            var points = ap.Items.Single(i => i.Type == SceneryObjectType.TaxiwayPointCollection).Items.Cast<TaxiwayPoint>().ToList();
+            Assert.Equal(new[] { 0, 1, 3 }, points.Select(p => p.Index));
+            Assert.Equal(new object[] { TaxiwayPointType.HoldShort, 47.452, -122.312 }, new object[] { points[2].PointType, Math.Round(points[2].Position.Latitude.Decimal, 6), Math.Round(points[2].Position.Longitude.Decimal, 6) });
+            var parking = ap.Items.OfType<TaxiParkingCollection>().Single().Items.Cast<TaxiwayParking>().Single();
+            Assert.Equal(new object[] { 0, ParkingType.GATE_Medium, ParkingName.Gate_A, 3, 10.0 }, new object[] { parking.Index, parking.ParkingType, parking.ParkingName, parking.Number, parking.Radius });
+            Assert.Equal("1 A", string.Join(";", ap.Items.OfType<TaxiNameCollection>().Single().Items.Cast<TaxiwayName>().Select(n => n.Index + " " + n.TaxiName)));
+            Assert.Equal(new[] { "0-1 Taxi 1 20", "1-0 Parking 0 20", "3-1 Taxi 1 15" },
+                ap.Items.OfType<TaxiPathCollection>().Single().Items.Cast<TaxiwayPath>().Select(p => $"{p.PathStart}-{p.PathEnd} {p.PathType} {p.TaxiNameIndex} {p.Width}"));
+            var apron = ap.Items.OfType<Apron>().Single();
+            Assert.Equal(new[] { 47.45, 47.451, 47.452 }, apron.Items.Select(v => Math.Round(v.Position.Latitude.Decimal, 6)));
+            Assert.Equal(RunwaySurface.Asphalt, apron.Surface);
+            Assert.Equal(new[] { true, false }, new[] { ap.DeleteAirport.DeleteRunways, ap.DeleteAirport.DeleteTaxiways });
+            var exclusion = bgl.Items.OfType<ExclusionRectangle>().Single();
+            Assert.Equal(new object[] { true, false, 47.45, -122.31 }, new object[] { exclusion.ExcludeAll, exclusion.ExcludeBeacons,
+                Math.Round(exclusion.Position.Latitude.Decimal, 5), Math.Round(exclusion.Position.Longitude.Decimal, 5) });
+            Assert.InRange(exclusion.ExcludeWidth, 99, 101);
+            // Opened in the editor, the network and the apron are drawn on the map.
+            new MainEditor().OpenBglProject(Path.Combine(folder, "net.bgl"));
+            var drawn = FSEnvironment.CurrentAirport.Items.Where(i => i.Type == SceneryObjectType.TaxiwayPointCollection || i is TaxiParkingCollection || i is TaxiPathCollection)
+                .SelectMany(c => c.Items).Concat(FSEnvironment.CurrentAirport.Items.OfType<Apron>()).ToList();
+            Assert.Equal(8, drawn.Count);
+            Assert.All(drawn, i => Assert.NotNull(i.Tag));
+        }
+
+        [Fact]
         public void CodeWritesEachObjectKindInTheCompilersSchema()
         {
             var root = XDocument.Parse(Sample().Code(FSVersion.FSX, FileType.Bgl)).Root;

@@ -112,31 +112,18 @@ namespace SceneryFiles.Tests
         }
 
         /// <summary>
-        /// A BGL laid out as the compiler stand-in lays out its files (header, section pointers,
-        /// 16-byte subsection headers, records), holding what the stand-in does not write yet: the
-        /// airport KFPA with a delete record (0x33) that deletes all runways, and an exclusion
-        /// record (section 0x2E) of all objects over the airport.
+        /// Compiles into the High area the airport KFPA with only a delete record that deletes all
+        /// runways, and an exclusion rectangle of all objects over the airport.
         /// </summary>
-        private static byte[] DeleteBgl()
+        private void CompileDelete()
         {
-            Func<double, int> lon = d => (int)((d + 180) * (3 << 28) / 360.0), lat = d => (int)((90 - d) * (2 << 28) / 180.0);
-            var airport = new BinaryWriter(new MemoryStream());
-            airport.Write((short)0x3C); airport.Write(0x38 + 12); airport.Write(new byte[6]);
-            airport.Write(lon(-122.302)); airport.Write(lat(47.53)); airport.Write(new byte[20]);
-            airport.Write("KFPA".Aggregate(0, (n, c) => n * 38 + c - 'A' + 12)); airport.Write(new byte[12]);
-            airport.Write((short)0x33); airport.Write(12); airport.Write((short)0x20); airport.Write(0);
-            var exclusion = new BinaryWriter(new MemoryStream());
-            exclusion.Write((short)0x2E); exclusion.Write(0x18);
-            foreach (int v in new[] { lon(-122.31), lat(47.54), lon(-122.29), lat(47.52) }) exclusion.Write(v);
-            exclusion.Write((short)1);
-            var data = new[] { Tuple.Create(3, ((MemoryStream)airport.BaseStream).ToArray()), Tuple.Create(0x2E, ((MemoryStream)exclusion.BaseStream).ToArray()) };
-            var bgl = new BinaryWriter(new MemoryStream());
-            bgl.Write(0x19920201); bgl.Write(0x38); bgl.Write(new byte[12]); bgl.Write(2); bgl.Write(new byte[32]);
-            int at = 0x38 + 2 * 20 + 2 * 16;
-            for (int i = 0; i < 2; i++) { bgl.Write(data[i].Item1); bgl.Write(1); bgl.Write(1); bgl.Write(0x38 + 40 + 16 * i); bgl.Write(16); }
-            foreach (var section in data) { bgl.Write(0); bgl.Write(1); bgl.Write(at); bgl.Write(section.Item2.Length); at += section.Item2.Length; }
-            foreach (var section in data) bgl.Write(section.Item2);
-            return ((MemoryStream)bgl.BaseStream).ToArray();
+            var file = new SceneryFile { ProjectName = "kfpa_a_delete" };
+            var airport = new Airport { ICAO = "KFPA", Parent = file, Position = new FSPoint(47.53, -122.302) };
+            airport.Items.Add(new AirportDelete { DeleteRunways = true, Parent = airport });
+            file.Items.Add(airport);
+            file.Items.Add(new ExclusionRectangle { Parent = file, Position = new FSPoint(47.53, -122.3), ExcludeWidth = 1500, ExcludeHeight = 2222, ExcludeAll = true });
+            file.CompileBgl(Path.Combine(editor.VersionFolder, "bglcomp.exe"), Path.GetDirectoryName(Area("High", "x")), file.Code(FSVersion.FSX, FileType.Bgl), file.ProjectName);
+            File.Delete(Area("High", "kfpa_a_delete.xml"));
         }
 
         private static void CopyFolder(string from, string to)
@@ -289,7 +276,7 @@ namespace SceneryFiles.Tests
         [Fact]
         public void LoadAllAppliesTheDeleteRecordAndExclusionOfAHigherFile()
         {
-            File.WriteAllBytes(Area("High", "kfpa_a_delete.bgl"), DeleteBgl());
+            CompileDelete();
             Scan();
             Select("kfpa_high.bgl");
             Click("openButton");

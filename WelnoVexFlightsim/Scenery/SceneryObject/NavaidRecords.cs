@@ -117,7 +117,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord
 {
     public partial class Runway
     {
-        private static readonly RunwaySurface[] Surfaces =
+        internal static readonly RunwaySurface[] Surfaces =
         {
             RunwaySurface.Concrete, RunwaySurface.Grass, RunwaySurface.Water, RunwaySurface.Cement, RunwaySurface.Asphalt, RunwaySurface.Unknown,
             RunwaySurface.Unknown, RunwaySurface.Clay, RunwaySurface.Snow, RunwaySurface.Ice, RunwaySurface.Unknown, RunwaySurface.Unknown,
