@@ -159,13 +159,8 @@ namespace WelnoVex.AirportDesignEditor {
             a.TrafficScalar = V(aptTrafficScalar.Value, a.TrafficScalar);
             a.AirportTestRadius = V(airportTestRadius.Value, a.AirportTestRadius);
             a.RegionID = airportRegionID.Text;
-            foreach (Services s in a.Items.Where(i => i.Type == SceneryObjectType.Services)) {
-                s.AV073 = V(av073.SelectedItem, s.AV073); s.AV087 = V(av087.SelectedItem, s.AV087); s.AV100 = V(av100.SelectedItem, s.AV100);
-                s.AV130 = V(av130.SelectedItem, s.AV130); s.AV145 = V(av145.SelectedItem, s.AV145); s.MOGAS = V(mogas.SelectedItem, s.MOGAS);
-                s.JET = V(jet.SelectedItem, s.JET); s.JETA = V(jeta.SelectedItem, s.JETA); s.JETA1 = V(jeta1.SelectedItem, s.JETA1);
-                s.JETAP = V(jetap.SelectedItem, s.JETAP); s.JETB = V(jetb.SelectedItem, s.JETB); s.JET4 = V(jet4.SelectedItem, s.JET4);
-                s.JET5 = V(jet5.SelectedItem, s.JET5);
-            }
+            foreach (Services s in a.Items.Where(i => i.Type == SceneryObjectType.Services))
+                SaveFuel(s, av073, av087, av100, av130, av145, mogas, jet, jeta, jeta1, jetap, jetb, jet4, jet5);
             FSEnvironment.SceneryFile.MajorVersion = V(majorVersion.Value, FSEnvironment.SceneryFile.MajorVersion);
             FSEnvironment.SceneryFile.MinorVersion = V(minorVersion.Value, FSEnvironment.SceneryFile.MinorVersion);
         }
@@ -459,12 +454,18 @@ namespace WelnoVex.AirportDesignEditor {
             var s = (SceneryObject)sceneryObject;
             SavePlacement(s, fuelTriggerImageComplexity, null, null, null, FSEnvironment.TargetVersion != FSVersion.FS98, fuelTriggerNoAutogenSuppressCheckBox,
                 fuelTriggerNoCrashDetectCheckBox, fuelTriggerNoFogCheckBox, fuelTriggerNoShadowCheckBox);
-            var f = (FuelTrigger)((Trigger)s.Items[0]).Items[0];
-            f.AV073 = V(fuelTriggerAv073.SelectedItem, f.AV073); f.AV087 = V(fuelTriggerAv087.SelectedItem, f.AV087); f.AV100 = V(fuelTriggerAv100.SelectedItem, f.AV100);
-            f.AV130 = V(fuelTriggerAv130.SelectedItem, f.AV130); f.AV145 = V(fuelTriggerAv145.SelectedItem, f.AV145); f.MOGAS = V(fuelTriggerMogas.SelectedItem, f.MOGAS);
-            f.JET = V(fuelTriggerJet.SelectedItem, f.JET); f.JETA = V(fuelTriggerJetA.SelectedItem, f.JETA); f.JETA1 = V(fuelTriggerJetA1.SelectedItem, f.JETA1);
-            f.JETAP = V(fuelTriggerJetAP.SelectedItem, f.JETAP); f.JETB = V(fuelTriggerJetB.SelectedItem, f.JETB); f.JET4 = V(fuelTriggerJet4.SelectedItem, f.JET4);
-            f.JET5 = V(fuelTriggerJet5.SelectedItem, f.JET5);
+            SaveFuel((FuelTrigger)((Trigger)s.Items[0]).Items[0], fuelTriggerAv073, fuelTriggerAv087, fuelTriggerAv100, fuelTriggerAv130,
+                fuelTriggerAv145, fuelTriggerMogas, fuelTriggerJet, fuelTriggerJetA, fuelTriggerJetA1, fuelTriggerJetAP, fuelTriggerJetB,
+                fuelTriggerJet4, fuelTriggerJet5);
+        }
+
+        /// <summary>Writes the fuel boxes, given in the order AV073 to JET5, into the fuels.</summary>
+        private static void SaveFuel(Services f, params ComboBox[] b) {
+            f.AV073 = V(b[0].SelectedItem, f.AV073); f.AV087 = V(b[1].SelectedItem, f.AV087); f.AV100 = V(b[2].SelectedItem, f.AV100);
+            f.AV130 = V(b[3].SelectedItem, f.AV130); f.AV145 = V(b[4].SelectedItem, f.AV145); f.MOGAS = V(b[5].SelectedItem, f.MOGAS);
+            f.JET = V(b[6].SelectedItem, f.JET); f.JETA = V(b[7].SelectedItem, f.JETA); f.JETA1 = V(b[8].SelectedItem, f.JETA1);
+            f.JETAP = V(b[9].SelectedItem, f.JETAP); f.JETB = V(b[10].SelectedItem, f.JETB); f.JET4 = V(b[11].SelectedItem, f.JET4);
+            f.JET5 = V(b[12].SelectedItem, f.JET5);
         }
 
         private void SaveWindsock() {

@@ -1,22 +1,15 @@
-using System.Collections.Generic;
-
 namespace WelnoVex.General.Messaging
 {
     /// <summary>
-    /// A plain message: nothing outside the code is needed to interpret it.
-    /// NewMessage records it with the shared log of messages raised by the program.
+    /// A plain message: nothing outside the code is needed to interpret it. NewMessage makes one;
+    /// the MessageService it is handed to processes and keeps it.
     /// </summary>
     public class Message : IMessage
     {
-        private static readonly MessageService raised = new MessageService();
-
         public static Message NewMessage(MessageArgs properties)
         {
-            var message = new Message { Properties = properties };
-            raised.ProcessMessage(message);
-            return message;
+            return new Message { Properties = properties };
         }
-
 
         public void Process()
         {

@@ -3,6 +3,7 @@ using System.Drawing;
 using System.IO;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
+using WelnoVex.Flightsim.Scenery.SceneryObject.AirportRecord;
 
 namespace WelnoVex.Flightsim.Scenery.SceneryElement
 {
@@ -117,28 +118,14 @@ namespace WelnoVex.Flightsim.Scenery.SceneryElement
         }
     }
 
-    /// <summary>What fuel a fuel trigger offers; its items are its area's BiasVertex corners.</summary>
+    /// <summary>What fuel a fuel trigger offers (the same fuels an airport's Services hold); its items are its area's BiasVertex corners.</summary>
     [Serializable]
-    public class FuelTrigger : SceneryBase
+    public class FuelTrigger : Services
     {
         public FuelTrigger()
         {
             Type = SceneryObjectType.Trigger2;
         }
-
-        public FuelAvailability AV073 { get; set; }
-        public FuelAvailability AV087 { get; set; }
-        public FuelAvailability AV100 { get; set; }
-        public FuelAvailability AV130 { get; set; }
-        public FuelAvailability AV145 { get; set; }
-        public FuelAvailability MOGAS { get; set; }
-        public FuelAvailability JET { get; set; }
-        public FuelAvailability JETA { get; set; }
-        public FuelAvailability JETA1 { get; set; }
-        public FuelAvailability JETAP { get; set; }
-        public FuelAvailability JETB { get; set; }
-        public FuelAvailability JET4 { get; set; }
-        public FuelAvailability JET5 { get; set; }
     }
 
     /// <summary>A corner given as an offset east (BiasX) and north (BiasZ) of its object, in feet.</summary>
