@@ -72,6 +72,8 @@ namespace WelnoVex.AirportDesignEditor {
             shapePolyType.Items.AddRange(polyTypes.Keys.ToArray());
             shapeVectorType.Items.AddRange(vectorTypes.Keys.ToArray());
             FormClosing += (s, e) => { if (!Modal && e.CloseReason == CloseReason.UserClosing) { e.Cancel = true; CloseDialog(DialogResult.Cancel); } };
+            // Mono's ShowDialog disables every open form, this one too once the map has shown it modeless.
+            VisibleChanged += (s, e) => { if (Visible && Modal) Enabled = true; };
         }
 
         protected override void Dispose(bool disposing) {

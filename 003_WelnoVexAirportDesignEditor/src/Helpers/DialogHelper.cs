@@ -72,6 +72,8 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 
 		public static void ShowPropertyDialog(Form owner)
 		{
+			// The map shows the same dialog modeless; a modal show needs it hidden first.
+			G.PropertyDialog.Hide();
 			ShowDialog(owner, G.PropertyDialog, 10, 10);
 		}
 

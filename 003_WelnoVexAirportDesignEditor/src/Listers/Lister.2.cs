@@ -258,11 +258,18 @@ namespace WelnoVex.AirportDesignEditor.Listers {
             }
 
             var syriTiaShapeBase = (SYRITIAShapeBase) selected.Tag;
-            // A fresh StateGroup collects the changes the property dialog makes to this item.
+            // A fresh StateGroup holds this item's state from before the property dialog, and goes
+            // on the undo stack as an edit from the map does.
             G.Group = new StateGroup();
+            if (syriTiaShapeBase != null) {
+                syriTiaShapeBase.Do(true);
+                G.Group.AddItem(new ObjectState(syriTiaShapeBase, SYRITIAStateType.Update));
+            }
 
             G.PropertyDialog.LoadProperties(false);
             DialogHelper.ShowPropertyDialog(this);
+            G.UndoRedoManager.Do(G.Group);
+            G.Group = new StateGroup();
             // Focus returns to the lister after the modal property dialog closes.
             Focus();
 
@@ -335,6 +342,7 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                     break;
                 default:
                     sceneryObject.GenerateView("Lister");
+                    NameLibraryObject(fSPropertiesView);
                     break;
             }
 

@@ -165,9 +165,16 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                 item.GenerateView("Lister");
                 var view = item.GetView("Lister");
                 ProcessCommonFields(view, item);
+                NameLibraryObject(view);
                 views.Add(view);
             }
             return views;
+        }
+
+        /// <summary>A library object's placement has no name of its own: its row shows the name of the library object it holds.</summary>
+        private static void NameLibraryObject(FSPropertiesView view) {
+            var libraryObject = view.SceneryObject.Items.OfType<LibraryObject>().FirstOrDefault();
+            if (libraryObject != null) view["Name"] = libraryObject.Name;
         }
 
         /// <summary>Refills the Models list from the project's models.</summary>

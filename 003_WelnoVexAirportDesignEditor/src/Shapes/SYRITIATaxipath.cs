@@ -56,6 +56,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
             // Tag points back to this shape so the scenery object can find its drawing.
             pTaxipath.Tag = this;
+            Tag = pTaxipath;
 
             // While drawn is false, the first Draw skips undoing a transform that was never
             // applied.
