@@ -72,8 +72,9 @@ namespace WelnoVex.AirportDesignEditor {
             shapePolyType.Items.AddRange(polyTypes.Keys.ToArray());
             shapeVectorType.Items.AddRange(vectorTypes.Keys.ToArray());
             FormClosing += (s, e) => { if (!Modal && e.CloseReason == CloseReason.UserClosing) { e.Cancel = true; CloseDialog(DialogResult.Cancel); } };
-            // Mono's ShowDialog disables every open form, this one too once the map has shown it modeless.
-            VisibleChanged += (s, e) => { if (Visible && Modal) Enabled = true; };
+            // Mono's ShowDialog disables every open form, this one too once the map has shown it modeless,
+            // and leaves it below the forms made since.
+            VisibleChanged += (s, e) => { if (Visible && Modal) { Enabled = true; BeginInvoke(new Action(BringToFront)); } };
         }
 
         protected override void Dispose(bool disposing) {
