@@ -193,7 +193,14 @@ namespace WelnoVex.AirportDesignEditor
             if (shape == null || G.PropertyDialog == null) return;
             G.PropertyDialog.Owner = this;
             StateGroup group = G.Group = new StateGroup();
-            shapeUtilities.Edit(shape, ref group);
+            // A ground polygon or line opens part 001's editor, as the Lister's GP Objects list does; a cancel records nothing.
+            if (shape is ICustomGroundShape)
+            {
+                shape.Do(true);
+                group.AddItem(new ObjectState(shape, SYRITIAStateType.Update));
+                if (!((ICustomGroundShape)shape).EditProperties()) G.Group = new StateGroup();
+            }
+            else shapeUtilities.Edit(shape, ref group);
             finishAction();
         }
 
@@ -268,7 +275,8 @@ namespace WelnoVex.AirportDesignEditor
                 lastCanvas = e.CanvasPosition;
                 panning = e.Button != MouseButtons.Left;
                 editor.mapPanned = false;
-                if (panning || G.CurrentMode != ModeType.Pointer) return;
+                // While an object is being added, the press neither selects nor starts a drag.
+                if (panning || G.CurrentMode != ModeType.Pointer || editor.addKind != null) return;
                 pressed = shapeOf(e.PickedNode);
                 bool add = (e.Modifiers & (Keys.Shift | Keys.Control)) != 0;
                 if (pressed == null)
@@ -290,7 +298,7 @@ namespace WelnoVex.AirportDesignEditor
             protected override void OnStartDrag(object sender, PInputEventArgs e)
             {
                 editor.mapPanned = panning;
-                if (panning || G.CurrentMode != ModeType.Pointer) return;
+                if (panning || G.CurrentMode != ModeType.Pointer || editor.addKind != null) return;
                 if (pressed == null)
                 {
                     band = new PPath { Brush = null, Pen = new Pen(Color.Black) { DashStyle = System.Drawing.Drawing2D.DashStyle.Dash }, Pickable = false };

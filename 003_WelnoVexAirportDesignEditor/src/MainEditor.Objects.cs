@@ -9,6 +9,7 @@ using UMD.HCIL.Piccolo.Nodes;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.EventHandlers;
 using WelnoVex.AirportDesignEditor.Helpers;
+using WelnoVex.AirportDesignEditor.Interfaces;
 using WelnoVex.AirportDesignEditor.Shapes;
 using WelnoVex.AirportDesignEditor.UndoRedo;
 using WelnoVex.Flightsim.Enumerations;
@@ -58,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>The kinds drawn point by point: the number of points that ends one, 0 for a double click.</summary>
         public static readonly Dictionary<string, int> DrawnKinds = new Dictionary<string, int>
         {
-            { "Runway", 2 }, { "Guide", 2 }, { "Taxiway", 0 }, { "Apron", 0 }, { "Edge Lights", 0 }, { "Custom Ground Polygon", 0 },
+            { "Runway", 2 }, { "Guide", 2 }, { "Taxiway", 0 }, { "Apron", 0 }, { "Edge Lights", 0 }, { "Custom Ground Polygon", 0 }, { "Custom Ground Line", 0 },
         };
 
         private string addKind;
@@ -67,11 +68,13 @@ namespace WelnoVex.AirportDesignEditor
         private SceneryBase lastTaxiNode;
         private PPath drawnLine;
         private FenceHandler fenceHandler;
+        private SceneryObjectType fenceType = SceneryObjectType.FenceNoClamp;
+        private ExcludeHandler excludeHandler;
 
         partial void InitializeObjects()
         {
             ToolStripMenuItem objects = Menu("&Objects");
-            foreach (string kind in DrawnKinds.Keys.Concat(PointKinds.Keys).Concat(new[] { "Fence", "Background Image..." }))
+            foreach (string kind in DrawnKinds.Keys.Concat(PointKinds.Keys).Concat(new[] { "Boundary Fence", "Blast Fence", "Exclusion Rectangle", "Background Image..." }))
             {
                 string value = kind;
                 objects.DropDownItems.Add(value, null, (s, e) => startAdding(value));
@@ -117,13 +120,18 @@ namespace WelnoVex.AirportDesignEditor
             addLibraryObject = null;
             switch (kind)
             {
-                case "Fence": G.CurrentMode = ModeType.AddFence; break;
+                case "Boundary Fence": case "Blast Fence":
+                    // The fence handler draws the kind its type stands for: no clamp a boundary fence, else a blast fence.
+                    fenceType = kind == "Blast Fence" ? SceneryObjectType.FenceBlast : SceneryObjectType.FenceNoClamp;
+                    startFenceHandler();
+                    G.CurrentMode = ModeType.AddFence;
+                    break;
                 case "Apron": G.CurrentMode = ModeType.AddApron; break;
                 case "Edge Lights": G.CurrentMode = ModeType.EdgeLights; break;
                 case "Parking": G.CurrentMode = ModeType.AddParking; break;
                 default: G.CurrentMode = ModeType.Pointer; break;
             }
-            ShowStatus("Add " + kind + ": " + (DrawnKinds.ContainsKey(kind) || kind == "Fence"
+            ShowStatus("Add " + kind + ": " + (kind == "Exclusion Rectangle" ? "drag a rectangle on the map" : DrawnKinds.ContainsKey(kind) || kind.EndsWith("Fence")
                 ? "click each point on the map" + (kind == "Runway" || kind == "Guide" ? " (two ends)" : ", double-click to finish") : "click on the map"));
         }
 
@@ -151,7 +159,7 @@ namespace WelnoVex.AirportDesignEditor
         private void onMapClick(PInputEventArgs e)
         {
             string kind = currentKind();
-            if (kind == null || FSEnvironment.CurrentAirport == null) return;
+            if (kind == null || kind == "Exclusion Rectangle" || FSEnvironment.CurrentAirport == null) return;
             // While adding, a press selects nothing, so that the double click that ends a drawing
             // does not open the properties of what lies under it.
             G.Selection.ClearAll();
@@ -199,8 +207,11 @@ namespace WelnoVex.AirportDesignEditor
             if (kind == null || G.CurrentMode == ModeType.AddFence) return;
             G.Group = new StateGroup();
             if (kind != "Taxiway" && DrawnKinds.ContainsKey(kind)) finishDrawing(kind);
-            stopDrawing();
-            doneAdding(kind);
+            else
+            {
+                stopDrawing();
+                doneAdding(kind);
+            }
             finishAdd();
         }
 
@@ -208,17 +219,20 @@ namespace WelnoVex.AirportDesignEditor
         {
             SceneryBase item = NewDrawnObject(kind, drawnPoints);
             stopDrawing();
+            doneAdding(kind);
             if (item == null) return;
             AddObject(item);
-            var ground = item.Tag as SYRITIACustomGroundPoly;
-            // A new ground polygon is made in part 001's editor; left unconfirmed, it is not kept.
+            var ground = item.Tag as ICustomGroundShape;
+            // A new ground polygon or line is made in part 001's editor; left unconfirmed, it is not kept.
             if (ground != null && !ground.EditProperties())
             {
-                ground.CleanUp();
+                ((SYRITIAShapeBase)ground).CleanUp();
                 item.Parent.RemoveItem(item);
                 G.Group = new StateGroup();
+                ShowStatus(kind + " cancelled");
             }
-            doneAdding(kind);
+            // Confirmed, it is drawn selected: the selection holds it.
+            else if (ground != null) G.Selection.Click((SYRITIAShapeBase)ground, false);
         }
 
         private void doneAdding(string kind)
@@ -381,9 +395,10 @@ namespace WelnoVex.AirportDesignEditor
                 case "Apron": item = new Apron(); break;
                 case "Edge Lights": item = new EdgeLights(); break;
                 case "Custom Ground Polygon": item = new CustomGroundPoly(); break;
+                case "Custom Ground Line": item = new CustomGroundLine(); break;
                 default: return null;
             }
-            if (points.Count < (kind == "Edge Lights" ? 2 : 3)) return null;
+            if (points.Count < (kind == "Edge Lights" || kind == "Custom Ground Line" ? 2 : 3)) return null;
             foreach (FSPoint p in points)
                 item.AddItem("Vertex").Position = new FSPoint(p.Latitude.Decimal, p.Longitude.Decimal);
             item.Centroid();
@@ -432,11 +447,21 @@ namespace WelnoVex.AirportDesignEditor
             return trigger;
         }
 
+        /// <summary>
+        /// An approach from the place clicked to the airport: its legs, the first an initial fix, fly
+        /// to IAF (there), FAF (half way) and MAP (the airport reference point), added as waypoints.
+        /// </summary>
         private static Approach newApproach(FSPoint at)
         {
-            var approach = new Approach { Position = at };
-            foreach (string fix in new[] { "IAF", "FAF", "MAP" })
-                approach.Items.Add(new Leg { FixIdent = fix, Parent = approach });
+            var approach = new Approach { Position = at, FixIdent = "FAF" };
+            Airport airport = FSEnvironment.CurrentAirport;
+            string[] fixes = { "IAF", "FAF", "MAP" };
+            for (int i = 0; i < fixes.Length; i++)
+            {
+                AddObject(new Waypoint { WaypointIdent = fixes[i], Position = new FSPoint(at.Latitude.Decimal + (airport.Latitude - at.Latitude.Decimal) * i / 2,
+                    at.Longitude.Decimal + (airport.Longitude - at.Longitude.Decimal) * i / 2) });
+                approach.Items.Add(new Leg { LegType = i == 0 ? LegType.IF : LegType.TF, FixIdent = fixes[i], Parent = approach });
+            }
             return approach;
         }
 
@@ -454,6 +479,15 @@ namespace WelnoVex.AirportDesignEditor
             return placed(SceneryObjectType.LibraryObject, at, new LibraryObject { GUID = record.GUID, Name = record.Name });
         }
 
+        /// <summary>An exclusion rectangle between the two corners dragged, north up, in the metres its record keeps.</summary>
+        public static ExclusionRectangle NewExclusionRectangle(FSPoint start, FSPoint end)
+        {
+            var exclude = new ExclusionRectangle { Position = new FSPoint((start.Latitude.Decimal + end.Latitude.Decimal) / 2, (start.Longitude.Decimal + end.Longitude.Decimal) / 2) };
+            exclude.ExcludeHeight = Math.Abs(start.Latitude.Decimal - end.Latitude.Decimal) * 111120.0;
+            exclude.ExcludeWidth = Math.Abs(start.Longitude.Decimal - end.Longitude.Decimal) * 111120.0 * Math.Cos(exclude.Position.Latitude.Radians);
+            return exclude;
+        }
+
         /// <summary>A background image of the picture file, its middle where the user clicked.</summary>
         public static BackGroundImage NewBackgroundImage(string file, FSPoint at)
         {
@@ -467,11 +501,13 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>Draws fences with the first commit's handler while the mode is AddFence.</summary>
         private class FenceHandler : SYRITIANewFenceHandler
         {
-            public FenceHandler(PLayer lineLayer, PLayer drawLayer, Airport airport)
-                : base(lineLayer, drawLayer, lineLayer, SceneryObjectType.FenceNoClamp, airport, G.ReferencePoint, G.ReferenceOffset,
+            public FenceHandler(PLayer lineLayer, PLayer drawLayer, SceneryObjectType type, Airport airport)
+                : base(lineLayer, drawLayer, lineLayer, type, airport, G.ReferencePoint, G.ReferenceOffset,
                        G.ColorSettings, G.UndoRedoManager, G.Group)
             {
-                BoundaryGuid = BlastGuid = Guid.Empty.ToString();
+                // The profiles the properties dialog offers by default; none loaded, the empty GUID.
+                BoundaryGuid = G.DefaultBoundaryFence.Guid ?? Guid.Empty.ToString();
+                BlastGuid = G.DefaultBlastFence.Guid ?? Guid.Empty.ToString();
             }
 
             public override bool DoesAcceptEvent(PInputEventArgs e)
@@ -489,11 +525,38 @@ namespace WelnoVex.AirportDesignEditor
         private void startFenceHandler()
         {
             if (fenceHandler != null) Canvas.RemoveInputEventListener(fenceHandler);
+            if (excludeHandler != null) Canvas.RemoveInputEventListener(excludeHandler);
             fenceHandler = null;
+            excludeHandler = null;
             stopDrawing();
             if (FSEnvironment.CurrentAirport == null) return;
-            fenceHandler = new FenceHandler(Canvas.Layer, G.Layers.GetLayer(new SYRITIAShapeBase { ShapeType = ShapeType.Fence }), FSEnvironment.CurrentAirport);
+            fenceHandler = new FenceHandler(Canvas.Layer, G.Layers.GetLayer(new SYRITIAShapeBase { ShapeType = ShapeType.Fence }), fenceType, FSEnvironment.CurrentAirport);
             Canvas.AddInputEventListener(fenceHandler);
+            excludeHandler = new ExcludeHandler(this, Canvas.Layer);
+            excludeHandler.NewExclude += (start, end) =>
+            {
+                G.Group = new StateGroup();
+                AddObject(NewExclusionRectangle(start, end));
+                doneAdding("Exclusion Rectangle");
+                finishAdd();
+            };
+            Canvas.AddInputEventListener(excludeHandler);
+        }
+
+        /// <summary>Drags exclusion rectangles with the first commit's shape handler while Exclusion Rectangle is being added.</summary>
+        private class ExcludeHandler : SYRITIANewShapeHandler
+        {
+            private readonly MainEditor editor;
+
+            public ExcludeHandler(MainEditor editor, PLayer layer) : base(layer, G.ReferencePoint, G.ReferenceOffset, true)
+            {
+                this.editor = editor;
+            }
+
+            public override bool DoesAcceptEvent(PInputEventArgs e)
+            {
+                return editor.addKind == "Exclusion Rectangle" && base.DoesAcceptEvent(e);
+            }
         }
 
         private class AddInputHandler : PBasicInputEventHandler

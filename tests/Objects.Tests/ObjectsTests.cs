@@ -28,7 +28,7 @@ namespace Objects.Tests
     /// reference point in the middle; then undo and redo, Save, and Open again.
     /// </summary>
     [Collection("Editor")]
-    public class ObjectsTests : IDisposable
+    public partial class ObjectsTests : IDisposable
     {
         private readonly MainEditor main;
         private readonly string file;

@@ -151,7 +151,7 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
          }
          else
          {
-            fence = new SceneryObject.AirportRecord.Fence(SceneryObjectType.FenceClamp);
+            fence = new SceneryObject.AirportRecord.Fence(SceneryObjectType.FenceBlast);
             fence.Profile = new Guid(blastGuid);
          }
       }
@@ -201,7 +201,8 @@ namespace WelnoVex.AirportDesignEditor.EventHandlers
             syritiaFence.Draw(DrawType.Normal);
 
             // The fence is attached to the airport only after its shape is built and drawn; the
-            // add is then recorded as its own undo group.
+            // add is then recorded as its own undo group. Its position is its vertices' centroid.
+            fence.Centroid();
             fence.Parent = (SceneryObject.SceneryBase)airport;
             airport.Items.Add(fence);
             group = new StateGroup();

@@ -153,6 +153,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 				case SceneryObjectType.CustomGroundLine:
 					new SYRITIACustomGroundLine((CustomGroundLine)sceneryObject);
 					break;
+				case SceneryObjectType.ExclusionRectangle:
+					new SYRITIAExclusionRectangle((ExclusionRectangle)sceneryObject);
+					break;
 			}
 		}
 
