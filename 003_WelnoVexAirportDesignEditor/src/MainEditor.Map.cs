@@ -193,7 +193,8 @@ namespace WelnoVex.AirportDesignEditor
             if (shape == null || G.PropertyDialog == null) return;
             G.PropertyDialog.Owner = this;
             StateGroup group = G.Group = new StateGroup();
-            // A ground polygon or line opens part 001's editor, as the Lister's GP Objects list does; a cancel records nothing.
+            // A ground polygon or line opens part 001's editor, as the Lister's GP Objects list
+            // does; a cancel records nothing.
             if (shape is ICustomGroundShape)
             {
                 shape.Do(true);

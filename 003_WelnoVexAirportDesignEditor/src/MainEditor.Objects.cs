@@ -449,13 +449,15 @@ namespace WelnoVex.AirportDesignEditor
 
         /// <summary>
         /// An approach from the place clicked to the airport: its legs, the first an initial fix, fly
-        /// to IAF (there), FAF (half way) and MAP (the airport reference point), added as waypoints.
+        /// to IAF (there), FAF (half way) and MAP (the airport reference point), added as waypoints;
+        /// the fixes of a later approach are numbered after it (IAF2, ...).
         /// </summary>
         private static Approach newApproach(FSPoint at)
         {
-            var approach = new Approach { Position = at, FixIdent = "FAF" };
             Airport airport = FSEnvironment.CurrentAirport;
-            string[] fixes = { "IAF", "FAF", "MAP" };
+            int count = airport.Items.OfType<Approach>().Count();
+            string[] fixes = new[] { "IAF", "FAF", "MAP" }.Select(f => count == 0 ? f : f + (count + 1)).ToArray();
+            var approach = new Approach { Position = at, FixIdent = fixes[1] };
             for (int i = 0; i < fixes.Length; i++)
             {
                 AddObject(new Waypoint { WaypointIdent = fixes[i], Position = new FSPoint(at.Latitude.Decimal + (airport.Latitude - at.Latitude.Decimal) * i / 2,

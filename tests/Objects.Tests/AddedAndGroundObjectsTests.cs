@@ -81,7 +81,12 @@ namespace Objects.Tests
             MainEditor.ApproachEditor editor = Application.OpenForms.OfType<MainEditor.ApproachEditor>().Single();
             Assert.Same(approach, editor.Approach);
             editor.Close();
-            Approach read = reopen().Items.OfType<Airport>().Single().Items.OfType<Approach>().Single();
+            // A second approach flies through fixes of its own: IAF2 (-300, 200) to FAF2 (-150, 100).
+            menu("Approach");
+            click(at(-300, 200));
+            RectangleF first = shape(airport.Items.OfType<Approach>().Last().Items[1]).Bounds;
+            Assert.True(Math.Abs(first.Left + 300) < 1 && Math.Abs(first.Bottom - 200) < 1 && Math.Abs(first.Top - 100) < 1, first.ToString());
+            Approach read = reopen().Items.OfType<Airport>().Single().Items.OfType<Approach>().First();
             Assert.False(shape(read.Items[2]).Bounds.IsEmpty);
         }
 
