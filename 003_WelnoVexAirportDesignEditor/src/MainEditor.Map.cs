@@ -129,13 +129,14 @@ namespace WelnoVex.AirportDesignEditor
             arpLayer.AddChild(arpNode);
             if (G.ArpDrawProperties.ShowBoundingRadius)
                 arpNode.AddChild(new SYRITIACircle(2 * U.AirportBoundingRadius(airport), null, new Pen(Color.Red, 0)) { Pickable = false });
-            G.AirportZoom = G.CurrentZoom;
             CenterMap(G.CurrentZoom);
         }
 
         /// <summary>Creates the shape of each object in the tree, as DrawingServices builds them.</summary>
         private static void createShapes(SceneryBase node)
         {
+            // A vertex-drawn shape has made its vertices' shapes itself.
+            if (node.Tag is IVertexBasedShape) return;
             foreach (SceneryBase item in node.Items.ToList())
             {
                 DrawingServices.CreateShape(item);
@@ -271,7 +272,18 @@ namespace WelnoVex.AirportDesignEditor
                 if (panning || G.CurrentMode != ModeType.Pointer) return;
                 pressed = shapeOf(e.PickedNode);
                 bool add = (e.Modifiers & (Keys.Shift | Keys.Control)) != 0;
-                if (pressed == null)
+                // A vertex or handle of the selected shape reshapes it; Ctrl+Click on its edge adds a vertex there.
+                if ((pressed is SYRITIAVertex || pressed is SYRITIAHandle) && pressed.Parent.IsSelected) return;
+                if (pressed is SYRITIAEdge && (e.Modifiers & Keys.Control) != 0 && U.CanEdit(pressed.Parent.SceneryObject))
+                {
+                    G.Group = new StateGroup();
+                    pressed.Parent.Do(true);
+                    G.Group.AddItem(new ObjectState(pressed.Parent, SYRITIAStateType.Update));
+                    ((IVertexBasedShape)pressed.Parent).InsertVertex((SYRITIAEdge)pressed, e);
+                    finishAction();
+                    pressed = null;
+                }
+                else if (pressed == null)
                 {
                     if (!add) G.Selection.ClearAll();
                 }
@@ -300,14 +312,17 @@ namespace WelnoVex.AirportDesignEditor
                 if (!pressed.IsDraggable) return;
                 G.Group = new StateGroup();
                 total = SizeF.Empty;
-                foreach (SYRITIAShapeBase shape in G.Selection.Items.Where(s => s.IsDraggable && U.CanEdit(s.SceneryObject)))
+                // A vertex moves alone and a handle turns its shape, each undone through the shape it belongs to.
+                bool reshape = pressed is SYRITIAVertex || pressed is SYRITIAHandle;
+                G.RotatingObject = pressed is SYRITIAHandle ? pressed.Parent : null;
+                foreach (SYRITIAShapeBase shape in (reshape ? new[] { pressed } : G.Selection.Items.ToArray()).Where(s => s.IsDraggable && U.CanEdit(s.SceneryObject)))
                 {
-                    shape.Do(true);
-                    G.Group.AddItem(new ObjectState(shape, SYRITIAStateType.Update));
+                    (reshape ? shape.Parent : shape).Do(true);
+                    G.Group.AddItem(new ObjectState(reshape ? shape.Parent : shape, SYRITIAStateType.Update));
                     shape.StartDrag(e);
                     DragList.Add(shape);
                 }
-                G.DragStatus = SYRITIADragStatus.Dragging;
+                G.DragStatus = G.RotatingObject != null ? SYRITIADragStatus.Rotating : SYRITIADragStatus.Dragging;
             }
 
             protected override void OnDrag(object sender, PInputEventArgs e)
@@ -323,6 +338,14 @@ namespace WelnoVex.AirportDesignEditor
                     PointF start = lastCanvas, end = e.CanvasPosition;
                     band.Reset();
                     band.AddRectangle(Math.Min(start.X, end.X), Math.Min(start.Y, end.Y), Math.Abs(end.X - start.X), Math.Abs(end.Y - start.Y));
+                }
+                else if (G.RotatingObject != null && DragList.Count > 0)
+                {
+                    // The heading turns by the angle the pointer turns about the object's position.
+                    SYRITIAShapeBase turned = G.RotatingObject;
+                    PointF previous = new PointF(e.Position.X - e.Delta.Width, e.Position.Y - e.Delta.Height);
+                    turned.SceneryObject.Heading = FSMath.BoxBearing(turned.SceneryObject.Heading + FSMath.BearingBetweenPoints2D(turned.Offset, e.Position) - FSMath.BearingBetweenPoints2D(turned.Offset, previous));
+                    turned.Draw(turned.LastState);
                 }
                 else if (DragList.Count > 0)
                 {
@@ -349,6 +372,7 @@ namespace WelnoVex.AirportDesignEditor
                     shape.EndDrag();
                 }
                 DragList.Clear();
+                G.RotatingObject = null;
                 G.DragStatus = SYRITIADragStatus.NotDragging;
                 finishAction();
             }

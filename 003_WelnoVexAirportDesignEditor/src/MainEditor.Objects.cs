@@ -356,7 +356,7 @@ namespace WelnoVex.AirportDesignEditor
                 PathStart = ((TaxiwayPoint)from).Index,
                 PathEnd = parking?.Index ?? ((TaxiwayPoint)to).Index,
                 PathType = parking != null ? TaxiPathType.Parking : TaxiPathType.Taxi,
-                Position = from.Position,
+                Position = new FSPoint(from.Position.Latitude.Decimal, from.Position.Longitude.Decimal),
             };
         }
 

@@ -71,6 +71,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             ProjectIsDirty = false;
             // A zoom of 0.25 means the view starts at a quarter of full scale.
             CurrentZoom = 0.25F;
+            AirportZoom = CurrentZoom;
             CurrentMode = ModeType.Pointer;
             SyritiaObjectDictionary = new Dictionary<Guid, FSLibraryObjectRecord>();
             ImagePixelFormat = PixelFormat.Format16bppRgb555;

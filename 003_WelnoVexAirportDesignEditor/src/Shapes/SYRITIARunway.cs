@@ -161,16 +161,17 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             drawn = true;
 
             // A fresh lights node is made on every draw, so lights from an earlier draw are never
-            // reused. The approach, edge and VASI lights are then added in that order.
+            // reused. The approach, edge and VASI lights are then added in that order, once
+            // DoDrawing has set the runway's length and width that they are placed by.
             lights = new PPath();
             if (!AllNodes.Contains(lights))
                 AddChild(lights);
 
+            DoDrawing(drawType);
+
             DrawApproachLights();
             DrawRunwayLights();
             DrawVasi();
-
-            DoDrawing(drawType);
 
             SetOffset();
 

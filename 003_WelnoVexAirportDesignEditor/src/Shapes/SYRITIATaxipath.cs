@@ -216,6 +216,12 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
         }
 
+        public override void EndDrag()
+        {
+            // A path follows its points: dragged alone, it goes back between them.
+            OffsetBy(Offset.X - OffsetX, Offset.Y - OffsetY);
+        }
+
         public override string Name()
         {
             string dLength = "Length: ";
