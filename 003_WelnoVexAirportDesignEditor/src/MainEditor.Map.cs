@@ -272,7 +272,8 @@ namespace WelnoVex.AirportDesignEditor
                 if (panning || G.CurrentMode != ModeType.Pointer) return;
                 pressed = shapeOf(e.PickedNode);
                 bool add = (e.Modifiers & (Keys.Shift | Keys.Control)) != 0;
-                // A vertex or handle of the selected shape reshapes it; Ctrl+Click on its edge adds a vertex there.
+                // A vertex or handle of the selected shape reshapes it; Ctrl+Click on its edge adds a vertex there,
+                // another press on an edge is one on its shape.
                 if ((pressed is SYRITIAVertex || pressed is SYRITIAHandle) && pressed.Parent.IsSelected) return;
                 if (pressed is SYRITIAEdge && (e.Modifiers & Keys.Control) != 0 && U.CanEdit(pressed.Parent.SceneryObject))
                 {
@@ -282,8 +283,10 @@ namespace WelnoVex.AirportDesignEditor
                     ((IVertexBasedShape)pressed.Parent).InsertVertex((SYRITIAEdge)pressed, e);
                     finishAction();
                     pressed = null;
+                    return;
                 }
-                else if (pressed == null)
+                if (pressed is SYRITIAEdge) pressed = pressed.Parent;
+                if (pressed == null)
                 {
                     if (!add) G.Selection.ClearAll();
                 }

@@ -374,8 +374,8 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
                     foreach (SYRITIAEdge edge in edgeList)
                         edge.Draw(fence.LockStatus == Flightsim.Enumerations.LockStatus.Unlocked
-                            ? DrawType.Hidden
-                            : DrawType.Selected);
+                            ? DrawType.Selected
+                            : DrawType.Hidden);
                     break;
                 }
             }
