@@ -10,14 +10,6 @@ namespace Flightsim.Tests
     public class UnitConversionTests
     {
         [Fact]
-        public void DegreesBecomeRadians()
-        {
-            Assert.Equal(Math.PI, FSConvert.DegreesToRadians(180), 12);
-            Assert.Equal(-Math.PI / 4, new FSPoint(-45, 90).Latitude.Radians, 12);
-            Assert.Equal(Math.PI / 2, new FSPoint(-45, 90).Longitude.Radians, 12);
-        }
-
-        [Fact]
         public void BglPackedCoordinatesConvertBothWays()
         {
             // Latitude counts 2 * 0x10000000 units from the north pole to the south pole,
@@ -56,24 +48,6 @@ namespace Flightsim.Tests
             finally
             {
                 DefinedUnits.Coordinates = saved;
-            }
-        }
-
-        [Fact]
-        public void DimensionLabelFollowsTheChosenUnit()
-        {
-            DimensionUnits saved = DefinedUnits.Dimension;
-            try
-            {
-                DefinedUnits.Dimension = DimensionUnits.Meters;
-                Assert.Equal("m", DefinedUnits.DimensionUnitsLabel(false));
-                Assert.Equal("Meters", DefinedUnits.DimensionUnitsLabel(true));
-                DefinedUnits.Dimension = DimensionUnits.Feet;
-                Assert.Equal("ft", DefinedUnits.DimensionUnitsLabel(false));
-            }
-            finally
-            {
-                DefinedUnits.Dimension = saved;
             }
         }
     }

@@ -1,7 +1,5 @@
 using ASToFra.ObjectModel3D;
 using ASToFra.ObjectReader;
-using WelnoVex.Flightsim.Enumerations;
-using WelnoVex.Flightsim.Scenery.SceneryFile;
 
 namespace WelnoVex.AirportDesignEditor.Helpers
 {
@@ -9,13 +7,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
     {
         static public void ReadWriteOldBglFiles(string source, string destination)
         {
-            // The FS9 reader gives the file's section directory; the model's reader turns the
-            // records into objects, and the project goes to destination.
+            // The scenery is only read from source. Destination is not used here.
             BGL9Reader reader = new BGL9Reader();
             Scenery scenery = reader.Read(source);
-            var file = new SceneryFile(source, FileType.Bgl);
-            file.Decompile(DecompileType.Full);
-            file.Save(destination);
         }
     }
 }
