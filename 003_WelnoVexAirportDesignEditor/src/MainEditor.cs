@@ -90,6 +90,7 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>A project holding one airport, from what the user gives.</summary>
         public void NewProject()
         {
+            if (!ProjectMayBeDropped()) return;
             using (var dialog = new NewAirportDialog())
             {
                 if (dialog.ShowDialog(this) != DialogResult.OK) return;
@@ -109,6 +110,7 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>Opens the project file given, or the one the user picks.</summary>
         public void OpenProject(string fileName)
         {
+            if (!ProjectMayBeDropped()) return;
             if (fileName == null)
             {
                 GetPathArgs pick = DialogHelper.OpenFile("Open Project", G.DefaultProjectSettings.ProjectFolder, DialogHelper.ProjectFilter);
@@ -145,6 +147,20 @@ namespace WelnoVex.AirportDesignEditor
             Text = ProgramTitle + " - " + file.Filename;
             ShowStatus("Saved " + file.Filename);
             return true;
+        }
+
+        /// <summary>Asks before unsaved edits are dropped: Yes saves, No discards, Cancel keeps the project.</summary>
+        private bool ProjectMayBeDropped()
+        {
+            if (!G.ProjectIsDirty || FSEnvironment.SceneryFile == null) return true;
+            DialogResult answer = MessageBox.Show(this, "Save the changes to the project?", Text, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);
+            return answer == DialogResult.Yes ? SaveProject(false) : answer == DialogResult.No;
+        }
+
+        protected override void OnFormClosing(FormClosingEventArgs e)
+        {
+            e.Cancel = e.Cancel || !ProjectMayBeDropped();
+            base.OnFormClosing(e);
         }
 
         /// <summary>Raised when a project has been made, opened or read into the window.</summary>

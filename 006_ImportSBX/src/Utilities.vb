@@ -97,9 +97,9 @@ Module Utilities
     ' #### Date   : 6/8/2013
     ' #### Ref    : 
     Private Function GetEncoding(sPath As String) As Encoding
-        ' Files shorter than 4 bytes, missing files and read errors give Encoding.Default. Any of
-        ' the listed byte-order marks gives Encoding.Unicode, so writers that take the encoding
-        ' from here save such files as UTF-16 little-endian.
+        ' Files shorter than 4 bytes, missing files and read errors give Encoding.Default. A UTF-8
+        ' byte-order mark gives Encoding.UTF8, any of the other listed marks Encoding.Unicode, so
+        ' writers that take the encoding from here save such files as UTF-16 little-endian.
         Dim stream As FileStream = Nothing
         Dim buffer(3) As Byte   ' # Buffer for the encoding detection.
         Dim DetectedEncoding As Encoding = Encoding.Default
@@ -111,8 +111,9 @@ Module Utilities
                     'FF FE = UTF-16, little endian
                     'FE FF = UTF-16, big endian
                     '00 00 FE FF = UTF-32, big-endian 
-                    If (buffer(0) = &HEF AndAlso buffer(1) = &HBB AndAlso buffer(2) = &HBF) OrElse
-                       (buffer(0) = &HFF AndAlso buffer(1) = &HFE) OrElse
+                    If buffer(0) = &HEF AndAlso buffer(1) = &HBB AndAlso buffer(2) = &HBF Then
+                        DetectedEncoding = System.Text.Encoding.UTF8
+                    ElseIf (buffer(0) = &HFF AndAlso buffer(1) = &HFE) OrElse
                        (buffer(0) = &HFE AndAlso buffer(1) = &HFF) OrElse
                        (buffer(0) = 0 AndAlso buffer(1) = 0 AndAlso buffer(2) = &HFE AndAlso buffer(3) = &HFF) Then
                         DetectedEncoding = System.Text.Encoding.Unicode

@@ -65,6 +65,7 @@ namespace AirportTools.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             foreach (Form form in Application.OpenForms.Cast<Form>().ToArray()) form.Close();
         }
 

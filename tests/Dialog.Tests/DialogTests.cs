@@ -81,6 +81,7 @@ namespace Dialog.Tests
         public void Dispose()
         {
             G.PropertyDialog.Hide();
+            G.ProjectIsDirty = false;
             main.Close();
         }
 

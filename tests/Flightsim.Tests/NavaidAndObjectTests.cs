@@ -265,7 +265,7 @@ namespace Flightsim.Tests
                 "[Area.001]", "Title=World", "Local=Scenery\\World", "Layer=1", "Active=TRUE",
                 "[Area.002]", "Local=Low", "Layer=2", "Active=TRUE", "[Area.003]", "Local=Off", "Layer=3", "Active=FALSE",
                 "[Area.004]", "Local=High", "Layer=4", "Active=TRUE", "[Area.005]", "Local=Gone", "Layer=5", "Active=TRUE"));
-            FSEnvironment.SceneryConfigPath = Path.Combine(root, "scenery.cfg");
+            FSEnvironment.SceneryConfigPath = root;
             try
             {
                 var controller = new SceneryInformationController();

@@ -7,7 +7,7 @@ Imports Xunit
 ''' fresh copy of bin/, whose data files the part reads and writes; the tests read the events it
 ''' prints and the files it leaves.
 ''' </summary>
-Public Class GroundPolysTests
+Partial Public Class GroundPolysTests
     Private Const EDITOR As String = "SYRITIA-GP Ground Poly Editor:"
     Private Const GO As String = "Compile Parameters:btnGo"
     ' A concave L-shaped polygon in radians (ID, type, layer, count, "lat|lon" each).

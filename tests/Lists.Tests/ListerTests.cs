@@ -68,6 +68,7 @@ namespace Lists.Tests
         public void Dispose()
         {
             lister.Close();
+            G.ProjectIsDirty = false;
             main.Close();
         }
 

@@ -63,6 +63,7 @@ namespace Map.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             main.Close();
         }
 

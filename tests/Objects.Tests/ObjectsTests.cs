@@ -51,6 +51,7 @@ namespace Objects.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             main.Close();
         }
 

@@ -42,6 +42,7 @@ namespace Plugins.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             main?.Close();
         }
 

@@ -25,7 +25,7 @@ namespace SceneryFiles.Tests
     /// missing), holding BGL files that the compiler stand-in made from projects.
     /// </summary>
     [Collection("Editor")]
-    public class SceneryFilesTests : IDisposable
+    public partial class SceneryFilesTests : IDisposable
     {
         private static string template;
         private static readonly Guid Hangar = Guid.NewGuid();
@@ -50,7 +50,7 @@ namespace SceneryFiles.Tests
                 "[Area.004]", "Local=" + Path.Combine(sim, "Addon Scenery", "Off"), "Layer=4", "Active=FALSE",
                 " [Area.005] ", " Local = Addon Scenery\\High ", "Layer=5", "Active=true",
                 "[Area.006]", "Local=Addon Scenery\\Gone", "Layer=6", "Active=TRUE"));
-            FSEnvironment.SceneryConfigPath = Path.Combine(sim, "scenery.cfg");
+            FSEnvironment.SceneryConfigPath = sim;
             FSGlobal.StockAirportList["KFPA"] = new FSNameRecord("KFPA|Stock Field|" + Path.Combine(sim, "Scenery", "0501", "scenery", "apx_kfpa.bgl"));
             // Each message box is answered as the test sets, and its caption kept.
             answerer.Tick += (s, e) =>
@@ -71,6 +71,7 @@ namespace SceneryFiles.Tests
         {
             answerer.Dispose();
             form.Close();
+            G.ProjectIsDirty = false;
             main.Close();
         }
 
@@ -186,7 +187,7 @@ namespace SceneryFiles.Tests
             Assert.Equal(new[] { "0003", "0002" }, Scan(false, true).Select(r => r.Substring(0, 4)).Skip(1));
 
             // Without scenery.cfg the scan fails with the reason and keeps the list.
-            FSEnvironment.SceneryConfigPath = Path.Combine(sim, "none.cfg");
+            FSEnvironment.SceneryConfigPath = Path.Combine(sim, "none");
             messages.Clear();
             Assert.Equal(3, Scan().Count);
             Assert.Equal(new[] { "Error" }, messages);

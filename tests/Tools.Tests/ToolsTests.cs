@@ -17,7 +17,7 @@ using Xunit;
 namespace Tools.Tests
 {
     [Collection("Editor")]
-    public class ToolsTests
+    public partial class ToolsTests
     {
         private readonly EditorFixture editor;
 

@@ -86,7 +86,8 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// </summary>
         public void Dispose()
         {
-
+            // The attachments keep the log and project files open until the mail is disposed.
+            if (this.mail != null) this.mail.Dispose();
         }
 
         /// <summary>
@@ -123,6 +124,12 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 if (this.logFilename != string.Empty)
                 {
                     this.mail.Attachments.Add(new Attachment(this.logFilename));
+                }
+
+                // Send Log's "Include the project" box adds the open project's file.
+                if (G.IncludeProjectInSendLog && Flightsim.Helpers.FSEnvironment.SceneryFile != null && System.IO.File.Exists(Flightsim.Helpers.FSEnvironment.SceneryFile.Filename))
+                {
+                    this.mail.Attachments.Add(new Attachment(Flightsim.Helpers.FSEnvironment.SceneryFile.Filename));
                 }
 
                 // username

@@ -103,7 +103,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 			}
 		}
 		private void SetupTextureOptions() {
-			String filePath = Path.Combine(sourcePath, "lines_def.txt");
+			String filePath = Path.Combine(sourcePath, "Lines_Def.txt");
 			
 			if(!File.Exists(filePath)){
 				this.importGpTextures.Enabled = false;

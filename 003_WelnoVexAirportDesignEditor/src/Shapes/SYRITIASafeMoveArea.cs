@@ -143,7 +143,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 case FSVersion.FSXSE:
                 case FSVersion.ESP:
                 case FSVersion.P32:
-                case FSVersion.P34:
+                case FSVersion.P35:
                     // For these simulator targets only a TACAN gets an area, a 29 nautical mile
                     // circle.
                     if (item.Type != SceneryObjectType.Tacan) return;

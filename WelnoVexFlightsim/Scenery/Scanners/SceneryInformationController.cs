@@ -31,7 +31,7 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
     }
 
     /// <summary>
-    /// Scans the scenery areas that scenery.cfg (FSEnvironment.SceneryConfigPath) lists for the
+    /// Scans the scenery areas that scenery.cfg (in the folder FSEnvironment.SceneryConfigPath) lists for the
     /// BGL files (and the ones disabled as .adedis) that hold an airport, or scenery objects near
     /// the open airport, and lists them by priority: the highest layer first. An area's Local
     /// folder is taken relative to the folder of scenery.cfg; an area under "Scenery\" is stock, and
@@ -55,7 +55,7 @@ namespace WelnoVex.Flightsim.Scenery.Scanners
         {
             if (args == null) throw new ArgumentNullException(nameof(args));
             if (string.IsNullOrEmpty(args.ScanIdent)) throw new ArgumentOutOfRangeException(nameof(args), "No airport ident to scan for");
-            var config = FSEnvironment.SceneryConfigPath;
+            var config = Path.Combine(FSEnvironment.SceneryConfigPath, "scenery.cfg");
             if (!File.Exists(config)) throw new FileNotFoundException("The scenery config file was not found", config);
             Filter = args;
             matchingFiles.Clear();
