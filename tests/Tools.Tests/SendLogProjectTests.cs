@@ -48,6 +48,8 @@ namespace Tools.Tests
                     string attachment = message.Substring(message.IndexOf("attachment; filename=klog.ad4", StringComparison.OrdinalIgnoreCase));
                     attachment = string.Concat(attachment.Split(new[] { Environment.NewLine }, StringSplitOptions.None).SkipWhile(l => l.Length > 0).Skip(1).TakeWhile(l => l.Length > 0));
                     Assert.Equal(File.ReadAllBytes(file), Convert.FromBase64String(attachment));
+                    // The mail lets go of the files it attached: the project saves again.
+                    Assert.True(main.SaveProject(false));
                 }
                 finally
                 {

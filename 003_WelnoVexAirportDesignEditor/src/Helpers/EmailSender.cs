@@ -86,8 +86,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// </summary>
         public void Dispose()
         {
-            // The attachments keep the log and project files open until the mail is disposed.
-            if (this.mail != null) this.mail.Dispose();
+            // The attachments keep the log and project files open until they are disposed.
+            if (this.mail != null)
+                foreach (Attachment attachment in this.mail.Attachments) attachment.Dispose();
         }
 
         /// <summary>
