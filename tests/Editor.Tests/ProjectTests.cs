@@ -10,7 +10,7 @@ using Xunit;
 namespace Editor.Tests
 {
     [Collection("Editor")]
-    public class ProjectTests
+    public partial class ProjectTests
     {
         private readonly EditorFixture editor;
 

@@ -9,16 +9,8 @@ using Xunit;
 
 namespace Editor.Tests
 {
-    [Collection("Editor")]
-    public class UnsavedChangesTests
+    public partial class ProjectTests
     {
-        private readonly EditorFixture editor;
-
-        public UnsavedChangesTests(EditorFixture editor)
-        {
-            this.editor = editor;
-        }
-
         /// <summary>File > Exit with an unsaved project asks: Cancel keeps the editor open, Yes saves and closes.</summary>
         [Fact]
         public void ExitAsksBeforeDroppingAnUnsavedProject()
