@@ -86,7 +86,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// </summary>
         public void Dispose()
         {
-
+            // The attachments keep the log and project files open until they are disposed.
+            if (this.mail != null)
+                foreach (Attachment attachment in this.mail.Attachments) attachment.Dispose();
         }
 
         /// <summary>
@@ -123,6 +125,12 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                 if (this.logFilename != string.Empty)
                 {
                     this.mail.Attachments.Add(new Attachment(this.logFilename));
+                }
+
+                // Send Log's "Include the project" box adds the open project's file.
+                if (G.IncludeProjectInSendLog && Flightsim.Helpers.FSEnvironment.SceneryFile != null && System.IO.File.Exists(Flightsim.Helpers.FSEnvironment.SceneryFile.Filename))
+                {
+                    this.mail.Attachments.Add(new Attachment(Flightsim.Helpers.FSEnvironment.SceneryFile.Filename));
                 }
 
                 // username
