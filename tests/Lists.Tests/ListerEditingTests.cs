@@ -60,6 +60,7 @@ namespace Lists.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             G.PropertyDialog.Hide();
             lister.Close();
             main.Close();

@@ -67,6 +67,7 @@ namespace Map.Tests
 
         public void Dispose()
         {
+            G.ProjectIsDirty = false;
             main.Close();
         }
 
