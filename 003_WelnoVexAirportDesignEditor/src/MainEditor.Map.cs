@@ -82,7 +82,8 @@ namespace WelnoVex.AirportDesignEditor
             foreach (ModeType type in Enum.GetValues(typeof(ModeType)))
             {
                 ModeType value = type;
-                mode.DropDownItems.Add(new ToolStripMenuItem(value.ToString(), null, (s, e) => G.CurrentMode = value) { Tag = value });
+                // A mode picked ends what the Objects menu was adding.
+                mode.DropDownItems.Add(new ToolStripMenuItem(value.ToString(), null, (s, e) => { stopDrawing(); addKind = null; G.CurrentMode = value; }) { Tag = value });
             }
             mode.DropDownOpening += (s, e) =>
             {
@@ -187,11 +188,14 @@ namespace WelnoVex.AirportDesignEditor
 
         private bool mapPanned;
 
-        /// <summary>Opens the properties dialog on the selected object through Shape.Edit, as one undo step.</summary>
+        /// <summary>Opens the properties dialog on the selected object through Shape.Edit, as one undo step (an approach's leg: the approach editor).</summary>
         public void EditSelection()
         {
             SYRITIAShapeBase shape = G.Selection.FirstSelected;
             if (shape == null || G.PropertyDialog == null) return;
+            // An approach's leg opens the approach editor on it, as its own "Edit Approach..." does.
+            var approach = approachOf(shape.SceneryObject);
+            if (approach != null) { EditApproach(approach, shape.SceneryObject); return; }
             G.PropertyDialog.Owner = this;
             StateGroup group = G.Group = new StateGroup();
             // A ground polygon or line opens part 001's editor, as the Lister's GP Objects list

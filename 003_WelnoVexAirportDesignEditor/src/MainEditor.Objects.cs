@@ -219,8 +219,8 @@ namespace WelnoVex.AirportDesignEditor
         {
             SceneryBase item = NewDrawnObject(kind, drawnPoints);
             stopDrawing();
-            doneAdding(kind);
             if (item == null) return;
+            doneAdding(kind);
             AddObject(item);
             var ground = item.Tag as ICustomGroundShape;
             // A new ground polygon or line is made in part 001's editor; left unconfirmed, it is not kept.
