@@ -309,7 +309,8 @@ namespace WelnoVex.AirportDesignEditor
         private static void drawTree(SceneryBase item)
         {
             DrawingServices.CreateShape(item);
-            if (item is TaxiwayParking) return;
+            // A vertex-drawn shape has made its vertices' shapes itself, as when a project is opened.
+            if (item is TaxiwayParking || item.Tag is IVertexBasedShape) return;
             foreach (SceneryBase child in item.Items) drawTree(child);
         }
 
