@@ -306,6 +306,12 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             }
         }
 
+        public override void EndDrag()
+        {
+            // The moved fence stands at its vertices' centroid, as a new one does.
+            fence.Centroid();
+        }
+
         public void Rotate(double heading)
         {
             // The centroid becomes the pivot for rotating every vertex by the given heading.
