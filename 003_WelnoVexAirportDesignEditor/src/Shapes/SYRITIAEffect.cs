@@ -46,7 +46,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         public override void Do(bool cascade)
         {
-            effect.Do(true);
+            sceneryObject.Do(true);
             SaveState();
             // A new action pushes the current state and clears redo, so redo is only possible
             // straight after an undo.
@@ -60,7 +60,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // either.
             if (undoStack.Count > 0)
             {
-                effect.Undo(true);
+                sceneryObject.Undo(true);
                 SaveState();
                 redoStack.Push(currentState);
                 // Order matters: the present state goes to the redo stack before the popped one is
@@ -74,7 +74,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             if (redoStack.Count > 0)
             {
-                effect.Redo(true);
+                sceneryObject.Redo(true);
                 SaveState();
                 // Mirror of Undo: the present state goes back onto the undo stack before the redo
                 // state is restored.
