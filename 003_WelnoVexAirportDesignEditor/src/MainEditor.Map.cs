@@ -327,7 +327,7 @@ namespace WelnoVex.AirportDesignEditor
                 // A vertex moves alone and a handle turns its shape, each undone through the shape it belongs to.
                 bool reshape = pressed is SYRITIAVertex || pressed is SYRITIAHandle;
                 G.RotatingObject = pressed is SYRITIAHandle ? pressed.Parent : null;
-                foreach (SYRITIAShapeBase shape in (reshape ? new[] { pressed } : G.Selection.Items.ToArray()).Where(s => s.IsDraggable && U.CanEdit(s.SceneryObject)))
+                foreach (SYRITIAShapeBase shape in (reshape ? new[] { pressed } : G.Selection.Items.ToArray()).Where(s => s.IsDraggable && U.CanEdit((reshape ? s.Parent : s).SceneryObject)))
                 {
                     (reshape ? shape.Parent : shape).Do(true);
                     G.Group.AddItem(new ObjectState(reshape ? shape.Parent : shape, SYRITIAStateType.Update));
