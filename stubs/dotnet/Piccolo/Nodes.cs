@@ -182,7 +182,15 @@ namespace UMD.HCIL.Piccolo.Nodes
             var r = Bounds;
             r.Inflate(reach, reach);
             if (!r.Contains(point)) return false;
-            if (Brush != null && path.IsVisible(point)) return true;
+            // libgdiplus flattens curves coarsely in the path's own units, missing the inside of a
+            // small ellipse, so the fill is tested at the screen's scale.
+            if (Brush != null)
+                using (var screen = (GraphicsPath)path.Clone())
+                using (var m = new Matrix(1 / pixel, 0, 0, 1 / pixel, 0, 0))
+                {
+                    screen.Transform(m);
+                    if (screen.IsVisible(point.X / pixel, point.Y / pixel)) return true;
+                }
             if (pen == null) return false;
             using (var wide = new Pen(Color.Black, reach * 2)) return path.IsOutlineVisible(point, wide);
         }
