@@ -44,6 +44,7 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>Opens a BGL file's airports and navaids as a new project; Save asks for its project file.</summary>
         public void OpenBglProject(string bglPath)
         {
+            if (!ProjectMayBeDropped()) return;
             var file = new SceneryFile(bglPath, FileType.Bgl);
             file.Decompile(DecompileType.Full);
             file.Filename = null;
@@ -65,6 +66,7 @@ namespace WelnoVex.AirportDesignEditor
                 airport = stock.GetSingleAirport(icao);
             }
             if (airport == null && FSEnvironment.CurrentAirport != null && FSEnvironment.CurrentAirport.ICAO == icao) return;
+            if (!ProjectMayBeDropped()) return;
             var file = new SceneryFile { ProjectName = icao };
             airport = airport ?? new Airport { ICAO = icao, AirportName = name };
             airport.AirportIsStock = true;

@@ -191,7 +191,7 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
                     if (!f.IsNotSerialized && f.Name != "<Parent>k__BackingField") yield return f;
         }
 
-        /// <summary>Field values: items as a list of the same objects, positions as copies.</summary>
+        /// <summary>Field values: items as a list of the same objects, positions and child records as copies.</summary>
         private Dictionary<FieldInfo, object> Snapshot()
         {
             var state = new Dictionary<FieldInfo, object>();
@@ -219,7 +219,13 @@ namespace WelnoVex.Flightsim.Scenery.SceneryObject
 
         private static object Copy(object value)
         {
-            return value is FSPoint p ? new FSPoint(p.Latitude.Decimal, p.Longitude.Decimal) : value;
+            if (value is FSPoint p) return new FSPoint(p.Latitude.Decimal, p.Longitude.Decimal);
+            // A runway's markings, lights, extensions and VASIs, which the properties dialog changes in place.
+            if (value != null && !(value is SceneryBase) && value.GetType().Namespace.StartsWith("WelnoVex.Flightsim.Scenery"))
+                return MemberwiseCloneMethod.Invoke(value, null);
+            return value;
         }
+
+        private static readonly MethodInfo MemberwiseCloneMethod = typeof(object).GetMethod("MemberwiseClone", BindingFlags.Instance | BindingFlags.NonPublic);
     }
 }
