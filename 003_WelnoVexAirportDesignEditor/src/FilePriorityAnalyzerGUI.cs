@@ -432,8 +432,10 @@ namespace WelnoVex.AirportDesignEditor
                 "Load All Files", MessageBoxButtons.OKCancel, MessageBoxIcon.Asterisk) == DialogResult.Cancel)
                 return;
             // Raises OpenStockAirport first so the files below are applied on top of it. This does
-            // nothing if the ident is not a stock airport or nobody is subscribed.
-            LoadStockAirport();
+            // nothing if the ident is not a stock airport or nobody is subscribed; Load All stops
+            // when the user cancels there and keeps the open project.
+            if (!LoadStockAirport())
+                return;
             services.StripDisplayOnlySceneryFile();
             services.StripDisplayOnlyAirport();
             int num = controller.MatchingFiles().Count;
@@ -533,17 +535,19 @@ namespace WelnoVex.AirportDesignEditor
             }
         }
 
-        private void LoadStockAirport()
+        private bool LoadStockAirport()
         {
             string ident = identToFind.Text.ToUpper();
             if (!FSGlobal.StockAirportList.ContainsKey(ident))
-                return;
+                return true;
             if (OpenStockAirport != null)
             {
                 AirportSelectedEventArgs e = new AirportSelectedEventArgs();
                 e.NameRecord = FSGlobal.StockAirportList[ident];
                 OpenStockAirport(e);
+                return !e.Cancel;
             }
+            return true;
         }
 
         private void OnOpenButtonClick(object sender, EventArgs e)

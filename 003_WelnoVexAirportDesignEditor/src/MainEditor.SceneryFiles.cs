@@ -28,7 +28,7 @@ namespace WelnoVex.AirportDesignEditor
             {
                 priorityAnalyzer = new FilePriorityAnalyzerGUI();
                 priorityAnalyzer.OpenBglFile += OpenBglProject;
-                priorityAnalyzer.OpenStockAirport += e => OpenStockAirport(e.NameRecord.Icao, e.NameRecord.Name, e.NameRecord.FileData);
+                priorityAnalyzer.OpenStockAirport += e => e.Cancel = !OpenStockAirport(e.NameRecord.Icao, e.NameRecord.Name, e.NameRecord.FileData);
                 priorityAnalyzer.LoadAllCompleted += result =>
                 {
                     LoadProject(FSEnvironment.SceneryFile, G.ProjectLoadType);
@@ -55,8 +55,9 @@ namespace WelnoVex.AirportDesignEditor
         /// <summary>
         /// Makes the stock airport the project: the airport read from its stock BGL file, or, where
         /// that file is not there, the open project when it is that airport, else a bare airport.
+        /// False when the user cancels at the save question and keeps the open project.
         /// </summary>
-        public void OpenStockAirport(string icao, string name, FileInfo stockFile)
+        public bool OpenStockAirport(string icao, string name, FileInfo stockFile)
         {
             Airport airport = null;
             if (stockFile != null && stockFile.Exists)
@@ -65,8 +66,8 @@ namespace WelnoVex.AirportDesignEditor
                 stock.Decompile(DecompileType.Full);
                 airport = stock.GetSingleAirport(icao);
             }
-            if (airport == null && FSEnvironment.CurrentAirport != null && FSEnvironment.CurrentAirport.ICAO == icao) return;
-            if (!ProjectMayBeDropped()) return;
+            if (airport == null && FSEnvironment.CurrentAirport != null && FSEnvironment.CurrentAirport.ICAO == icao) return true;
+            if (!ProjectMayBeDropped()) return false;
             var file = new SceneryFile { ProjectName = icao };
             airport = airport ?? new Airport { ICAO = icao, AirportName = name };
             airport.AirportIsStock = true;
@@ -74,6 +75,7 @@ namespace WelnoVex.AirportDesignEditor
             file.Items.Add(airport);
             G.CurrentProjectSettings = ProjectSettings.Load(string.Empty, G.DefaultProjectSettings);
             LoadProject(file, ProjectLoadType.FromStock);
+            return true;
         }
     }
 }

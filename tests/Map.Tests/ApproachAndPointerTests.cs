@@ -23,7 +23,7 @@ namespace Map.Tests
 {
     /// <summary>
     /// An approach added from the Objects menu, its legs edited from the map and deleted from the
-    /// Approaches list; adding ended by Mode > Pointer. The airport has a tower 100 m east of its
+    /// Approaches list, undone and redone; adding ended by Mode > Pointer. The airport has a tower 100 m east of its
     /// reference point, which is in the middle of the map at one pixel per metre.
     /// </summary>
     [Collection("Editor")]
@@ -125,6 +125,31 @@ namespace Map.Tests
             lister.Close();
             Assert.Empty(FSEnvironment.CurrentAirport.Items.OfType<Approach>());
             Assert.All(legs, l => Assert.False(onMap(l)));
+        }
+
+        [Fact]
+        public void UndoOfAnAddedApproachTakesItsLegsOffTheMapAndRedoDrawsThem()
+        {
+            var legs = newApproach().Items.Select(l => (SYRITIAShapeBase)l.Tag).ToList();
+            main.UndoMap();
+            Assert.Empty(FSEnvironment.CurrentAirport.Items.OfType<Approach>());
+            Assert.All(legs, l => Assert.False(onMap(l)));
+            main.RedoMap();
+            Assert.All(legs, l => Assert.True(onMap(l)));
+        }
+
+        [Fact]
+        public void ALegDeletedAndUndoneStandsInItsOldPlace()
+        {
+            Approach approach = newApproach();
+            var legs = approach.Items.ToList();
+            // The IAF to FAF leg, half way between them.
+            click(at(225, -150));
+            Assert.Same(legs[1].Tag, G.Selection.FirstSelected);
+            main.DeleteSelection();
+            Assert.Equal(2, approach.Items.Count);
+            main.UndoMap();
+            Assert.Equal(legs, approach.Items);
         }
 
         [Fact]

@@ -274,6 +274,26 @@ namespace SceneryFiles.Tests
             Assert.NotNull(hangar.Tag);
         }
 
+        /// <summary>OK on Load All's own question, then Cancel on the save question of the edited project: it stays as it was and nothing is merged.</summary>
+        [Fact]
+        public void LoadAllCancelledAtTheSaveQuestionLeavesTheProject()
+        {
+            var project = new SceneryFile { ProjectName = "KOLD" };
+            project.Items.Add(new Airport { ICAO = "KOLD", AirportName = "Old Field", Parent = project, Position = new FSPoint(47.53, -122.302) });
+            string file = Path.Combine(sim, "kold.ad4");
+            project.Save(file);
+            main.OpenProject(file);
+            G.ProjectIsDirty = true;
+            Scan(false, false, false, true);
+            answerer.Tick += (s, e) => { if (messages.Contains("Load All Files")) answer = DialogResult.Cancel; };
+            Click("loadAllButton");
+            Assert.Equal(new[] { "Load All Files", main.Text }, messages.Where(m => m != "Airport Stock Folder"));
+            Assert.True(main.SaveProject(false));
+            SceneryFile saved = SceneryFile.Open(file);
+            Assert.Equal(new[] { "KOLD" }, saved.Items.OfType<Airport>().Select(a => a.ICAO));
+            Assert.Empty(saved.Items.OfType<Vor>());
+        }
+
         [Fact]
         public void LoadAllAppliesTheDeleteRecordAndExclusionOfAHigherFile()
         {

@@ -1,3 +1,4 @@
+using System.Collections.Generic;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.AirportDesignEditor.Shapes;
@@ -15,12 +16,15 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
         private readonly SceneryBase owner;
         /// <summary>The surface a taxi point or path draws on its own layer, which leaves and returns with it.</summary>
         private readonly SYRITIAShapeBase surface;
+        /// <summary>Where the record stood among its parent's items, where it is put back.</summary>
+        private readonly int index;
 
         public ObjectState(SYRITIAShapeBase shape, SYRITIAStateType stateType)
         {
             Shape = shape;
             StateType = stateType;
             owner = shape?.SceneryObject?.Parent;
+            index = owner?.Items.IndexOf(shape.SceneryObject) ?? -1;
             surface = (SYRITIAShapeBase)(shape as SYRITIATaxipath)?.Surface ?? (shape as SYRITIATaxiPoint)?.Surface;
         }
 
@@ -55,6 +59,7 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
             G.Selection.Remove(Shape);
             G.Layers.RemoveShapeFromLayer(Shape);
             if (surface != null) G.Layers.RemoveShapeFromLayer(surface);
+            legs().ForEach(G.Layers.RemoveShapeFromLayer);
         }
 
         private void restore()
@@ -62,11 +67,27 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
             var item = Shape.SceneryObject;
             if (item != null && owner != null && !owner.Items.Contains(item))
             {
-                owner.Items.Add(item);
+                owner.Items.Insert(index < 0 || index > owner.Items.Count ? owner.Items.Count : index, item);
                 item.Parent = owner;
             }
             if (surface != null) G.Layers.AssignLayer(surface);
             G.Layers.AssignLayer(Shape);
+            legs().ForEach(G.Layers.AssignLayer);
+        }
+
+        /// <summary>The shapes an approach is drawn by, its legs', which leave and return with it.</summary>
+        private List<SYRITIAShapeBase> legs()
+        {
+            var found = new List<SYRITIAShapeBase>();
+            if (Shape.ShapeType != ShapeType.Approach || Shape.SceneryObject == null) return found;
+            var items = new Stack<SceneryBase>(Shape.SceneryObject.Items);
+            while (items.Count > 0)
+            {
+                var item = items.Pop();
+                if (item.Tag is SYRITIAShapeBase) found.Add((SYRITIAShapeBase)item.Tag);
+                item.Items.ForEach(items.Push);
+            }
+            return found;
         }
     }
 }
