@@ -1,3 +1,4 @@
+using System.Collections.Generic;
 using WelnoVex.AirportDesignEditor.Shapes;
 using WelnoVex.Flightsim.Enumerations;
 using WelnoVex.Flightsim.Scenery.SceneryObject;
@@ -14,6 +15,20 @@ namespace WelnoVex.AirportDesignEditor.Helpers
 {
 	public static class DrawingServices
 	{
+		/// <summary>The shapes that the object and its items draw with: an approach is drawn by its legs.</summary>
+		public static List<SYRITIAShapeBase> ShapesOf(SceneryBase sceneryObject)
+		{
+			var found = new List<SYRITIAShapeBase>();
+			var items = new Stack<SceneryBase>(new[] { sceneryObject });
+			while (items.Count > 0)
+			{
+				var item = items.Pop();
+				if (item.Tag is SYRITIAShapeBase) found.Add((SYRITIAShapeBase)item.Tag);
+				item.Items.ForEach(items.Push);
+			}
+			return found;
+		}
+
 		public static void CreateShape(SceneryBase sceneryObject)
 		{
 			// Tag must hold an SYRITIAShapeBase or be null, otherwise the cast throws.

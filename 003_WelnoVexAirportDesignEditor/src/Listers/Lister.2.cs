@@ -727,13 +727,8 @@ namespace WelnoVex.AirportDesignEditor.Listers {
 
         private void DeleteObjectSafely(SceneryBase selected) {
             selected.Parent.Items.Remove(selected);
-            // What it and its items draw leaves the map with it: an approach is drawn by its legs.
-            var items = new Stack<SceneryBase>(new[] { selected });
-            while (items.Count > 0) {
-                var item = items.Pop();
-                if (item.Tag is SYRITIAShapeBase) G.Layers.RemoveShapeFromLayer((SYRITIAShapeBase) item.Tag);
-                item.Items.ForEach(items.Push);
-            }
+            // What it and its items draw leaves the map with it.
+            DrawingServices.ShapesOf(selected).ForEach(G.Layers.RemoveShapeFromLayer);
         }
 
         private void OnDeleteClick(object sender, EventArgs e) {

@@ -1,4 +1,3 @@
-using System.Collections.Generic;
 using WelnoVex.AirportDesignEditor.Enumerations;
 using WelnoVex.AirportDesignEditor.Helpers;
 using WelnoVex.AirportDesignEditor.Shapes;
@@ -59,7 +58,8 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
             G.Selection.Remove(Shape);
             G.Layers.RemoveShapeFromLayer(Shape);
             if (surface != null) G.Layers.RemoveShapeFromLayer(surface);
-            legs().ForEach(G.Layers.RemoveShapeFromLayer);
+            // An approach draws nothing itself; its legs leave and return with it.
+            if (Shape.ShapeType == ShapeType.Approach) DrawingServices.ShapesOf(item).ForEach(G.Layers.RemoveShapeFromLayer);
         }
 
         private void restore()
@@ -72,22 +72,7 @@ namespace WelnoVex.AirportDesignEditor.UndoRedo
             }
             if (surface != null) G.Layers.AssignLayer(surface);
             G.Layers.AssignLayer(Shape);
-            legs().ForEach(G.Layers.AssignLayer);
-        }
-
-        /// <summary>The shapes an approach is drawn by, its legs', which leave and return with it.</summary>
-        private List<SYRITIAShapeBase> legs()
-        {
-            var found = new List<SYRITIAShapeBase>();
-            if (Shape.ShapeType != ShapeType.Approach || Shape.SceneryObject == null) return found;
-            var items = new Stack<SceneryBase>(Shape.SceneryObject.Items);
-            while (items.Count > 0)
-            {
-                var item = items.Pop();
-                if (item.Tag is SYRITIAShapeBase) found.Add((SYRITIAShapeBase)item.Tag);
-                item.Items.ForEach(items.Push);
-            }
-            return found;
+            if (Shape.ShapeType == ShapeType.Approach) DrawingServices.ShapesOf(item).ForEach(G.Layers.AssignLayer);
         }
     }
 }
