@@ -27,9 +27,8 @@ namespace Dialog.Tests
     /// object from the map, writing back what the user changes, refusing what its checks refuse.
     /// </summary>
     [Collection("Editor")]
-    public class DialogTests : IDisposable
+    public class DialogTests : MapTestBase
     {
-        private readonly MainEditor main;
         private readonly string file;
         private readonly Dictionary<string, SceneryBase> objects = new Dictionary<string, SceneryBase>();
 
@@ -57,15 +56,9 @@ namespace Dialog.Tests
             var library = add(airport, new SceneryObject { Type = SceneryObjectType.LibraryObject, Position = new FSPoint(47.4535, -122.306) });
             add(library, new LibraryObject { GUID = new Guid("d6a2a0b5-2441-5be1-ae93-81e2e0d02b93") });
             file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kdlg.ad4");
-            project.Save(file);
             // As Program.Main makes it, before the main window.
             if (G.PropertyDialog == null) G.PropertyDialog = new SYRITIACommonPropertiesDialog();
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
+            open(project, file);
             var a = FSEnvironment.CurrentAirport;
             objects["Runway"] = a.Items.OfType<Runway>().Single();
             objects["Ils"] = objects["Runway"].Items.OfType<Vor>().Single();
@@ -78,11 +71,10 @@ namespace Dialog.Tests
             objects["LibraryObject"] = a.Items.Single(i => i.Type == SceneryObjectType.LibraryObject);
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
             G.PropertyDialog.Hide();
-            G.ProjectIsDirty = false;
-            main.Close();
+            base.Dispose();
         }
 
         private static T add<T>(SceneryBase parent, T item) where T : SceneryBase

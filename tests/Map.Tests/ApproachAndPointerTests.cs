@@ -27,10 +27,8 @@ namespace Map.Tests
     /// reference point, which is in the middle of the map at one pixel per metre.
     /// </summary>
     [Collection("Editor")]
-    public class ApproachAndPointerTests : IDisposable
+    public class ApproachAndPointerTests : MapTestBase
     {
-        private readonly MainEditor main;
-
         public ApproachAndPointerTests(EditorFixture editor)
         {
             var airport = new Airport { ICAO = "KAPP", AirportName = "Approach Field", Latitude = 47.45, Longitude = -122.3 };
@@ -38,54 +36,15 @@ namespace Map.Tests
             airport.Parent = project;
             project.Items.Add(airport);
             airport.Items.Add(new Tower { Position = new FSPoint(47.45, -122.3 + 100 / 75277.92), Parent = airport });
-            string file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kapp-" + Guid.NewGuid().ToString("N") + ".ad4");
-            project.Save(file);
             // The properties dialog the program makes at start, which the map's Edit needs.
             if (G.PropertyDialog == null) G.PropertyDialog = new SYRITIACommonPropertiesDialog();
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
+            open(project, Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kapp-" + Guid.NewGuid().ToString("N") + ".ad4"));
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
             foreach (Form form in Application.OpenForms.OfType<MainEditor.ApproachEditor>().ToList()) form.Close();
-            G.ProjectIsDirty = false;
-            main.Close();
-        }
-
-        private PCanvas canvas => main.Canvas;
-
-        private Point at(int dx, int dy) => new Point(canvas.Width / 2 + dx, canvas.Height / 2 + dy);
-
-        private void mouse(string what, Point p)
-        {
-            typeof(PCanvas).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(canvas, new object[] { new MouseEventArgs(MouseButtons.Left, what == "MouseDoubleClick" ? 2 : 1, p.X, p.Y, 0) });
-        }
-
-        private void click(Point p)
-        {
-            mouse("MouseDown", p);
-            mouse("MouseUp", p);
-        }
-
-        /// <summary>As the window reports a double click: press, release, press, double click, release.</summary>
-        private void doubleClick(Point p)
-        {
-            click(p);
-            mouse("MouseDown", p);
-            mouse("MouseDoubleClick", p);
-            mouse("MouseUp", p);
-        }
-
-        private void menu(string name, string entry)
-        {
-            main.MainMenuStrip.Items.OfType<ToolStripMenuItem>().Single(i => i.Text == name).DropDownItems
-                .OfType<ToolStripMenuItem>().Single(i => i.Text == entry).PerformClick();
+            base.Dispose();
         }
 
         private static bool onMap(SYRITIAShapeBase shape) => G.Layers.GetLayer(shape).AllNodes.Contains(shape);

@@ -24,9 +24,8 @@ namespace Map.Tests
     /// at one pixel per metre with the reference point in the middle.
     /// </summary>
     [Collection("Editor")]
-    public class FreshShapeTests : IDisposable
+    public class FreshShapeTests : MapTestBase
     {
-        private readonly MainEditor main;
         private readonly Airport airport;
 
         public FreshShapeTests(EditorFixture editor)
@@ -34,41 +33,11 @@ namespace Map.Tests
             var project = new SceneryFile { ProjectName = "KNEW" };
             airport = new Airport { ICAO = "KNEW", AirportName = "New Field", Latitude = 47.45, Longitude = -122.3, Parent = project };
             project.Items.Add(airport);
-            string file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "knew-" + Guid.NewGuid().ToString("N") + ".ad4");
-            project.Save(file);
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
+            open(project, Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "knew-" + Guid.NewGuid().ToString("N") + ".ad4"));
             airport = FSEnvironment.CurrentAirport;
         }
 
-        public void Dispose()
-        {
-            G.ProjectIsDirty = false;
-            main.Close();
-        }
-
-        private PCanvas canvas => main.Canvas;
-
-        /// <summary>The canvas pixel x metres east and y metres south of the reference point.</summary>
-        private Point at(int x, int y) => new Point(canvas.Width / 2 + x, canvas.Height / 2 + y);
-
         private static PointF offset(SceneryBase item) => CoordinateTransforms.CoordinatesToOffsetXY(item, FSEnvironment.CoordMathMethod);
-
-        private void mouse(string what, Point p, int clicks = 1)
-        {
-            typeof(PCanvas).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(canvas, new object[] { new MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0) });
-        }
-
-        private void click(Point p)
-        {
-            mouse("MouseDown", p);
-            mouse("MouseUp", p);
-        }
 
         private void drag(Point from, Point through, Point to)
         {
@@ -78,20 +47,12 @@ namespace Map.Tests
             mouse("MouseUp", to);
         }
 
-        private void choose(string kind, string menu = "&Objects")
-        {
-            main.MainMenuStrip.Items.OfType<ToolStripMenuItem>().Single(i => i.Text == menu).DropDownItems
-                .OfType<ToolStripMenuItem>().Single(i => i.Text == kind).PerformClick();
-        }
-
         /// <summary>Chooses the kind in the Objects menu, clicks each point and double-clicks the last.</summary>
         private void draw(string kind, params Point[] points)
         {
-            choose(kind);
-            foreach (Point p in points) click(p);
-            mouse("MouseDown", points.Last());
-            mouse("MouseDoubleClick", points.Last(), 2);
-            mouse("MouseUp", points.Last());
+            menu("&Objects", kind);
+            foreach (Point p in points.Take(points.Length - 1)) click(p);
+            doubleClick(points.Last());
         }
 
         private Apron drawApron()
@@ -117,7 +78,7 @@ namespace Map.Tests
         {
             draw("Boundary Fence", at(0, 100), at(100, 100), at(100, 160));
             Fence fence = airport.Items.OfType<Fence>().Single();
-            choose("Pointer", "&Mode");
+            menu("&Mode", "Pointer");
             click(at(50, 100));
             drag(at(50, 100), at(60, 100), at(80, 100));
             Assert.Equal(new[] { 30f, 130, 130 }, fence.Items.Select(v => (float)Math.Round(offset(v).X)));
@@ -128,7 +89,7 @@ namespace Map.Tests
         [Fact]
         public void AnEffectTurnedByItsHandleIsUndone()
         {
-            choose("Effect");
+            menu("&Objects", "Effect");
             click(at(100, 0));
             SceneryBase effect = airport.Parent.Items.Single(i => i.Type == SceneryObjectType.Effect);
             click(at(100, -8));

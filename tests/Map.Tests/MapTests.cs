@@ -25,9 +25,8 @@ namespace Map.Tests
     /// the middle; the mouse and keys go to the canvas as the window hands them on.
     /// </summary>
     [Collection("Editor")]
-    public class MapTests : IDisposable
+    public class MapTests : MapTestBase
     {
-        private readonly MainEditor main;
         private readonly string file;
         private Tower tower;
         private TaxiwayParking parking;
@@ -51,20 +50,8 @@ namespace Map.Tests
             add(airport, new Helipad { Position = new FSPoint(47.449, -122.295) });
             add(airport, new Windsock { Position = new FSPoint(47.449, -122.29) });
             file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kmap.ad4");
-            project.Save(file);
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
+            open(project, file);
             findObjects();
-        }
-
-        public void Dispose()
-        {
-            G.ProjectIsDirty = false;
-            main.Close();
         }
 
         private void findObjects()
@@ -79,19 +66,11 @@ namespace Map.Tests
             parent.Items.Add(item);
         }
 
-        private PCanvas canvas => main.Canvas;
-
         /// <summary>The canvas pixel of an object: the middle plus its offset in metres, north up.</summary>
         private Point pixel(SceneryBase item)
         {
             PointF offset = CoordinateTransforms.CoordinatesToOffsetXY(item, FSEnvironment.CoordMathMethod);
             return new Point((int)Math.Round(canvas.Width / 2f + offset.X), (int)Math.Round(canvas.Height / 2f + offset.Y));
-        }
-
-        private void mouse(string what, Point at, MouseButtons button = MouseButtons.Left, int wheel = 0)
-        {
-            typeof(PCanvas).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(canvas, new object[] { new MouseEventArgs(button, 1, at.X, at.Y, wheel) });
         }
 
         private void drag(Point from, Point to, MouseButtons button = MouseButtons.Left)
@@ -100,12 +79,6 @@ namespace Map.Tests
             for (int step = 1; step <= 4; step++)
                 mouse("MouseMove", new Point(from.X + (to.X - from.X) * step / 4, from.Y + (to.Y - from.Y) * step / 4), button);
             mouse("MouseUp", to, button);
-        }
-
-        private void click(Point at)
-        {
-            mouse("MouseDown", at);
-            mouse("MouseUp", at);
         }
 
         private void key(Keys keys)

@@ -28,9 +28,8 @@ namespace Map.Tests
     /// points; on a project opened at one pixel per metre with the reference point in the middle.
     /// </summary>
     [Collection("Editor")]
-    public class ReshapeTests : IDisposable
+    public class ReshapeTests : MapTestBase
     {
-        private readonly MainEditor main;
         private Airport airport;
 
         public ReshapeTests(EditorFixture editor)
@@ -54,21 +53,8 @@ namespace Map.Tests
             runway.Lighting.EdgeLights = RunwayLightType.Medium;
             runway.PrimaryApproachLights.Active = true;
             runway.PrimaryApproachLights.LightType = ApproachLightType.Alsf2;
-            string file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "krsh-" + Guid.NewGuid().ToString("N") + ".ad4");
-            project.Save(file);
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
+            open(project, Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "krsh-" + Guid.NewGuid().ToString("N") + ".ad4"));
             airport = FSEnvironment.CurrentAirport;
-        }
-
-        public void Dispose()
-        {
-            G.ProjectIsDirty = false;
-            main.Close();
         }
 
         private static void add(SceneryBase parent, SceneryBase item)
@@ -80,24 +66,10 @@ namespace Map.Tests
         /// <summary>The coordinates dx metres east and dy metres south of the reference point.</summary>
         private static FSPoint coordinates(Point p) => new FSPoint(47.45 - p.Y / 111130.6, -122.3 + p.X / 75277.92);
 
-        private PCanvas canvas => main.Canvas;
-
         /// <summary>The canvas pixel of a point on the map, in metres from the reference point.</summary>
         private Point pixel(PointF offset) => new Point((int)Math.Round(canvas.Width / 2f + offset.X), (int)Math.Round(canvas.Height / 2f + offset.Y));
 
         private static PointF offset(SceneryBase item) => CoordinateTransforms.CoordinatesToOffsetXY(item, FSEnvironment.CoordMathMethod);
-
-        private void mouse(string what, Point at, int clicks = 1)
-        {
-            typeof(PCanvas).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(canvas, new object[] { new MouseEventArgs(MouseButtons.Left, clicks, at.X, at.Y, 0) });
-        }
-
-        private void click(Point at)
-        {
-            mouse("MouseDown", at);
-            mouse("MouseUp", at);
-        }
 
         private void drag(Point from, params Point[] through)
         {
@@ -176,10 +148,7 @@ namespace Map.Tests
                 .OfType<ToolStripMenuItem>().Single(i => i.Text == "Taxiway").PerformClick();
             Point start = pixel(new PointF(100, 0)), end = pixel(new PointF(200, 0));
             click(start);
-            click(end);
-            mouse("MouseDown", end);
-            mouse("MouseDoubleClick", end, 2);
-            mouse("MouseUp", end);
+            doubleClick(end);
             TaxiwayPath path = U.GetTaxiPathList().Single();
             TaxiwayPoint first = U.GetTaxiPointList().Single(p => p.Index == path.PathStart);
             Assert.NotSame(first.Position, path.Position);

@@ -28,9 +28,8 @@ namespace Objects.Tests
     /// reference point in the middle; then undo and redo, Save, and Open again.
     /// </summary>
     [Collection("Editor")]
-    public partial class ObjectsTests : IDisposable
+    public partial class ObjectsTests : MapTestBase
     {
-        private readonly MainEditor main;
         private readonly string file;
 
         public ObjectsTests(EditorFixture editor)
@@ -40,45 +39,7 @@ namespace Objects.Tests
             airport.Parent = project;
             project.Items.Add(airport);
             file = Path.Combine(Path.GetDirectoryName(editor.VersionFolder), "kobj-" + Guid.NewGuid().ToString("N") + ".ad4");
-            project.Save(file);
-            main = new MainEditor();
-            main.Show();
-            main.OpenProject(file);
-            main.CenterMap(1f);
-            G.CurrentMode = ModeType.Pointer;
-            Application.DoEvents();
-        }
-
-        public void Dispose()
-        {
-            G.ProjectIsDirty = false;
-            main.Close();
-        }
-
-        private PCanvas canvas => main.Canvas;
-
-        /// <summary>The canvas pixel dx metres east and dy metres south of the reference point.</summary>
-        private Point at(int dx, int dy) => new Point(canvas.Width / 2 + dx, canvas.Height / 2 + dy);
-
-        private void mouse(string what, Point p, MouseButtons button = MouseButtons.Left)
-        {
-            typeof(PCanvas).GetMethod("On" + what, BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(canvas, new object[] { new MouseEventArgs(button, what == "MouseDoubleClick" ? 2 : 1, p.X, p.Y, 0) });
-        }
-
-        private void click(Point p)
-        {
-            mouse("MouseDown", p);
-            mouse("MouseUp", p);
-        }
-
-        /// <summary>As the window reports a double click: press, release, press, double click, release.</summary>
-        private void doubleClick(Point p)
-        {
-            click(p);
-            mouse("MouseDown", p);
-            mouse("MouseDoubleClick", p);
-            mouse("MouseUp", p);
+            open(project, file);
         }
 
         private void drag(Point from, Point to)
@@ -89,11 +50,7 @@ namespace Objects.Tests
             mouse("MouseUp", to);
         }
 
-        private void menu(string kind)
-        {
-            var objects = main.MainMenuStrip.Items.OfType<ToolStripMenuItem>().Single(i => i.Text == "&Objects");
-            objects.DropDownItems.OfType<ToolStripMenuItem>().Single(i => i.Text == kind).PerformClick();
-        }
+        private void menu(string kind) => menu("&Objects", kind);
 
         private void undo() => main.UndoMap();
 
