@@ -22,7 +22,7 @@ using Xunit;
 namespace Map.Tests
 {
     /// <summary>
-    /// An approach added from the Objects menu, its legs edited from the map and deleted from the
+    /// An approach added from the Objects menu, its legs edited from the map, edited and deleted from the
     /// Approaches list, undone and redone; adding ended by Mode > Pointer. The airport has a tower 100 m east of its
     /// reference point, which is in the middle of the map at one pixel per metre.
     /// </summary>
@@ -84,6 +84,17 @@ namespace Map.Tests
             lister.Close();
             Assert.Empty(FSEnvironment.CurrentAirport.Items.OfType<Approach>());
             Assert.All(legs, l => Assert.False(onMap(l)));
+        }
+
+        [Fact]
+        public void EditOnAnApproachRowOpensTheApproachEditorAndClosesTheList()
+        {
+            Approach approach = newApproach();
+            Lister lister = main.ShowList(ListType.Approaches);
+            ((ObjectListView)typeof(Lister).GetField("objectList1", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).Items[0].Selected = true;
+            ((Button)typeof(Lister).GetField("edit", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).PerformClick();
+            Assert.Same(approach, Application.OpenForms.OfType<MainEditor.ApproachEditor>().Single().Approach);
+            Assert.True(lister.IsDisposed);
         }
 
         [Fact]

@@ -526,7 +526,8 @@ namespace WelnoVex.AirportDesignEditor.Listers {
             EditItemsFromList();
         }
         private void EditItemsFromList() {
-            // With no rows selected, the method returns before refocusing the list.
+            // With no rows selected, the method returns before refocusing the list; an approach's
+            // edit has closed this window, so there is no list left to focus.
             switch (objectList1.SelectedObjects.Count) {
             case 0:
                 return;
@@ -537,7 +538,9 @@ namespace WelnoVex.AirportDesignEditor.Listers {
                 EditMultiSelect();
                 break;
             }
-            this.ActiveControl = objectList1;
+            if (!IsDisposed) {
+                this.ActiveControl = objectList1;
+            }
         }
     }
 }
