@@ -59,6 +59,15 @@ namespace Map.Tests
             return FSEnvironment.CurrentAirport.Items.OfType<Approach>().Single();
         }
 
+        /// <summary>Lists > Approaches, its first row, and the Lister's button of that field name.</summary>
+        private Lister pressOnTheRow(string button)
+        {
+            Lister lister = main.ShowList(ListType.Approaches);
+            ((ObjectListView)typeof(Lister).GetField("objectList1", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).Items[0].Selected = true;
+            ((Button)typeof(Lister).GetField(button, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).PerformClick();
+            return lister;
+        }
+
         [Fact]
         public void DoubleClickAndEditOnALegOpenTheApproachEditorOnIt()
         {
@@ -78,9 +87,7 @@ namespace Map.Tests
         {
             var legs = newApproach().Items.Select(l => (SYRITIAShapeBase)l.Tag).ToList();
             Assert.All(legs, l => Assert.True(onMap(l)));
-            Lister lister = main.ShowList(ListType.Approaches);
-            ((ObjectListView)typeof(Lister).GetField("objectList1", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).Items[0].Selected = true;
-            ((Button)typeof(Lister).GetField("delete", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).PerformClick();
+            Lister lister = pressOnTheRow("delete");
             lister.Close();
             Assert.Empty(FSEnvironment.CurrentAirport.Items.OfType<Approach>());
             Assert.All(legs, l => Assert.False(onMap(l)));
@@ -90,9 +97,7 @@ namespace Map.Tests
         public void EditOnAnApproachRowOpensTheApproachEditorAndClosesTheList()
         {
             Approach approach = newApproach();
-            Lister lister = main.ShowList(ListType.Approaches);
-            ((ObjectListView)typeof(Lister).GetField("objectList1", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).Items[0].Selected = true;
-            ((Button)typeof(Lister).GetField("edit", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(lister)).PerformClick();
+            Lister lister = pressOnTheRow("edit");
             Assert.Same(approach, Application.OpenForms.OfType<MainEditor.ApproachEditor>().Single().Approach);
             Assert.True(lister.IsDisposed);
         }
