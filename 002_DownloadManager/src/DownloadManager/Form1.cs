@@ -66,7 +66,7 @@ namespace DownloadManager
 
         private void UpdateProgress(long BytesRead, long TotalBytes)
         {
-            percentProgress = Convert.ToInt32((BytesRead * 100) / TotalBytes);
+            percentProgress = TotalBytes > 0 ? Convert.ToInt32((BytesRead * 100) / TotalBytes) : 0;
 
             downloadProgress.Value = percentProgress;
 
