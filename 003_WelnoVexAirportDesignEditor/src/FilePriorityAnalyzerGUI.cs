@@ -89,7 +89,7 @@ namespace WelnoVex.AirportDesignEditor
                 // list ends the scan before anything else runs.
                 try
                 {
-                    FSNameRecord nameRecord = FSGlobal.StockAirportList[identToFind.Text];
+                    FSNameRecord nameRecord = FSGlobal.StockAirportList[identToFind.Text.ToUpper()];
                 }
                 catch
                 {

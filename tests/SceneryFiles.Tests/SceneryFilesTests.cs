@@ -147,10 +147,10 @@ namespace SceneryFiles.Tests
         }
 
         /// <summary>Scans for KFPA with the include options given; the rows as "layer|active|file|enabled|stock|load all".</summary>
-        private List<string> Scan(bool inactive = false, bool stock = false, bool preLoad = false, bool objects = false)
+        private List<string> Scan(bool inactive = false, bool stock = false, bool preLoad = false, bool objects = false, string ident = "KFPA")
         {
             Control<CheckBox>("includeSceneryObjectFiles").Checked = objects;
-            Control<TextBox>("identToFind").Text = "KFPA";
+            Control<TextBox>("identToFind").Text = ident;
             Control<CheckBox>("includeInActiveSceneryAreas").Checked = inactive;
             Control<CheckBox>("includeStockFolders").Checked = stock;
             Control<CheckBox>("includePreLoadFiles").Checked = preLoad;
@@ -179,7 +179,8 @@ namespace SceneryFiles.Tests
         [Fact]
         public void ScanListsTheFilesHoldingTheAirportHighestLayerFirstWithTheIncludeOptions()
         {
-            Assert.Equal(new[] { "0005|Yes|kfpa_high.bgl|Yes|No|Yes", "0003|Yes|kfpa_low.bgl|Yes|No|Yes" }, Scan());
+            // The ident may be typed in lower case.
+            Assert.Equal(new[] { "0005|Yes|kfpa_high.bgl|Yes|No|Yes", "0003|Yes|kfpa_low.bgl|Yes|No|Yes" }, Scan(ident: "kfpa"));
             // The missing area's folder is reported, and the scan goes on.
             Assert.Equal(new[] { "Airport Stock Folder" }, messages);
             Assert.Equal(new[] { "0005|Yes|kfpa_high.bgl|Yes|No|Yes", "0004|No|kfpa_off.bgl|Yes|No|Yes", "0003|Yes|kfpa_low.bgl|Yes|No|Yes",
