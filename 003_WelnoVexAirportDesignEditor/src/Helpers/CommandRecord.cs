@@ -26,11 +26,18 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             // type|primary|qualifier|action|pro|private, e.g. "K|Ctrl|S|Save|N|N".
             string[] items = data.Split('|');
 
-            // A line with the wrong field count is shown to the user but still parsed. Fewer than
-            // six fields makes the index reads below throw.
+            // A line with the wrong field count is shown to the user. A line with fewer than
+            // six fields is not parsed further and gives CommandType.None with an empty Action,
+            // which the Commands search reads for every record.
             if (items.Length != 6)
             {
                 MessageBox.Show(data);
+                if (items.Length < 6)
+                {
+                    this.CommandType = CommandType.None;
+                    this.Action = string.Empty;
+                    return;
+                }
             }
 
             switch (items[0])
