@@ -139,6 +139,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                     break;
             }
             customGroundObjectCompileCancelled = false;
+            customGroundObjectCompileResult = false;
 
             result = new WelnoVex.General.Messaging.MessageArgs();
 
@@ -177,7 +178,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             customGroundObjectLib.GP_ConfirmEdit -= CustomGroundObjectLibGpConfirmEdit;
 
             // Stays false if the library never raised GP_ConfirmCompile, and that is reported as a
-            // failure; the value is not reset between calls.
+            // failure; the value is reset before each compile.
             if (customGroundObjectCompileResult)
             {
                 result.Message = "Custom Ground Compile OK";
