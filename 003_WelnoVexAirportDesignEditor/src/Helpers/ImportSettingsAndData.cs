@@ -61,6 +61,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 				// FSEnvironment.TargetVersion, e.g. sourcePath\<TargetVersion>\Settings.ini.
 				this.sourceVersionFolder = Path.Combine(sourcePath, FSEnvironment.TargetVersion.ToString());
 				this.destinationVersionFolder = FSEnvironment.VersionFolder;
+				this.destinationSettingsPath = Path.Combine(this.destinationVersionFolder, "Settings.ini");
 				this.importButton.Enabled = true;
 				this.importOptionsGroupBox.Enabled = true;
 				this.ActiveControl = this.importButton;
@@ -270,10 +271,14 @@ namespace WelnoVex.AirportDesignEditor.Helpers {
 			try {
 
 				String newThumbPath = Path.Combine(this.destinationVersionFolder, "Thumbs");
+				if (!Directory.Exists(newThumbPath)) {
+					Directory.CreateDirectory(newThumbPath);
+				}
 				CopyFolder(new DirectoryInfo(this.sourceThumbsFolder), new DirectoryInfo(newThumbPath));
 
 				return true;
-			} catch {
+			} catch (Exception e) {
+				MessageBox.Show(e.Message);
 				return false;
 			}
 		}
