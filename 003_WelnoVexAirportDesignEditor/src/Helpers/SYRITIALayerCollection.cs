@@ -221,7 +221,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             ShapeLayerRecord record = U.GetShapeLayerRecord(shape);
             if (G.LayerRecords.ContainsKey(record.Key))
             {
-                int maximum = ignoreConstraints ? 149 : (int)G.LayerRecords[record.Key].MaximumLayer;
+                int maximum = ignoreConstraints ? MaxLayers - 1 : (int)G.LayerRecords[record.Key].MaximumLayer;
                 if (shape.DrawingLayerID < maximum)
                 {
                     this.ChangeLayer(shape, shape.DrawingLayerID + 1);
@@ -256,7 +256,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             ShapeLayerRecord record = U.GetShapeLayerRecord(shape);
             if (G.LayerRecords.ContainsKey(record.Key))
             {
-                int newLayer = ignoreConstraints ? 149 : (int)G.LayerRecords[record.Key].MaximumLayer;
+                int newLayer = ignoreConstraints ? MaxLayers - 1 : (int)G.LayerRecords[record.Key].MaximumLayer;
                 if (shape.DrawingLayerID < newLayer)
                 {
                     this.ChangeLayer(shape, newLayer);
