@@ -698,9 +698,10 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         {
             List<FSFix> fixList = new List<FSFix>();
             List<Waypoint> waypointList = GetWaypointList(airport);
-            FSFix fix = new FSFix();
+            FSFix fix;
             foreach (Waypoint waypoint in waypointList)
             {
+                fix = new FSFix();
                 fix.Type = waypoint.OnAirport ? FixType.TerminalWaypoint : FixType.EnrouteWaypoint;
                 fix.Ident = waypoint.WaypointIdent;
                 fix.Name = waypoint.Name;
@@ -710,6 +711,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
             List<SceneryBase> navaidList = GetNavaidList(airport);
             foreach (SceneryBase navaid in navaidList)
             {
+                fix = new FSFix();
                 switch (navaid.Type)
                 {
                         // NDB
@@ -740,7 +742,9 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                             fix.Region = landingVor.RegionID;
                             break;
                         }
-                        break;
+                        continue;
+                    default:
+                        continue;
                 }
                 fixList.Add(fix);
             }
@@ -1314,7 +1318,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                         Length = { Value = runway.Length },
                         Position = FSMath.TerminalCoordinates(runway.Position, distanceInFeet, FSMath.BoxBearing(runway.Heading + 180)),
                         Runway = runway,
-                        RunwayClosed = runway.PrimaryTakeoff == YesNo.CLOSED || runway.PrimaryTakeoff == YesNo.YES
+                        RunwayClosed = runway.PrimaryTakeoff == YesNo.CLOSED
                     };
                     if (rd.RunwayClosed)
                     {
@@ -1341,7 +1345,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
                     rd2.Length.Value = runway.Length;
                     rd2.Position = FSMath.TerminalCoordinates(runway.Position, distanceInFeet, runway.Heading);
                     rd2.Runway = runway;
-                    if (runway.SecondaryTakeoff == YesNo.CLOSED || runway.SecondaryTakeoff == YesNo.YES)
+                    if (runway.SecondaryTakeoff == YesNo.CLOSED)
                     {
                         rd2.RunwayClosed = true;
                     }
@@ -1928,7 +1932,7 @@ namespace WelnoVex.AirportDesignEditor.Helpers
         /// </returns>
         public static bool LegHasNoFix(Leg leg)
         {
-            return "CA-CD-CI-CR-CF-VA-VI-VR".Contains(leg.LegType.ToString());
+            return "CA-CD-CI-CR-VA-VI-VR".Contains(leg.LegType.ToString());
         }
         /// <summary>
         /// Determines whether the specified leg has recommended fix as determined by the leg type.
