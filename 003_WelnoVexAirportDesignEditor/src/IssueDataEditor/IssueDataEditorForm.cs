@@ -42,7 +42,7 @@ namespace WelnoVex.AirportDesignEditor.IssueDataEditor
             // Cell editing depends on G.ProKeyActive and replaces the single-click mode set in the
             // designer; without it, no cell can be edited.
             issueListView.CellEditActivation = G.ProKeyActive ? ObjectListView.CellEditActivateMode.DoubleClick : ObjectListView.CellEditActivateMode.None;
-            issueLevel.SelectedIndex = (int)SceneryValidator.SeverityCheckLevel;
+            issueLevel.SelectedItem = SceneryValidator.SeverityCheckLevel.ToString();
         }
 
         #region control methods
