@@ -319,6 +319,9 @@ namespace WelnoVex.AirportDesignEditor {
 						imageHeight.Text = imagePicture.Image.Height.ToString();
 					}
 
+					imageAspectRatio			= (double)imageWidth.Value/(double)imageHeight.Value;
+					imageAspectRatioLabel.Text	= imageAspectRatio.ToString("###0.0####");
+
 				
 					SYRITIABackGroundImage shape = (SYRITIABackGroundImage)currentObject;
 
