@@ -42,6 +42,10 @@ namespace WelnoVex.AirportDesignEditor
 
         protected override void Dispose(bool disposing)
             {
+            if (disposing)
+                {
+                G.Selection.SelectionChanged -= onSelectionSelectionChanged;
+                }
             if (disposing && (components != null))
                 {
                 components.Dispose();
