@@ -9,9 +9,8 @@ namespace WelnoVex.AirportDesignEditor
 		public SetApronDrawSteps()
 		{
 			InitializeComponent();
-			// A stored step count below 36 is raised to 36 before it is shown, even though the
-			// control's own minimum is 5.
-			if (FSGlobal.MakeApronSteps < 36)
+			// A stored step count below the control's own minimum is replaced by 36 before it is shown.
+			if (FSGlobal.MakeApronSteps < apronStepCount.Minimum)
 				FSGlobal.MakeApronSteps = 36;
 
 			apronStepCount.Value = FSGlobal.MakeApronSteps;

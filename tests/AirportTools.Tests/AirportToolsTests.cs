@@ -217,7 +217,7 @@ namespace AirportTools.Tests
             EditorFixture.WhenShown<SetApronDrawSteps>(f =>
             {
                 var steps = field<KryptonNumericUpDown>(f, "apronStepCount");
-                Assert.Equal(36, steps.Value);
+                Assert.Equal(10, steps.Value);
                 steps.Text = "3";
                 field<Button>(f, "ok").PerformClick();
             });
