@@ -352,7 +352,7 @@ namespace WelnoVex.AirportDesignEditor {
           int waypointCount = airport.Items.Count;
           // Walks backwards so that RemoveAt does not shift the indices still to be visited.
           for (int y = waypointCount - 1; y >= 0; y--) {
-            if (airport.Items[y].Type == SceneryObjectType.Approach) {
+            if (airport.Items[y] is Waypoint) {
               Waypoint waypoint = (Waypoint)airport.Items[y];
               string ident = waypoint.WaypointIdent;
               if (ident == iafName || ident == ffName || ident == hName) {
