@@ -187,8 +187,13 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         /// <param name="cascade">True calls this method on all sub-shapes, False does not.</param>
         public override void Redo(bool cascade)
         {
-            // Only the sub-shape calls depend on cascade and on the redo stack holding anything;
-            // the Pop below runs either way and throws if the redo stack is empty.
+            // Only the sub-shape calls depend on cascade; with nothing to redo, this returns early
+            // so the Pop below cannot throw on an empty stack.
+            if (this.redoStack.Count <= 0)
+            {
+                return;
+            }
+
             if (cascade && this.redoStack.Count > 0)
             {
                 foreach (SYRITIAEdge e in this.edgeList)
