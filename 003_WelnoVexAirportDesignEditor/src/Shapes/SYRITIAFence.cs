@@ -125,10 +125,13 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 }
             }
 
+            if (redoStack.Count <= 0)
+                return;
+
             fence.Redo(true);
             SaveState();
             undoStack.Push(currentState);
-            // Pop throws when the redo stack is empty; unlike Undo there is no early return here.
+            // Like Undo, Redo returns early above when the redo stack is empty.
             currentState = (SYRITIAFence)redoStack.Pop();
             RestoreState();
             LoadVertexList();
