@@ -97,10 +97,10 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             double Y = helperShape.Y;
             string dim = DefinedUnits.Dimension.ToString();
             // X is converted by the metres-to-feet factor, e.g. 10 m shows as 32.8.
-            if (DefinedUnits.Dimension == DimensionUnits.Meters) X *= 3.2808399200439453;
+            if (DefinedUnits.Dimension != DimensionUnits.Meters) X *= 3.2808399200439453;
             // For a regular polygon Y holds the side count, not a length, so it must not be
             // converted.
-            if ((DefinedUnits.Dimension == DimensionUnits.Meters) && (helperShape.ShapeType != HelperShapeType.RegularPolygon)) Y *= 3.2808399200439453;
+            if ((DefinedUnits.Dimension != DimensionUnits.Meters) && (helperShape.ShapeType != HelperShapeType.RegularPolygon)) Y *= 3.2808399200439453;
             string s = "Helper Shape: " + helperShape.ShapeType.ToString();
 
             switch (helperShape.ShapeType)
