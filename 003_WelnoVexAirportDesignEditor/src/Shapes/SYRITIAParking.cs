@@ -170,9 +170,9 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 			}
                 
 			double dRadius = taxiParking.Radius;
-			// The multiplication turns meters into feet, e.g. 10 m gives 32.81, but the unit label
-			// printed after it still reads the meters setting.
-			if (DefinedUnits.Parking == ParkingUnits.meters)
+			// The multiplication turns meters into feet, e.g. 10 m gives 32.81, and is applied only
+			// when the parking units setting is not meters.
+			if (DefinedUnits.Parking != ParkingUnits.meters)
 			{
                 //convert to feet
                 dRadius *= 3.28083992004395f;
