@@ -58,7 +58,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 if (this.precision)
                 {
                     if (backspace < SYRITIARunwayEdgeLights.precisionDistance) pointColor = System.Drawing.Color.Yellow;
-                    else if (offsetLength - backspace < SYRITIARunwayEdgeLights.precisionDistance) pointColor = System.Drawing.Color.Yellow;
+                    else if (this.length - backspace < SYRITIARunwayEdgeLights.precisionDistance) pointColor = System.Drawing.Color.Yellow;
                     else pointColor = System.Drawing.Color.White;
                 }
                 else pointColor = System.Drawing.Color.White;
