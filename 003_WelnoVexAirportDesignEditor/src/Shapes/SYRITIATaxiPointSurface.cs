@@ -56,11 +56,11 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             Pickable = false;
             ChildrenPickable = false;
             SetupDrawingLayers();
-            Draw(DrawType.Normal);
-            // The light colours are set after the first Draw, so lights made during construction
-            // use the default colour.
+            // The light colours are set before the first Draw, so lights made during construction
+            // use them.
             edgeLightColor = ControlPaint.Light(Color.Blue, G.NightDarkenFactor);
             centerLightColor = ControlPaint.Light(Color.Green, G.NightDarkenFactor);
+            Draw(DrawType.Normal);
             G.Layers.AssignLayer(this);
 
         }
