@@ -297,7 +297,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             try
             {
                 // A hidden link is not redrawn on leave, so hovering cannot make it visible.
-                if (!hidden)
+                if (!hidden && !selected)
                 {
                     LinkCheck(false);
                 }
