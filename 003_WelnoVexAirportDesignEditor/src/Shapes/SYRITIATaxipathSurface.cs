@@ -16,6 +16,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
     public class SYRITIATaxipathSurface : SYRITIAShapeBase
     {
         private SceneryObject.SceneryBase startPosition = new SceneryObject.SceneryBase();
+        private SceneryObject.SceneryBase endPosition;
         private PPath markings = new PPath();
         private PPath lights = new PPath();
         private PPath leftLights = new PPath();
@@ -58,6 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             endNode = pEndNode;
             taxipath = pTaxipath;
             startPosition = pStartNode.SceneryObject;
+            endPosition = pEndNode.SceneryObject;
             drawn = false;
 
             IsDraggable = false;
@@ -82,8 +84,8 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         public SceneryObject.SceneryBase EndPosition
         {
-            get { return EndPosition; }
-            set { }
+            get { return endPosition; }
+            set { endPosition = value; }
         }
 
         public int StartIndex
