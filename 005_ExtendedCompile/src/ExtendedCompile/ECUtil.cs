@@ -550,12 +550,12 @@ namespace ExtendedCompile
             }
             var pc = points.Count;
             if (pc == 0) return;
-            // Runs down to index 1 only, so the first edge-light entry is never checked. Entries
+            // Runs down to index 0, so every edge-light entry is checked. Entries
             // with fewer than two points cannot form a line.
-            for (var i = pc-1; i > 0; i--)
+            for (var i = pc-1; i >= 0; i--)
             {
                 var cur = (AirportRecord.EdgeLights)points[i];
-                if (cur.Items.Count < 2) points.RemoveAt(i);
+                if (cur.Items.Count < 2) InputAirport.Items.First(item => item.Type == SceneryObjectType.ApronLightCollection).Items.RemoveAt(i);
             }
         }
         //***********************************************************
