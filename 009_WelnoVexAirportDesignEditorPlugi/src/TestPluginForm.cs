@@ -291,19 +291,19 @@ namespace WelnoVex.AirportDesignEditor.Plugins
                     // For taxi groups the value taken is the number of entries inside the group,
                     // not the group itself.
                     case SceneryObjectType.TaxiNameCollection:
-                        taxinameCount = obj.Items.Count;
+                        taxinameCount += obj.Items.Count;
                         break;
                     case SceneryObjectType.TaxiwayParkingCollection:
-                        parkingCount = obj.Items.Count;
+                        parkingCount += obj.Items.Count;
                         break;
                     case SceneryObjectType.TaxiwayPathCollection:
-                        taxilinkCount = obj.Items.Count;
+                        taxilinkCount += obj.Items.Count;
                         break;
                     case SceneryObjectType.TaxiwayPointCollection:
-                        taxipointCount = obj.Items.Count;
+                        taxipointCount += obj.Items.Count;
                         break;
                     case SceneryObjectType.TaxiwaySignCollection:
-                        signCount = obj.Items.Count;
+                        signCount += obj.Items.Count;
                         break;
                     case SceneryObjectType.Ndb:
                         navaidCount++;

@@ -197,13 +197,15 @@ namespace Plugins.Tests
 
             foreach (bool save in new[] { false, true })
             {
-                Project(save);
+                SceneryFile file = Project(save);
+                // A second airport's taxi groups add to the first one's.
+                Add(Add(Add(file, new Airport { ICAO = "KPL2" }), new TaxiParkingCollection()), new TaxiwayParking { Index = 0, Number = 1 });
                 string text = null;
                 EditorFixture.WhenShown<Form>(form => { text = form.Controls["textBox1"].Text; form.Close(); });
                 Assert.Equal(Result.NoAction, Click(Statistics).ReturnCode);
                 if (!save) Assert.Equal("Please Save this project before checking statistics", text);
-                else foreach (string line in new[] { "Total Count:        8", "Airports:           1", "Runways:            2", "Starts:             1",
-                    "Parking Spots:      2", "Taxi Names:         1", "Library Objects:    1" })
+                else foreach (string line in new[] { "Total Count:        10", "Airports:           2", "Runways:            2", "Starts:             1",
+                    "Parking Spots:      3", "Taxi Names:         1", "Library Objects:    1" })
                     Assert.Contains(line, text);
             }
         }
