@@ -100,7 +100,7 @@ namespace WelnoVex.AirportDesignEditor
             return lister;
         }
 
-        /// <summary>Approach editing, where it is joined (issue 13); a null approach clears the editor.</summary>
+        /// <summary>Approach editing, where it is joined; a null approach clears the editor.</summary>
         partial void EditApproach(Approach approach);
 
         /// <summary>Puts the middle of the shape in the middle of the map at the zoom given.</summary>
