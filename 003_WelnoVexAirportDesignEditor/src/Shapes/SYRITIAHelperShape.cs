@@ -318,11 +318,11 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         private PointF getPolygonPoint(double bearing)
         {
-            double π = FSConvert.DegreesToRadians(bearing);
+            double radians = FSConvert.DegreesToRadians(bearing);
             // Bearing is measured clockwise from up: sin gives x and negative cos gives y because
             // screen y grows downward.
-            double x = helperShape.X/2*Math.Sin(π);
-            double y = -helperShape.X/2*Math.Cos(π);
+            double x = helperShape.X/2*Math.Sin(radians);
+            double y = -helperShape.X/2*Math.Cos(radians);
             return new PointF((float) x, (float) y);
         }
 
