@@ -59,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             IsDraggable = false;
             shapeType = ShapeType.Aircraft;
             Scale = 1.0f;
-            aw = "User Aircraft";
+            displayName = "User Aircraft";
             Pen = new Pen(Brushes.Red, 0.05f);
             wingspan = SYRITIAEnvironment.Wingspan;
             // In approach mode the marker is drawn fifty times larger.

@@ -69,7 +69,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             sceneryObject = pApron;
             apron = pApron;
 
-            aw = apron.Name;
+            displayName = apron.Name;
             // The record's Tag points back at this shape so code holding only the record can find
             // its shape.
             apron.Tag = this;

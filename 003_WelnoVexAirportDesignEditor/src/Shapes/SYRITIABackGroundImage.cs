@@ -49,7 +49,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             this.sceneryObject = pImage;
             this.image = pImage;
-            this.aw = pImage.Name;
+            this.displayName = pImage.Name;
             pImage.Tag = this;
 
             this.drawn = false;

@@ -38,7 +38,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             this.sceneryObject = pComment;
             this.comment = pComment;
-            this.aw = pComment.Name;
+            this.displayName = pComment.Name;
             pComment.Tag = this;
             this.initialize();
         }

@@ -100,7 +100,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // The wrapper takes the scenery object's name, and the Tag set next links the scenery
             // object back to this wrapper; StartDrag and EndDrag reach each SYRITIAVertex through the
             // Tag of its Vertex in the same way.
-            this.aw = this.customGroundLine.Name;
+            this.displayName = this.customGroundLine.Name;
             this.customGroundLine.Tag = this;
             this.initialize();
         }

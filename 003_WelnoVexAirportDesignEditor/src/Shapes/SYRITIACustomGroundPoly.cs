@@ -59,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pCustomGroundPoly;
             customGroundPoly = pCustomGroundPoly;
-            aw = pCustomGroundPoly.Name;
+            displayName = pCustomGroundPoly.Name;
 
             // Back-reference from the data object to this shape.
             pCustomGroundPoly.Tag = this;

@@ -34,7 +34,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             sceneryObject = pDme;
             dme = pDme;
 
-            aw = dme.Name;
+            displayName = dme.Name;
             pDme.Tag = this;
 
             // Runs after the scenery object, name and Tag are set, because layer assignment

@@ -49,7 +49,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             isDraggable = false;
             shapeType = ShapeType.Edge;
 
-            aw = "Add Vertex";
+            displayName = "Add Vertex";
 
             G.Layers.AssignLayer(this);
         }

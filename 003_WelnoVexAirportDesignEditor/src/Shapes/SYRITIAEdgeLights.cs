@@ -42,7 +42,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pEdgeLights;
             edgeLights = pEdgeLights;
-            aw = pEdgeLights.Name;
+            displayName = pEdgeLights.Name;
             pEdgeLights.Tag = this;
             initialize();
         }

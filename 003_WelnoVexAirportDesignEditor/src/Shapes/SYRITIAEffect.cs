@@ -26,7 +26,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         public SYRITIAEffect(SceneryObject pEffect)
         {
             sceneryObject = pEffect;
-            aw = sceneryObject.Name;
+            displayName = sceneryObject.Name;
             sceneryObject.Tag = this;
             initialize();
         }

@@ -18,7 +18,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         public SYRITIAExclusionRectangle(ExclusionRectangle pExclude)
         {
             sceneryObject = exclude = pExclude;
-            aw = exclude.Name;
+            displayName = exclude.Name;
             exclude.Tag = this;
             drawn = false;
             IsDraggable = true;

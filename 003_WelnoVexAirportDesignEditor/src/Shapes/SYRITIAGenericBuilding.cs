@@ -47,7 +47,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // Initialize scenery and object ID
             sceneryObject = pBuilding;
             building = pBuilding;
-            aw = pBuilding.Name;
+            displayName = pBuilding.Name;
             pBuilding.Tag = this;
             initialize();
         }

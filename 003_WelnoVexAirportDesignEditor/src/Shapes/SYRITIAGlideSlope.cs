@@ -35,7 +35,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pGlideSlope;
             glideSlope = pGlideSlope;
-            aw = pGlideSlope.Name;
+            displayName = pGlideSlope.Name;
             pGlideSlope.Tag = this;
             initialize();
         }

@@ -36,7 +36,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pGuide;
             guide = pGuide;
-            aw = guide.Name;
+            displayName = guide.Name;
             guide.Tag = this;
             drawn = false;
             initialize();

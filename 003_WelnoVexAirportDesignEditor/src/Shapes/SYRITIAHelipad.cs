@@ -33,7 +33,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 		{
 			sceneryObject		= pHelipad;
 			helipad				= pHelipad;
-			aw					= pHelipad.Name;
+			displayName					= pHelipad.Name;
 			pHelipad.Tag		= this;
 
 			initialize();

@@ -35,7 +35,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pHelperShape;
             helperShape = pHelperShape;
-            aw = pHelperShape.Name;
+            displayName = pHelperShape.Name;
             // The Tag points back to this node so the scenery object can reach its canvas shape.
             pHelperShape.Tag = this;
             initialize();

@@ -33,7 +33,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pIls;
             ils = pIls;
-            aw = pIls.Name;
+            displayName = pIls.Name;
             pIls.Tag = this;
             initialize();
         }

@@ -41,7 +41,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 			jetway = pJetway;
 			sceneryObject = pJetway;
 
-            aw = jetway.Name + " " + pJetway.GateName;
+            displayName = jetway.Name + " " + pJetway.GateName;
             pJetway.Tag = this;
 
 			Initialize();

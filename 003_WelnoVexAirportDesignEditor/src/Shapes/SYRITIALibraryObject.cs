@@ -59,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pLibraryObject;
             mainObject    = pLibraryObject;
-            aw            = pLibraryObject.Name;
+            displayName            = pLibraryObject.Name;
             pLibraryObject.Tag = this;
             Initialize();
         }

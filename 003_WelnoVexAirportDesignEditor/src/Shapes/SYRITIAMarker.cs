@@ -27,7 +27,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pMarker;
             marker = pMarker;
-            aw = marker.Name;
+            displayName = marker.Name;
             marker.Tag = this;
             initialize();
         }

@@ -34,7 +34,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pNdb;
             ndb = pNdb;
-            aw = pNdb.Name;
+            displayName = pNdb.Name;
             pNdb.Tag = this;
             initialize();
         }

@@ -59,7 +59,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pTaxiParking;
             taxiParking = pTaxiParking;
-            aw = string.Format("{0} [{1}]", taxiParking.Name, taxiParking.Index);
+            displayName = string.Format("{0} [{1}]", taxiParking.Name, taxiParking.Index);
             Index = pTaxiParking.Index;
             taxiParking.Tag = this;
 

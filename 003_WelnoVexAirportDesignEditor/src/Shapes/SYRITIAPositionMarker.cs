@@ -20,7 +20,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes {
         public SYRITIAPositionMarker(PositionMarker pPositionMarker) {
             sceneryObject = pPositionMarker;
             positionMarker = pPositionMarker;
-            aw = positionMarker.Name;
+            displayName = positionMarker.Name;
             positionMarker.Tag = this;
             initialize();
         } //end constructor

@@ -49,13 +49,13 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         }
 
         /// <summary>
-        /// The runway's Tag points back to this shape, and the name is kept in aw.
+        /// The runway's Tag points back to this shape, and the name is kept in displayName.
         /// </summary>
         public SYRITIARunway(Runway pRunway)
         {
             this.sceneryObject = pRunway;
             this.runway = pRunway;
-            aw = pRunway.Name;
+            displayName = pRunway.Name;
             pRunway.Tag = this;
 
             drawn = false;

@@ -35,14 +35,14 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         private bool usesOffset;
         protected DrawType lastState = DrawType.Normal;
         /// <summary>The draw type last used, and the one to return to after a highlight.</summary>
-        protected DrawType ax, ay;
+        protected DrawType lastUsedDrawType, drawTypeBeforeLinkCheck;
         protected float currentHeading;
         /// <summary>The coordinates the node was last placed at.</summary>
         protected double currentLatitude, currentLongitude;
         protected int index;
         protected string name = string.Empty;
         /// <summary>The object's display name, shown by Name() where a shape does not say more.</summary>
-        protected string aw = string.Empty;
+        protected string displayName = string.Empty;
 
         public SceneryBase SceneryObject
         {
@@ -131,7 +131,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         public virtual string Name()
         {
-            return aw;
+            return displayName;
         }
 
         public virtual string ShortName()

@@ -41,7 +41,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes {
         public SYRITIAShapePoly(ShapePoly pShapePoly) {
             sceneryObject = pShapePoly;
             shapePoly = pShapePoly;
-            aw = shapePoly.Name;
+            displayName = shapePoly.Name;
             shapePoly.Tag = this;
             initialize();
         } //end constructor

@@ -33,7 +33,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject		= pStart;
             start				= pStart;
-            aw					= pStart.Name;
+            displayName					= pStart.Name;
             pStart.Tag			= this;
 
             drawn				= false;

@@ -31,7 +31,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = pTacan;
             tacan = pTacan;
-            aw = pTacan.Name;
+            displayName = pTacan.Name;
             pTacan.Tag = this;
             initialize();
         }

@@ -44,7 +44,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             sceneryObject = taxiPoint;
             this.taxiPoint = taxiPoint;
             syritiaTaxiPoint = (SYRITIATaxiPoint) taxiPoint.Tag;
-            aw = taxiPoint.Name;
+            displayName = taxiPoint.Name;
             drawn = false;
             IsDraggable = false;
             shapeType = ShapeType.TaxiPointSurface;

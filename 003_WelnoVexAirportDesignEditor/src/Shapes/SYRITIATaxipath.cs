@@ -46,7 +46,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             pTaxipath.Tag = this;
 
             taxipath = pTaxipath;
-            aw = "Taxiway " + pTaxipath.PathType + " [" + pTaxipath.PathStart + " > " + pTaxipath.PathEnd + "]";
+            displayName = "Taxiway " + pTaxipath.PathType + " [" + pTaxipath.PathStart + " > " + pTaxipath.PathEnd + "]";
 
             startPosition = pStartNode.SceneryObject;
             endPosition = pEndNode.SceneryObject;
@@ -262,12 +262,12 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             {
                 // The draw type in use is captured here, so LinkCheck(false) redraws with it after
                 // the highlight.
-                ay = ax;
+                drawTypeBeforeLinkCheck = lastUsedDrawType;
                 Draw(DrawType.LinkCheck);
             }
             else
             {
-                Draw(ay);
+                Draw(drawTypeBeforeLinkCheck);
             }
         }
 
@@ -316,7 +316,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // This flag lets OnMouseLeave skip restoring a hidden link.
             hidden = (drawType == DrawType.Hidden);
 
-            ax = drawType;
+            lastUsedDrawType = drawType;
             // Stripes added as children cannot be picked, so hover and click land on the link
             // itself.
             ChildrenPickable = false;

@@ -39,7 +39,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             sceneryObject = sign;
             this.sign = sign;
 
-            aw = sign.Name;
+            displayName = sign.Name;
             sign.Tag = this;
 
             drawn = false;

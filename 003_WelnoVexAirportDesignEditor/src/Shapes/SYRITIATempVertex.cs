@@ -46,7 +46,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             shapeType = ShapeType.TempVertex;
 
             // set the tooltip
-            aw = vertex.Name;
+            displayName = vertex.Name;
 
             // add it to the layer
             G.Layers.AssignLayer(this);

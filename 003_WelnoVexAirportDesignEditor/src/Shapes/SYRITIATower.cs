@@ -27,7 +27,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = tower;
             this.tower = tower;
-            aw = tower.Name;
+            displayName = tower.Name;
             tower.Tag = this;
             drawn = false;
             IsDraggable = true;

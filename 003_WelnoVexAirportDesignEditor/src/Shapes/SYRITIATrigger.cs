@@ -44,7 +44,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             // Initialize scenery and object ID
             sceneryObject = trigger;
             this.trigger = trigger;
-            aw = trigger.Name;
+            displayName = trigger.Name;
             trigger.Tag = this;
 
             // Draw flags

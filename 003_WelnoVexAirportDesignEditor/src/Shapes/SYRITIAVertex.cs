@@ -37,7 +37,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
             IsDraggable = true;
             hasDrawProperties = true;
             shapeType = ShapeType.Vertex;
-            aw = pVertex.Name;
+            displayName = pVertex.Name;
             G.Layers.AssignLayer(this);
         }
 

@@ -24,7 +24,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 		{
 			sceneryObject = vor;
 			this.vor = vor;
-			aw = vor.Name;
+			displayName = vor.Name;
 			vor.Tag = this;
 			drawn = false;
 			IsDraggable = true;

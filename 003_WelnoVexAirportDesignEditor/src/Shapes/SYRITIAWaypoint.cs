@@ -27,7 +27,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject = waypoint;
             this.waypoint = waypoint;
-            aw = waypoint.Name;
+            displayName = waypoint.Name;
             waypoint.Tag = this;
             drawn = false;
             IsDraggable = true;

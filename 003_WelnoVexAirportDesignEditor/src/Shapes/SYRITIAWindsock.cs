@@ -36,7 +36,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
         {
             sceneryObject      = windsock;
             this.windsock      = windsock;
-            aw                 = windsock.Name;
+            displayName                 = windsock.Name;
             windsock.Tag       = this;
             drawn              = false;
             IsDraggable        = true;
