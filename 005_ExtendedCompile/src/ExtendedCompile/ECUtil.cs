@@ -542,12 +542,9 @@ namespace ExtendedCompile
         //******************************************************
         public static void CleanEdgeLights()
         {
-            var points = new List<SceneryBase>();
-            foreach (var item in InputAirport.Items.Where(item => item.Type == SceneryObjectType.ApronLightCollection))
-            {
-                points.AddRange(item.Items);
-                break;
-            }
+            // The first edge-light collection's own list, so that a removal changes the airport.
+            var points = InputAirport.Items.FirstOrDefault(item => item.Type == SceneryObjectType.ApronLightCollection)?.Items;
+            if (points == null) return;
             var pc = points.Count;
             if (pc == 0) return;
             // Runs down to index 0, so every edge-light entry is checked. Entries
@@ -555,7 +552,7 @@ namespace ExtendedCompile
             for (var i = pc-1; i >= 0; i--)
             {
                 var cur = (AirportRecord.EdgeLights)points[i];
-                if (cur.Items.Count < 2) InputAirport.Items.First(item => item.Type == SceneryObjectType.ApronLightCollection).Items.RemoveAt(i);
+                if (cur.Items.Count < 2) points.RemoveAt(i);
             }
         }
         //***********************************************************
