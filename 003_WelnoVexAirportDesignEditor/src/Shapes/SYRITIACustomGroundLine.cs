@@ -194,7 +194,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 return;
             }
 
-            if (cascade && this.redoStack.Count > 0)
+            if (cascade)
             {
                 foreach (SYRITIAEdge e in this.edgeList)
                 {

@@ -111,27 +111,23 @@ namespace WelnoVex.AirportDesignEditor.Shapes
 
         public override void Redo(bool cascade)
         {
-            // Child edges and vertices are only redone on a cascading call, and only when there is
-            // something to redo.
-            if (cascade)
-            {
-                if (redoStack.Count > 0)
-                {
-                    foreach (SYRITIAEdge edge in edgeList)
-                        edge.Redo(false);
-
-                    foreach (SYRITIAVertex vertex in vertexList)
-                        vertex.Redo(false);
-                }
-            }
-
+            // Like Undo, Redo returns early when the redo stack is empty. Child edges and vertices
+            // are only redone on a cascading call.
             if (redoStack.Count <= 0)
                 return;
+
+            if (cascade)
+            {
+                foreach (SYRITIAEdge edge in edgeList)
+                    edge.Redo(false);
+
+                foreach (SYRITIAVertex vertex in vertexList)
+                    vertex.Redo(false);
+            }
 
             fence.Redo(true);
             SaveState();
             undoStack.Push(currentState);
-            // Like Undo, Redo returns early above when the redo stack is empty.
             currentState = (SYRITIAFence)redoStack.Pop();
             RestoreState();
             LoadVertexList();
