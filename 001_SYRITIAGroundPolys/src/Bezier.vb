@@ -455,6 +455,8 @@ Public Class Bezier
             Zoom(False, 0.5)
         Finally
             graphics_.Dispose()
+            pen_.Dispose()
+            brush.Dispose()
         End Try
 
     End Sub
@@ -512,7 +514,7 @@ Public Class Bezier
                     ' Each coordinate is interpolated linearly from the inserted point's screen
                     ' position between the segment's end vertices. With y1 = 100, y2 = 200 and Y =
                     ' 150, the latitude is halfway between lat1 and lat2.
-                    sNewLines.Add((lat1 + (lat2 - lat1) * (SubVertices(j).Y - y1) / (y2 - y1)).ToString & "|" & (lon1 + (lon2 - lon1) * (SubVertices(j).X - x1) / (x2 - x1)).ToString)
+                    sNewLines.Add(If(y2 = y1, lat1, lat1 + (lat2 - lat1) * (SubVertices(j).Y - y1) / (y2 - y1)).ToString & "|" & If(x2 = x1, lon1, lon1 + (lon2 - lon1) * (SubVertices(j).X - x1) / (x2 - x1)).ToString)
                 End If
             Next
         Next
@@ -616,6 +618,11 @@ Public Class Bezier
         tmrZoom.Stop()
     End Sub
 
+    Private Sub Bezier_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        tmrZoom.Stop()
+        RemoveHandler tmrZoom.Tick, AddressOf ZoomByTime
+    End Sub
+
     ''' <summary>
     ''' Handled at form level; zooms only while the pointer is over the zoom buttons or the picture
     ''' box.
@@ -650,13 +657,14 @@ Public Class Bezier
             nZoom *= dZoom
             nScale_M /= dZoom
 
-            For Each poly_ In gpObj.Poly
-                For Each vertex_ In poly_.Vertex
-                    With vertex_
-                        ZoomPoint(.X, .Y, dZoom)
-                    End With
-                Next
+            For Each BC As BezierControl In BezierControls
+                With BC
+                    ZoomPoint(.X, .Y, dZoom)
+                    ZoomPoint(.X_in, .Y_in, dZoom)
+                    ZoomPoint(.X_out, .Y_out, dZoom)
+                End With
             Next
+            If ptBezier.Count > 0 Then BezierVertices()
 
             CalcScrollBars()
         Catch ex As System.OverflowException
@@ -696,7 +704,7 @@ Public Class Bezier
                     y_min = Min(CInt(BC.Y), y_min)
                 Next
 
-                If pbBezier.Width > 10 And pbBezier.Width > 10 And (x_max <> 0 Or x_min <> 0 Or y_max <> 0 Or y_min <> 0) Then
+                If pbBezier.Width > 10 And pbBezier.Height > 10 And (x_max <> 0 Or x_min <> 0 Or y_max <> 0 Or y_min <> 0) Then
                     w_PB = pbBezier.Width
                     h_PB = pbBezier.Height
 
@@ -740,19 +748,20 @@ Public Class Bezier
         Dim nOffset As Single = se.NewValue - se.OldValue
 
         If nOffset <> 0 Then
-            For Each poly_ In gpObj.Poly
+            For Each BC As BezierControl In BezierControls
                 If nOffset <> 0 Then
                     If sender Is sb_H Then
-                        For Each vertex_ In poly_.Vertex
-                            vertex_.X -= nOffset
-                        Next
+                        BC.X -= nOffset
+                        BC.X_in -= nOffset
+                        BC.X_out -= nOffset
                     Else
-                        For Each vertex_ In poly_.Vertex
-                            vertex_.Y -= nOffset
-                        Next
+                        BC.Y -= nOffset
+                        BC.Y_in -= nOffset
+                        BC.Y_out -= nOffset
                     End If
                 End If
             Next
+            If ptBezier.Count > 0 Then BezierVertices()
             RefreshData()
         End If
     End Sub
