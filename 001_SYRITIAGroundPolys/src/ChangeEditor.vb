@@ -13,6 +13,7 @@ Public Class ChangeEditor
     frmChangeEditor = New ChangeEditor
     ' ShowDialog blocks until Close, so nChange holds the final entry when read below.
     frmChangeEditor.ShowDialog()
+    frmChangeEditor.Dispose()
     Return nChange
   End Function
 
