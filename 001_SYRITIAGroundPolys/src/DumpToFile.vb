@@ -40,6 +40,7 @@ Public Class DumpToFile
          sFileName = sFileName_
          If frmDump_ListView Is Nothing Then frmDump_ListView = New DumpToFile
          frmDump_ListView.ShowDialog()
+         frmDump_ListView.Dispose()
       End If
       frmDump_ListView = Nothing
       Return bReturn
@@ -66,6 +67,7 @@ Public Class DumpToFile
          sFileName = sFileName_
          If frmDump_ListView Is Nothing Then frmDump_ListView = New DumpToFile
          frmDump_ListView.ShowDialog()
+         frmDump_ListView.Dispose()
       End If
       frmDump_ListView = Nothing
       Return bReturn
@@ -135,13 +137,16 @@ Public Class DumpToFile
       Return bReturn
    End Function
    Friend Function NextDoc() As Boolean
+      If font_PrintPage_Item IsNot Nothing Then font_PrintPage_Item.Dispose()
+      If font_PrintPage_Header IsNot Nothing Then font_PrintPage_Header.Dispose()
+      If font_PrintPage_Title IsNot Nothing Then font_PrintPage_Title.Dispose()
       font_PrintPage_Item = New Font("Arial", 9, FontStyle.Regular)
       font_PrintPage_Header = New Font("Arial", 9, FontStyle.Underline)
       font_PrintPage_Title = New Font("Arial", 10, FontStyle.Bold)
       Dim nWidthTotal As Int32, nOrig As Int32, i As Int32, s As String
       bReturn = True
       Dim g As Graphics = PrinterSettings.CreateMeasurementGraphics
-      If lv Is Nothing = False Then
+      If lv Is Nothing = False AndAlso list Is Nothing Then
          ReDim nWidth(lv.Columns.Count - 1)
          For i = 0 To lv.Columns.Count - 1                              'the width of each column (just headers)
             nWidth(i) = g.MeasureString(lv.Columns(i).Text, font_PrintPage_Header).Width
@@ -205,6 +210,7 @@ Public Class DumpToFile
          End If
          sTitle = s & sTitle
       End If
+      g.Dispose()
       ' PaperSize.Width is in hundredths of an inch. On 850-wide paper, any total above 750
       ' switches to landscape.
       Printer.DefaultPageSettings.Landscape = nWidthTotal > Printer.DefaultPageSettings.PaperSize.Width - 100
@@ -225,7 +231,7 @@ Public Class DumpToFile
          Next
          For i = 0 To lv.Items.Count - 1
             lvi = lv.Items(i)
-            For j = 0 To lvi.SubItems.Count - 1
+            For j = 0 To Math.Min(lvi.SubItems.Count, nWidth.Length) - 1
                nWidth(j) = Math.Max(TextRenderer.MeasureText(lvi.SubItems(j).Text, fontDump, New Size(0, 0), TextFormatFlags.ExpandTabs).Width, nWidth(j))
             Next
          Next
@@ -266,7 +272,7 @@ Public Class DumpToFile
                   If lvi.Group Is lvg Then
                      s = ""
                      For j = 0 To lvi.SubItems.Count - 1
-                        If j < lvi.SubItems.Count Then
+                        If j < lvi.SubItems.Count AndAlso j < nWidth.Length Then
                            s &= PadToColumnWidth_Dump(lvi.SubItems(j).Text, fontDump, nWidth(j) + 10)
                         End If
                      Next
@@ -280,16 +286,17 @@ Public Class DumpToFile
                lvi = lv.Items(i)
                s = ""
                For j = 0 To lvi.SubItems.Count - 1
-                  If j < lvi.SubItems.Count Then
+                  If j < lvi.SubItems.Count AndAlso j < nWidth.Length Then
                      s &= PadToColumnWidth_Dump(lvi.SubItems(j).Text, fontDump, nWidth(j) + 10)
                   End If
                Next
                listDump.Add(s)
             Next
          End If
+         fontDump.Dispose()
          If bEnd Then
             sPath = Application.StartupPath & "\Work\" & sFileName
-            If sPath.EndsWith(".txt", System.StringComparison.OrdinalIgnoreCase) = False Then sPath &= ".txt "
+            If sPath.EndsWith(".txt", System.StringComparison.OrdinalIgnoreCase) = False Then sPath &= ".txt"
             ' A ListView source writes the built listDump. A supplied list is written as given,
             ' without the separator or title handling.
             If list Is Nothing Then
@@ -369,7 +376,7 @@ Public Class DumpToFile
          e.Graphics.DrawString(sTitle, font_PrintPage_Title, System.Drawing.Brushes.Black, nMarginLeft, nTop)
          nTop += nFontH * 3 \ 2
       End If
-      If lv IsNot Nothing Then
+      If lv IsNot Nothing AndAlso list Is Nothing Then
          iXStart = nMarginLeft
          For i = 0 To lv.Columns.Count - 1
             e.Graphics.DrawString(lv.Columns(i).Text, font_PrintPage_Header, System.Drawing.Brushes.Black, iXStart, nTop)
@@ -383,7 +390,7 @@ Public Class DumpToFile
             For i = iGroup To lv.Groups.Count - 1
                If iStart = 0 Then
                   'print group header
-                  If nTop + nFontH * 3 + nMarginV > e.PageBounds.Height - 25 Then Exit Sub
+                  If nTop + nFontH * 3 + nMarginV > e.PageBounds.Height - 25 Then Exit For
                   e.Graphics.DrawString(lv.Groups(i).ToString, font_PrintPage_Item, System.Drawing.Brushes.Black, iXStart, nTop)
                   nTop += nFontH * 2
                End If
@@ -393,7 +400,7 @@ Public Class DumpToFile
                      For j = 0 To lv.Columns.Count - 1
                         If j < lv.Items(ii).SubItems.Count Then
                            e.Graphics.DrawString(lv.Items(ii).SubItems(j).Text, font_PrintPage_Item, System.Drawing.Brushes.Black, iXStart, nTop)
-                           iXStart += nWidth(j) + 20
+                           iXStart += nWidth(j) + 15
                         End If
                      Next
                      i_PrintPage += 1
@@ -411,15 +418,16 @@ Public Class DumpToFile
                   iStart = 0
                   nTop += nFontH
                End If
+               If iStart > 0 Then Exit For
             Next i
-            bDone = True
+            bDone = iGroup >= lv.Groups.Count
          Else
             For ii = iStart To lv.Items.Count - 1
                'print line
                For j = 0 To lv.Columns.Count - 1
                   If j < lv.Items(ii).SubItems.Count Then
                      e.Graphics.DrawString(lv.Items(ii).SubItems(j).Text, font_PrintPage_Item, System.Drawing.Brushes.Black, iXStart, nTop)
-                     iXStart += nWidth(j) + 20
+                     iXStart += nWidth(j) + 15
                   End If
                Next
                i_PrintPage += 1
