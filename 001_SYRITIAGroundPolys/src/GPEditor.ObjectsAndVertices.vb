@@ -22,11 +22,14 @@ Partial Friend Class GPEditor
         Dim iPixels As Integer, getVar As Integer
         Dim sTTImage_LineName As String
         Dim ptTex As Point, rect As Rectangle, bTooNarrow As Boolean = False
+        Dim imgOld As Image
 
         Try
             If e.AssociatedControl Is cbTexture_Main Or e.AssociatedControl Is cbTexture_Back Then
                 ' display texture image
-                imageTT = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
+                imgOld = imageTT
+                imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
+                If imgOld IsNot Nothing Then imgOld.Dispose()
             ElseIf e.AssociatedControl Is cbLineType Then
                 ' display line def, with texture in background
                 ' texture:
@@ -43,7 +46,9 @@ Partial Friend Class GPEditor
                     End If
                 Next
                 ' combine:
-                imageTT = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & sTTImage_LineName & ".bmp")
+                imgOld = imageTT
+                imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_LineName & ".bmp")
+                If imgOld IsNot Nothing Then imgOld.Dispose()
                 If ptTex.X >= 0 And iPixels + ptTex.X < imageTT.Width Then
                     ' line is across texture
                     ' limit the area of the texture
@@ -54,18 +59,22 @@ Partial Friend Class GPEditor
                     If rect.X + rect.Width > imageTT.Width Then
                         rect.Width = imageTT.Width - rect.X
                     End If
+                    imgOld = imageTT
                     imageTT = imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb)
+                    imgOld.Dispose()
                     imageTT.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 ElseIf ptTex.Y >= 0 And iPixels + ptTex.Y < imageTT.Height Then
                     ' line is down texture
                     ' limit the area of the texture
-                    rect = New Rectangle(0, imageTT.Height - Math.Max(1, ptTex.Y + iPixels + 1), imageTT.Width, iPixels + 5)
+                    rect = New Rectangle(0, Math.Max(0, imageTT.Height - Math.Max(1, ptTex.Y + iPixels + 1) - 2), imageTT.Width, iPixels + 5)
                     ' ptTex.Y counts up from the bottom of the image. E.g. height 256, Y = 10 and
-                    ' width 4 give rows 242 to 249.
+                    ' width 4 give rows 240 to 247.
                     If rect.Y + rect.Height > imageTT.Height Then
                         rect.Height = imageTT.Height - rect.Y
                     End If
+                    imgOld = imageTT
                     imageTT = imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb)
+                    imgOld.Dispose()
                     imageTT.RotateFlip(RotateFlipType.RotateNoneFlipNone)
                 Else
                     bTooNarrow = True
@@ -80,7 +89,7 @@ Partial Friend Class GPEditor
                 If getVar < MAX_PREVIEW_SIZE Then
                     iPixels = 1
                 Else
-                    iPixels = getVar \ MAX_PREVIEW_SIZE
+                    iPixels = (getVar + MAX_PREVIEW_SIZE - 1) \ MAX_PREVIEW_SIZE
                 End If
                 ' define size of image
                 e.ToolTipSize = New Size(imageTT.Width \ iPixels, imageTT.Height \ iPixels)
@@ -98,6 +107,13 @@ Partial Friend Class GPEditor
         ' imageTT is stretched to the bounds sized in tt_Popup.
         e.Graphics.DrawImage(imageTT, e.Bounds)
     End Sub
+
+    Private Shared Function LoadBitmapCopy(ByVal sPath As String) As Bitmap
+        ' copies the image so the file is not held open
+        Using bmpFile As New Bitmap(sPath)
+            Return New Bitmap(bmpFile)
+        End Using
+    End Function
 
 #End Region
 
