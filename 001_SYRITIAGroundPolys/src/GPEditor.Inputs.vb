@@ -13,6 +13,7 @@ Partial Friend Class GPEditor
 
         If frmGPEditor IsNot Nothing And bEdit = False And bMaximumZoom = False Then
 
+            Dim bmpOld As Image = bmpBG
             bmpBG = New Bitmap(pbData.Width, pbData.Height)
 
             Dim x, y As Single
@@ -23,6 +24,7 @@ Partial Friend Class GPEditor
                     gBG.FillRectangle(sb1, pbData.DisplayRectangle)
 
                     pn1 = New Pen(colorREFLINES)
+                    sb1.Dispose()
                     sb1 = New SolidBrush(colorREFLINES)
 
                     If imageTexture IsNot Nothing AndAlso cbTexture_Main.SelectedIndex >= 0 Then
@@ -53,7 +55,7 @@ Partial Friend Class GPEditor
                                     gBG.DrawImage(imageTexture, x, y - sizeTextureImage_P.Height, sizeTextureImage_P.Width, sizeTextureImage_P.Height)
                                     y += sizeTextureImage_P.Height
                                 Loop
-                                x += CInt(sizeTextureImage_P.Width)
+                                x += sizeTextureImage_P.Width
                             Loop
                         Else
                             gBG.DrawImage(imageTexture, ptTexture.X, ptTexture.Y - sizeTextureImage_P.Height, sizeTextureImage_P.Width, sizeTextureImage_P.Height)
@@ -146,20 +148,20 @@ Partial Friend Class GPEditor
 
                     End If
 
-                    pn1.Dispose()
-                    sb1.Dispose()
-
                 Catch ex As Exception
                     ' Any failure while building the background goes to LimitZoom instead of
                     ' propagating.
                     LimitZoom()
                 Finally
+                    If pn1 IsNot Nothing Then pn1.Dispose()
+                    If sb1 IsNot Nothing Then sb1.Dispose()
                     gBG.Dispose()
                 End Try
             End Using
 
             ' Assigned even with no texture, so the plain background fill still shows.
             pbData.BackgroundImage = bmpBG
+            If bmpOld IsNot Nothing AndAlso bmpOld IsNot bmpBG Then bmpOld.Dispose()
 
             UpdateDisplay()
 
@@ -412,6 +414,7 @@ Partial Friend Class GPEditor
                     ' choice.
                     If cbTexture_Back.SelectedIndex < 0 Then cbTexture_Back.DroppedDown = True
                 Else
+                    gpObj.BackWidth_M = 0
                     MsgBox("Invalid entry.  Must be 0 or positive.")
                     tbBackWidth.Focus()
                 End If
@@ -432,6 +435,7 @@ Partial Friend Class GPEditor
             SaveVerticesForUndo()
             ' A failed parse leaves Layer at 0, which keeps Save disabled.
             If Integer.TryParse(tbLayer.Text, gpObj.Layer) = False OrElse gpObj.Layer < 5 Or gpObj.Layer > 62 Then
+                gpObj.Layer = 0
                 MsgBox("Invalid entry.  Must be an integer between 5 and 62.")
                 tbLayer.Focus()
             End If
@@ -498,8 +502,8 @@ Partial Friend Class GPEditor
 
     Private Sub tbUV_Enter(ByVal sender As Object, ByVal e As KeyEventArgs) Handles tb_U.KeyDown, tb_V.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' Only sender is read there, so a null event argument is accepted.
-            tbUV_LostFocus(sender, Nothing)
+            ' Moving focus raises LostFocus, which commits the entry.
+            pbData.Focus()
         Else
             ' ModifierKeys tells which of the keys are held.
             Dim bCTRL As Boolean = (Control.ModifierKeys And Keys.Control) = Keys.Control
@@ -657,8 +661,10 @@ Partial Friend Class GPEditor
             Next
 
             tbLayer.Text = gpObj.Layer.ToString
-            tbLineWidth.Text = gpObj.LineWidth_M.ToString
-            tbBackWidth.Text = gpObj.BackWidth_M.ToString
+            RemoveHandler tbLineWidth.TextChanged, AddressOf tbLineWidth_TextChanged
+            tbLineWidth.Text = (gpObj.LineWidth_M / kDim).ToString
+            AddHandler tbLineWidth.TextChanged, AddressOf tbLineWidth_TextChanged
+            tbBackWidth.Text = (gpObj.BackWidth_M / kDim).ToString
 
             ' Texture and line type are never restored. The current choices are written into the
             ' restored object.
@@ -916,7 +922,6 @@ Partial Friend Class GPEditor
             Dim nChange As Single = ChangeEditor.Open("Resize", "factor")
             ' Only factors above 0.1 apply.
             If nChange > 0.1 Then
-                SaveVerticesForUndo()
                 ' H scales X only, V scales Y only, and the plain button scales both, so a factor
                 ' of 2 on H gives (2, 1).
                 ResizeObject(CSng(IIf(sender Is btnResize Or sender Is btnResize_H, nChange, 1)), CSng(IIf(sender Is btnResize Or sender Is btnResize_V, nChange, 1)))
