@@ -66,7 +66,6 @@ Partial Friend Class GPEditor
 
             ' A zero angle converts to False, so nothing is rotated.
             If nRotate Then
-                SaveVerticesForUndo()
                 ' Converts degrees to radians, so 90 becomes about 1.5708.
                 RotateObject(CSng(nRotate * (Math.PI / 180)))
 
@@ -156,8 +155,10 @@ Partial Friend Class GPEditor
                     nTheta += nRotate
 
                     'REPOSITION X/Y
-                    v.X = CSng(ptCenter.X + nRadius * (Math.Cos(nTheta)))
-                    v.Y = CSng(ptCenter.Y + nRadius * (Math.Sin(nTheta)))
+                    If nRadius <> 0 Then
+                        v.X = CSng(ptCenter.X + nRadius * (Math.Cos(nTheta)))
+                        v.Y = CSng(ptCenter.Y + nRadius * (Math.Sin(nTheta)))
+                    End If
 
                     'UPDATE U/V
                     UpdateUV(v)
@@ -196,7 +197,7 @@ Partial Friend Class GPEditor
     Private Sub ResizeObject_Mouse(ByVal xMouse_To As Integer, ByVal yMouse_To As Integer, ByVal xMouse_From As Integer, ByVal yMouse_From As Integer, ByVal iV As Integer, ByVal iPoly As Integer)
 
         'GET SCALING FACTOR
-        Dim kResize_X, kResize_Y As Single
+        Dim kResize_X As Single = 1, kResize_Y As Single = 1
         If bResize_H = True And gpObj.Poly(iPoly).Vertex(iV).X - ptCenter.X <> 0 Then
             ' The factor is the mouse's X distance from the centre divided by the grabbed vertex's
             ' X distance, clamped to the range 0.5 to 2. With centre 100, vertex 150 and mouse
