@@ -61,7 +61,7 @@ Partial Friend Class GPEditor
                 minY = Min(minY, CInt(ptTexture.Y - sizeTextureImage_P.Height))
             End If
 
-            If pbData.Width > 10 And pbData.Width > 10 And
+            If pbData.Width > 10 And pbData.Height > 10 And
              (maxX <> 0 Or minX <> 0 Or maxY <> 0 Or minY <> 0) Then
 
                 ' First, figure out which of the scroll bars are showing (border bit on next lines)
@@ -90,7 +90,7 @@ Partial Friend Class GPEditor
                     ' Minimum is never above 0, so the origin stays reachable and the BDR border
                     ' can be scrolled into view to the left.
                     sb_H.Minimum = Min(minX - BDR, 0)
-                    sb_H.Maximum = Max(maxX + BDR, nHidePbH) - sb_H.LargeChange
+                    sb_H.Maximum = Max(maxX + BDR, nHidePbW) - sb_H.LargeChange
                     sb_H.Value = Max(Min((maxX + BDR) \ (sb_H.Maximum - sb_H.Minimum), sb_H.Maximum), sb_H.Minimum)
                 End If
 
