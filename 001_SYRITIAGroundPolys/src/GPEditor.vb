@@ -159,6 +159,7 @@ Partial Friend Class GPEditor
         ' fSaved is Shared and would keep the previous call's value, so it is cleared first; gpObj
         ' and PosnFromSYRITIA are likewise reset further down.
         fSaved = 0
+        bNoShow = False
         ' Working copies are restored from the base copies only when they are missing, so existing
         ' files are never overwritten. For textures the mipped base set is preferred over the
         ' plain one.
@@ -216,7 +217,7 @@ Partial Friend Class GPEditor
                         ' A bad vertex records the message but the loop carries on, so PosnFromSYRITIA
                         ' can hold fewer points than nVertexCount; any message set here stops all
                         ' later processing.
-                        If data_Split.Count >= 2 AndAlso Double.TryParse(data_Split(0), lat) And Double.TryParse(data_Split(1), lon) Then
+                        If data_Split.Count >= 2 AndAlso Double.TryParse(data_Split(0), lat) AndAlso Double.TryParse(data_Split(1), lon) Then
                             PosnFromSYRITIA.Add(New Geography.LatLon(lat, lon))
                         Else
                             sMsg = "Invalid vertex lat/lon"
