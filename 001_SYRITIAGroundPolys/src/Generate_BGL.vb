@@ -487,9 +487,9 @@ Friend Class Generate_BGL
                                     For i = 0 To (listUserGroup.Count - 1)         'For each unique layer ...
                                         If bCompile_Special And (nVisibility_Lines <> nVisibility_Polys) Then
                                             If j = 1 Then
-                                                sSuffix = "_Polys"              'do not translate
-                                            Else
                                                 sSuffix = "_Lines"              'do not translate
+                                            Else
+                                                sSuffix = "_Polys"              'do not translate
                                             End If
                                         Else
                                             sSuffix = ""
@@ -502,6 +502,9 @@ Friend Class Generate_BGL
                                         End If
 
                                         GetTextures(listGroup, listTEXT)
+                                        For Each tx As TEXT In listTEXT
+                                            If Not tx.Name.StartsWith("<") AndAlso listTexturesUsed.IndexOf(tx.Name.ToUpper) < 0 Then listTexturesUsed.Add(tx.Name.ToUpper)
+                                        Next tx
 
                                         If sPath_Compiler = "" Then
                                             asmProcessing.MakeASMData(listGroup, listUserGroup(i), sSuffix, nViz, lat, lon)
@@ -860,11 +863,10 @@ Friend Class Generate_BGL
                     Else
                         If Not (FilesList(j).EndsWith(".dds") Or FilesList(j).EndsWith(".bmp")) Then           'do not translate
                             FilesList.RemoveAt(j)
-                        ElseIf FilesList(j).EndsWith(".bmp") AndAlso (j < FilesList.Count - 1) AndAlso FilesList(j + 1).Equals(System.IO.Path.GetFileNameWithoutExtension(FilesList(j) & ".dds")) Then    'do not translate
+                        ElseIf FilesList(j).EndsWith(".bmp") AndAlso FilesList.Contains(System.IO.Path.ChangeExtension(FilesList(j), ".dds")) Then    'do not translate
                             FilesList.RemoveAt(j)
                         End If
                     End If
-                    j -= 1
                 Next
 
                 For Each s As String In FilesList
