@@ -63,9 +63,9 @@ Module Import
 
         ElseIf listASM(k).Trim.StartsWith("ADDCAT", StringComparison.OrdinalIgnoreCase) Then
           txt = Split(listASM(k), ",")
-          ' bLayerMissing is True when ADDCAT has exactly two fields and a layer in 5..62; while
-          ' it stays False, a layer is asked for after the loop.
-          bLayerMissing = (txt.Count = 2) And (Integer.TryParse(txt(1).Trim, nLayer)) And (nLayer >= 5) And (nLayer <= 62)
+          ' bLayerMissing is True when ADDCAT has exactly two fields and a layer in 5..62, or once
+          ' ADDOBJ has given one; while it stays False, a layer is asked for after the loop.
+          bLayerMissing = (txt.Count = 2) AndAlso (Integer.TryParse(txt(1).Trim, nLayer)) AndAlso (nLayer >= 5) AndAlso (nLayer <= 62)
 
         ElseIf listASM(k).Trim.StartsWith("ADDOBJ", StringComparison.OrdinalIgnoreCase) Then
           Do
@@ -75,6 +75,7 @@ Module Import
             If bError OrElse (Integer.TryParse(strLayer, nLayer) AndAlso (nLayer >= 5) And (nLayer <= 62)) Then Exit Do
             MsgBox("Invalid layer number.  It must be a positive integer <= " & 62.ToString & ".")
           Loop
+          bLayerMissing = True
 
         ElseIf listASM(k).Trim.StartsWith("SCALE_AGL", StringComparison.OrdinalIgnoreCase) Then
           bError = Not GetRefPosn(k)
@@ -149,6 +150,11 @@ Module Import
           strLayer = InputBox("Invalid or missing Layer number.  Please enter an integer between " & 5.ToString & " and " & 62.ToString & ", or Cancel")
           bError = (strLayer = "")
         Loop Until bError OrElse (Integer.TryParse(strLayer, nLayer) And (nLayer >= 5) And (nLayer <= 62))
+        If bError = False Then
+          For Each lGP As GP In listGP
+            If lGP.Layer < 5 OrElse lGP.Layer > 62 Then lGP.Layer = nLayer
+          Next
+        End If
       End If
 
       ' Consolidate's result goes straight into bError, so it must return True only on failure.
@@ -220,6 +226,7 @@ Module Import
       End If
     Else
       MsgBox("Invalid SCALE_AGL statement")
+      bError = True
     End If
 
     Return Not bError
@@ -643,6 +650,7 @@ Module Import
 LineStyleAssigned:
             Next
           End If
+          bm.Dispose()
         End If
 
       Else
@@ -706,9 +714,9 @@ LineStyleAssigned:
             If (lGP0.Type = GP_Type.Area) AndAlso (lGP0.Poly(0).Vertex.Count = nPoly) Then 'Get Here only if the layer below is same length as current layer and is an area poly.
               For v1 = nPoly - 1 To 0 Step -1
                 For v0 = nPoly - 1 To 0 Step -1
-                  ' A vertex counts as different only when both Lat and Lon differ; v1 < 0 after
+                  ' The inner loop stops at a vertex whose Lat and Lon both match; v1 < 0 after
                   ' the loops means every segment start matched some area vertex.
-                  If (lGP1.Poly(v1).Vertex(0).Lat <> lGP0.Poly(0).Vertex(v0).Lat) AndAlso (lGP1.Poly(v1).Vertex(0).Lon <> lGP0.Poly(0).Vertex(v0).Lon) Then
+                  If (lGP1.Poly(v1).Vertex(0).Lat = lGP0.Poly(0).Vertex(v0).Lat) AndAlso (lGP1.Poly(v1).Vertex(0).Lon = lGP0.Poly(0).Vertex(v0).Lon) Then
                     Exit For
                   End If
                 Next
