@@ -51,6 +51,8 @@ Public Class TextureEditor
 
         LoadTextureCB()
 
+        ReadTextFile_List(Application.StartupPath & "\Texture_Def.txt", ListTextureLineDef)
+
         cbStyle.Text = LINEDEF_NONE
         ' Checking feet runs rbDim_CheckedChanged and sets kSize; the size boxes are still empty,
         ' so nothing is converted.
@@ -160,11 +162,11 @@ Public Class TextureEditor
         gbOrient.Enabled = bAll
 
         ' Go needs a texture, a position from 1 to listTexture.Count, and, when a style is named,
-        ' start of 0 or more, width above 0, start plus width strictly below the limit, and a line
-        ' position. Example: on 64 px, start 60 with width 3 passes; width 4 does not.
+        ' start of 0 or more, width above 0, start plus width at most the limit, and a line
+        ' position. Example: on 64 px, start 60 with width 4 passes; width 5 does not.
         btnGo.Enabled = (cbTexture.SelectedIndex >= 0 AndAlso nInsert_Texture > 0 And
             nInsert_Texture <= listTexture.Count) AndAlso
-            (cbStyle.Text.Equals(LINEDEF_NONE) OrElse (nPixels_Start >= 0 And nPixels_WH > 0 And nPixels_Start + nPixels_WH < nPixels_LineDef_Max And nInsert_Line > 0))
+            (cbStyle.Text.Equals(LINEDEF_NONE) OrElse (nPixels_Start >= 0 And nPixels_WH > 0 And nPixels_Start + nPixels_WH <= nPixels_LineDef_Max And nInsert_Line > 0))
 
         btnDelete.Enabled = cbTexture.SelectedIndex >= 0
     End Sub
@@ -392,13 +394,13 @@ Public Class TextureEditor
     End Sub
 
     ''' <summary>
-    ''' Warns when start plus width reaches the limit. It has no Return, so it yields False on every
+    ''' Warns when start plus width exceeds the limit. It has no Return, so it yields False on every
     ''' path; tbWH_LostFocus relies on that to set "*" and skip its own message box when the entry
     ''' is otherwise valid.
     ''' </summary>
     Private Function DimsOK() As Boolean
 
-        If nPixels_WH + nPixels_Start >= nPixels_LineDef_Max Then
+        If nPixels_WH + nPixels_Start > nPixels_LineDef_Max Then
             MsgBox("The sum of the Start Pixel offset and the Width / Height exceeds the texture size")
         End If
 
@@ -493,14 +495,10 @@ Public Class TextureEditor
                 End While
 
                 If i >= 0 Then sListDef.RemoveAt(i)
-                ' Removing the old entry from above the target shifts later rows up by one, so the
-                ' index drops by one. Example: old entry at index 1 and position 4 requested: it
-                ' is reinserted at index 2, ahead of the row that was fourth before removal.
-                If i >= 0 And i < nInsert_Texture - 1 Then
-                    i = nInsert_Texture - 2
-                Else
-                    i = nInsert_Texture - 1
-                End If
+                ' Removing the old entry first shifts later rows up by one, so inserting at the
+                ' requested position minus one places it there. Example: old entry at index 1 and
+                ' position 4 requested: it is reinserted at index 3 and becomes the fourth row.
+                i = nInsert_Texture - 1
                 ' Stores the size as typed in the boxes plus the unit letter, not the meter value
                 ' held in memory.
                 sListDef.Insert(i, sTextureName & "|" & tbWidth.Text & cSizeUnits & "|" & tbHeight.Text & cSizeUnits & _
@@ -538,8 +536,8 @@ Public Class TextureEditor
                             ' Advances past the first nInsert_Line - 1 entries belonging to this
                             ' texture. Example: nInsert_Line = 3 stops just after its second
                             ' entry; nInsert_Line = 1 inserts at the top of the file. The scan
-                            ' never goes beyond index Count - 1.
-                            While iLine < nInsert_Line And i < sListDef.Count - 1
+                            ' never goes beyond the end of the list.
+                            While iLine < nInsert_Line And i < sListDef.Count
                                 sToken = sListDef(i)
                                 iSep = sToken.IndexOf("|")
                                 If iSep >= 0 Then sToken = sToken.Substring(iSep + 1)
@@ -612,10 +610,10 @@ Public Class TextureEditor
                         sFields = Split(sListDef(i), "|")
                         If sFields.Count >= 2 Then
                             ' With no style chosen, every line style of the texture is removed;
-                            ' otherwise every entry whose style name matches is removed, whichever
-                            ' texture it names.
+                            ' otherwise every entry of this texture whose style name matches is
+                            ' removed.
                             If (cbStyle.Text.Equals(LINEDEF_NONE) AndAlso sFields(1).Trim.Equals(sTextureName, System.StringComparison.OrdinalIgnoreCase)) OrElse (
-                                (Not cbStyle.Text.Equals(LINEDEF_NONE) AndAlso (sFields(0).Trim.Equals(cbStyle.Text, System.StringComparison.OrdinalIgnoreCase)))) Then
+                                (Not cbStyle.Text.Equals(LINEDEF_NONE) AndAlso (sFields(0).Trim.Equals(cbStyle.Text, System.StringComparison.OrdinalIgnoreCase)) AndAlso sFields(1).Trim.Equals(sTextureName, System.StringComparison.OrdinalIgnoreCase))) Then
 
                                 sListDef.RemoveAt(i)
                             End If
