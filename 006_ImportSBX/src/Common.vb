@@ -53,8 +53,8 @@ Module Common
     Friend Const RAD2FT As Double = 20890067.59995093
     Friend Const FT2RAD As Double = 0.0000000478696392539366
 
-    Friend Const DEG2NM As Double = 6667833.333333334
-    Friend Const NM2DEG As Double = 0.00000014997375459294622
+    Friend Const DEG2NM As Double = 60.0
+    Friend Const NM2DEG As Double = 0.016666666666666666
 
     ''' <summary>
     ''' One sixtieth of DEG2M: 111130.56 / 60 = 1852.18.
