@@ -83,7 +83,7 @@ Module Import_FS9
                     Else
                         ' For an unknown type, reading of this section stops; with Type left
                         ' empty, the object is not added.
-                        n = i  'skip line
+                        n = i - 1  'skip line
                     End If
                     '  
                 Else
