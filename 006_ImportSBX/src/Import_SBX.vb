@@ -29,7 +29,7 @@ Public Class Import_SBX
                 Common.fileSBX.RemoveAt(0)
                 ' Consuming the [Main] section leaves each parser starting on the first object
                 ' header. A NoOfLWCIs= key in that section selects the FSX parser.
-                While Not (Common.fileSBX(0).StartsWith("["))
+                While Common.fileSBX.Count > 0 AndAlso Not (Common.fileSBX(0).StartsWith("["))
                     If Common.fileSBX(0).StartsWith("NoOfLWCIs=", StringComparison.OrdinalIgnoreCase) Then Bd = True
                     Common.fileSBX.RemoveAt(0)
                 End While
