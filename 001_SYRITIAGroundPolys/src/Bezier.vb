@@ -124,6 +124,7 @@ Public Class Bezier
         gpObj = gp
         frmBezier = New Bezier
         frmBezier.ShowDialog()
+        frmBezier.Dispose()
     End Sub
 
     Private Sub Main_Panel_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -27,7 +27,9 @@ End Module
 
 Module MsgBox_List
     Friend Sub Open(ByVal list As List(Of String), ByVal sTitle As String, ByVal sHeader As String)
-        MakeForm(list, sTitle, sHeader).ShowDialog()
+        Using frm As Form = MakeForm(list, sTitle, sHeader)
+            frm.ShowDialog()
+        End Using
     End Sub
 
     Friend Sub Open_NonModal(ByVal list As List(Of String), ByVal sTitle As String, ByVal sHeader As String)

@@ -37,6 +37,7 @@ Public Class TextureEditor
 
         frmTextureEditor = New TextureEditor
         frmTextureEditor.ShowDialog()
+        frmTextureEditor.Dispose()
 
     End Function
 
