@@ -675,7 +675,9 @@ Partial Friend Class GPEditor
                     sTTImage_TextureName = cb.GetItemText(cb.Items.Item(e.Index))
                     If sTTImage_TextureName.EndsWith(" (No Def)") Then sTTImage_TextureName = sTTImage_TextureName.Substring(0, sTTImage_TextureName.Length - " (No Def)".Length)
                     Try
-                        imageTT = New Bitmap(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
+                        Dim imgOld As Image = imageTT
+                        imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
+                        If imgOld IsNot Nothing Then imgOld.Dispose()
                         ' The preview is centred on the item row, then pushed down 25 px. For
                         ' example, index 10 at 15 px per item with a preview cut to 200 px gives
                         ' 25 + Max(0, 150 - 100) = 75.

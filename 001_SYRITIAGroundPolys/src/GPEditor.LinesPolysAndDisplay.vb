@@ -532,6 +532,7 @@ Partial Friend Class GPEditor
             penColored.DashStyle = DashStyle.Dot
             g.DrawRectangle(penColored, Rectangle.FromLTRB(Math.Min(xMouse_Captured, xMouse), Math.Min(yMouse_Captured, yMouse), Math.Max(xMouse_Captured, xMouse), Math.Max(yMouse_Captured, yMouse)))
           End If
+          brushColored.Dispose()
           brushColored = New SolidBrush(colorSELECTED)
           g.DrawString(sTracker, Font, brushColored, 10, 10)
         Catch ex As Exception
@@ -539,6 +540,8 @@ Partial Friend Class GPEditor
           LimitZoom()
         Finally
           g.Dispose()
+          penColored.Dispose()
+          brushColored.Dispose()
         End Try
       End Using
     End If
