@@ -25,6 +25,7 @@ Public Class SbxImportTests
         Import({"[Main]", "Version=1", "[Item1]", "Name=Road A", "Type=VTP//7//""Road"" 5//",
                 "Lat=47.5", "Lon=-122.3", "Alt=0", "Wid=10", "Lat=47.6", "Lon=-122.4", "Alt=0", "Wid=12",
                 "[Item2]", "Name=Shore", "Type=LWM//2//4//9//", "Lat=47.7", "Lon=-122.5",
+                "[Item9]", "Name=Unknown", "Type=Bridge//1//", "Lat=47.9", "Lon=-122.7",
                 "[Item3]", "Name=Exclude", "Type=Other//1//2//", "Lat=47.8", "Lon=-122.6"})
         Assert.True(confirmed)
         Assert.Equal(3, objects.Count)
@@ -34,6 +35,8 @@ Public Class SbxImportTests
         Assert.Equal("4 9 ", objects(1)(3))
         ' Other fields are packed 25 bits each, the leftmost in the lowest bits.
         Assert.Equal({"EXC", "", "67108865"}, objects(2).Take(3).ToArray())
+        ' The section of unknown type is left out, and the next one is read from its first line.
+        Assert.Equal("Exclude", objects(2)(5))
     End Sub
 
     <Fact>
@@ -50,8 +53,10 @@ Public Class SbxImportTests
         Assert.Equal("47.3|8.1|400|0", item(9))
     End Sub
 
-    <Fact>
-    Public Sub RejectsAFileThatDoesNotStartWithMain()
+    <Theory>
+    <InlineData("[Other];Name=x;Type=VTP//1//2//;Lat=1;Lon=2")>
+    <InlineData("[Main];Version=1")>
+    Public Sub RejectsAFileThatDoesNotStartWithMainOrHoldsNoObjects(sLines As String)
         ' The import tells the user in a message box; close it as the user would.
         Dim closer As New Timer With {.Interval = 100}
         AddHandler closer.Tick, Sub()
@@ -61,7 +66,7 @@ Public Class SbxImportTests
                                     Next
                                 End Sub
         closer.Start()
-        Import({"[Other]", "Name=x", "Type=VTP//1//2//", "Lat=1", "Lon=2"})
+        Import(sLines.Split(";"c))
         closer.Stop()
         Assert.False(confirmed)
         Assert.Empty(objects)
