@@ -120,6 +120,8 @@ Partial Public Class GroundPolysTests
         sBad(13) = "six"
         Assert.Contains("GP_ConfirmEdit 0 P9", Run("", "edit", {"P9", "-1", "30", "0"}.Concat(sBad.Skip(3)).ToArray))
         Assert.Contains("GP_ConfirmCompile False", Compile("", "P35", OutDir, sBad))
+        ' A vertex without its "|" is refused with a message, not an unexpected error.
+        Assert.Contains("GP_ConfirmEdit 0 P9", Run("", "edit", "P9", "0", "30", "1", "0.8"))
     End Sub
 
     <Fact>
@@ -157,6 +159,14 @@ Partial Public Class GroundPolysTests
             nTris += 1
         Next
         Assert.Equal(8, nTris)                  'n - 2 for each
+        ' A special compile with groups makes P2, in user group 1 with its own texture, a group of
+        ' its own; each group's textures are copied, not only the last group's.
+        File.WriteAllLines(Path.Combine(sDir, "SYRITIA-GP.ini"), {"Compile Special=True", "Group Size=1000"})
+        Dim sGroup1 As String() = PolyRecord("P2", True)
+        sGroup1(4) = "LINES"
+        sGroup1(10) = "1"
+        Assert.Contains("GP_ConfirmCompile True", Compile(GO, "FS9", OutDir, PolyRecord("P1", False), sGroup1))
+        Assert.True(File.Exists(Path.Combine(sDir, "texture", "LINES.bmp")))
     End Sub
 
     <Fact>
