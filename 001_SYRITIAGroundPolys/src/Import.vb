@@ -32,7 +32,7 @@ Module Import
     Dim listLine As New List(Of String)
     Dim Include_iVERT_Base As Integer
     Dim bError As Boolean = False
-    Dim bLayerMissing As Boolean = False
+    Dim bLayerKnown As Boolean = False
     Dim bMonolith As Boolean = False
 
     listGP.Clear()
@@ -63,9 +63,9 @@ Module Import
 
         ElseIf listASM(k).Trim.StartsWith("ADDCAT", StringComparison.OrdinalIgnoreCase) Then
           txt = Split(listASM(k), ",")
-          ' bLayerMissing is True when ADDCAT has exactly two fields and a layer in 5..62, or once
+          ' bLayerKnown is True when ADDCAT has exactly two fields and a layer in 5..62, or once
           ' ADDOBJ has given one; while it stays False, a layer is asked for after the loop.
-          bLayerMissing = (txt.Count = 2) AndAlso (Integer.TryParse(txt(1).Trim, nLayer)) AndAlso (nLayer >= 5) AndAlso (nLayer <= 62)
+          bLayerKnown = (txt.Count = 2) AndAlso (Integer.TryParse(txt(1).Trim, nLayer)) AndAlso (nLayer >= 5) AndAlso (nLayer <= 62)
 
         ElseIf listASM(k).Trim.StartsWith("ADDOBJ", StringComparison.OrdinalIgnoreCase) Then
           Do
@@ -75,7 +75,7 @@ Module Import
             If bError OrElse (Integer.TryParse(strLayer, nLayer) AndAlso (nLayer >= 5) And (nLayer <= 62)) Then Exit Do
             MsgBox("Invalid layer number.  It must be a positive integer <= " & 62.ToString & ".")
           Loop
-          bLayerMissing = True
+          bLayerKnown = True
 
         ElseIf listASM(k).Trim.StartsWith("SCALE_AGL", StringComparison.OrdinalIgnoreCase) Then
           bError = Not GetRefPosn(k)
@@ -145,7 +145,7 @@ Module Import
         k += 1
       Loop
 
-      If bError = False AndAlso bLayerMissing = False Then
+      If bError = False AndAlso bLayerKnown = False Then
         Do
           strLayer = InputBox("Invalid or missing Layer number.  Please enter an integer between " & 5.ToString & " and " & 62.ToString & ", or Cancel")
           bError = (strLayer = "")
