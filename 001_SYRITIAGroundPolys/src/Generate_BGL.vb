@@ -503,7 +503,13 @@ Friend Class Generate_BGL
 
                                         GetTextures(listGroup, listTEXT)
                                         For Each tx As TEXT In listTEXT
-                                            If Not tx.Name.StartsWith("<") AndAlso listTexturesUsed.IndexOf(tx.Name.ToUpper) < 0 Then listTexturesUsed.Add(tx.Name.ToUpper)
+                                            ' Names are stored in upper case so the duplicate check does not
+                                            ' depend on case. Names starting with "<" are left out of the copy
+                                            ' list.
+                                            tx.Name = tx.Name.ToUpper          'absolute case consistency in case used for file names
+                                            If Not tx.Name.StartsWith("<") Then
+                                                If listTexturesUsed.IndexOf(tx.Name) < 0 Then listTexturesUsed.Add(tx.Name)
+                                            End If
                                         Next tx
 
                                         If sPath_Compiler = "" Then
@@ -541,16 +547,6 @@ Friend Class Generate_BGL
 
 
                     If Not bAbort Then
-
-                        For Each tx As TEXT In listTEXT
-                            ' Names are stored in upper case so the duplicate check does not
-                            ' depend on case. Names starting with "<" are left out of the copy
-                            ' list.
-                            tx.Name = tx.Name.ToUpper          'absolute case consistency in case used for file names
-                            If Not tx.Name.StartsWith("<") Then
-                                If listTexturesUsed.IndexOf(tx.Name) < 0 Then listTexturesUsed.Add(tx.Name)
-                            End If
-                        Next tx
 
                         bStatus = False
 
