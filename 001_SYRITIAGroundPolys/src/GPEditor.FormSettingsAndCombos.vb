@@ -675,9 +675,7 @@ Partial Friend Class GPEditor
                     sTTImage_TextureName = cb.GetItemText(cb.Items.Item(e.Index))
                     If sTTImage_TextureName.EndsWith(" (No Def)") Then sTTImage_TextureName = sTTImage_TextureName.Substring(0, sTTImage_TextureName.Length - " (No Def)".Length)
                     Try
-                        Dim imgOld As Image = imageTT
-                        imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
-                        If imgOld IsNot Nothing Then imgOld.Dispose()
+                        SetImageTT(LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp"))
                         ' The preview is centred on the item row, then pushed down 25 px. For
                         ' example, index 10 at 15 px per item with a preview cut to 200 px gives
                         ' 25 + Max(0, 150 - 100) = 75.

@@ -22,14 +22,11 @@ Partial Friend Class GPEditor
         Dim iPixels As Integer, getVar As Integer
         Dim sTTImage_LineName As String
         Dim ptTex As Point, rect As Rectangle, bTooNarrow As Boolean = False
-        Dim imgOld As Image
 
         Try
             If e.AssociatedControl Is cbTexture_Main Or e.AssociatedControl Is cbTexture_Back Then
                 ' display texture image
-                imgOld = imageTT
-                imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp")
-                If imgOld IsNot Nothing Then imgOld.Dispose()
+                SetImageTT(LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_TextureName & ".bmp"))
             ElseIf e.AssociatedControl Is cbLineType Then
                 ' display line def, with texture in background
                 ' texture:
@@ -46,9 +43,7 @@ Partial Friend Class GPEditor
                     End If
                 Next
                 ' combine:
-                imgOld = imageTT
-                imageTT = LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_LineName & ".bmp")
-                If imgOld IsNot Nothing Then imgOld.Dispose()
+                SetImageTT(LoadBitmapCopy(Application.StartupPath & "\Textures_Dpy\" & sTTImage_LineName & ".bmp"))
                 If ptTex.X >= 0 And iPixels + ptTex.X < imageTT.Width Then
                     ' line is across texture
                     ' limit the area of the texture
@@ -59,9 +54,7 @@ Partial Friend Class GPEditor
                     If rect.X + rect.Width > imageTT.Width Then
                         rect.Width = imageTT.Width - rect.X
                     End If
-                    imgOld = imageTT
-                    imageTT = imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb)
-                    imgOld.Dispose()
+                    SetImageTT(imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb))
                     imageTT.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 ElseIf ptTex.Y >= 0 And iPixels + ptTex.Y < imageTT.Height Then
                     ' line is down texture
@@ -72,9 +65,7 @@ Partial Friend Class GPEditor
                     If rect.Y + rect.Height > imageTT.Height Then
                         rect.Height = imageTT.Height - rect.Y
                     End If
-                    imgOld = imageTT
-                    imageTT = imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb)
-                    imgOld.Dispose()
+                    SetImageTT(imageTT.Clone(rect, Imaging.PixelFormat.Format24bppRgb))
                     imageTT.RotateFlip(RotateFlipType.RotateNoneFlipNone)
                 Else
                     bTooNarrow = True
@@ -114,6 +105,13 @@ Partial Friend Class GPEditor
             Return New Bitmap(bmpFile)
         End Using
     End Function
+
+    Private Sub SetImageTT(ByVal bmp As Bitmap)
+        ' disposes the image it replaces
+        Dim bmpOld As Bitmap = imageTT
+        imageTT = bmp
+        If bmpOld IsNot Nothing Then bmpOld.Dispose()
+    End Sub
 
 #End Region
 
