@@ -161,7 +161,7 @@ Partial Friend Class GPEditor
 
             ' Assigned even with no texture, so the plain background fill still shows.
             pbData.BackgroundImage = bmpBG
-            If bmpOld IsNot Nothing AndAlso bmpOld IsNot bmpBG Then bmpOld.Dispose()
+            If bmpOld IsNot Nothing Then bmpOld.Dispose()
 
             UpdateDisplay()
 
