@@ -67,12 +67,11 @@ namespace WelnoVex.AirportDesignEditor
 					case SceneryObjectType.Polyline:
 					case SceneryObjectType.PolyGon:
 					case SceneryObjectType.PolyClosed:
-						// Finding a duplicate returns from the whole method, so no items after it
-						// in the file are merged.
+						// A duplicate is skipped, and the items after it in the file are still merged.
 						foreach (SceneryBase existing in FSEnvironment.SceneryFile.Items)
 						{
 							if (existing.IsDuplicateOf(item))
-								return;
+								goto nextItem;
 						}
 						FSEnvironment.SceneryFile.Items.Add(item);
 						break;
@@ -82,6 +81,7 @@ namespace WelnoVex.AirportDesignEditor
 						FSEnvironment.SceneryFile.Items.Add(item);
 						break;
 				}
+			nextItem:;
 			}
 		}
 		
