@@ -103,13 +103,13 @@ namespace WelnoVex.AirportDesignEditor
 				{
 					case SceneryObjectType.ApronClosedPolygon:
 						// Apron points are appended to the first existing apron polygon, and the
-						// return ends the merge, so later components of this airport are dropped.
+						// merge goes on with the airport's next component.
 						foreach (SceneryBase base1 in FSEnvironment.CurrentAirport.Items)
 						{
 							if (base1.Type == SceneryObjectType.ApronClosedPolygon)
 							{
 								base1.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -117,13 +117,13 @@ namespace WelnoVex.AirportDesignEditor
 					case SceneryObjectType.AirportTaxiwayPath:
 						// The same first-match rule applies to taxiway paths, parking, closed
 						// taxiways and labels: the items are appended to the first container of
-						// that type, and the method returns.
+						// that type, and the next component follows.
 						foreach (SceneryBase asbf in FSEnvironment.CurrentAirport.Items)
 						{
 							if (asbf.Type == SceneryObjectType.AirportTaxiwayPath)
 							{
 								asbf.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -134,7 +134,7 @@ namespace WelnoVex.AirportDesignEditor
 							if (absbf.Type == SceneryObjectType.AirportTaxiwayParking)
 							{
 								absbf.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -145,7 +145,7 @@ namespace WelnoVex.AirportDesignEditor
 							if (asta.Type == SceneryObjectType.AirportTaxiwayClosed)
 							{
 								asta.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -158,7 +158,7 @@ namespace WelnoVex.AirportDesignEditor
 							if (astaHp.Type == SceneryObjectType.AirportTaxiwayClosed)
 							{
 								astaHp.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -169,20 +169,19 @@ namespace WelnoVex.AirportDesignEditor
 							if (astaLabel.Type == SceneryObjectType.AirportTaxiwayLabel)
 							{
 								astaLabel.Items.AddRange(component.Items);
-								return;
+								goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
 						break;
 					case SceneryObjectType.PolyClosed:
-						// A duplicate polygon or polyline also returns from the method rather than
-						// skipping only this component.
+						// A duplicate polygon or polyline skips only this component.
 						foreach (SceneryBase polyClosed in FSEnvironment.CurrentAirport.Items)
 						{
 							if (polyClosed.Type == SceneryObjectType.PolyClosed)
 							{
 								if (polyClosed.IsDuplicateOf(component))
-									return;
+									goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -193,7 +192,7 @@ namespace WelnoVex.AirportDesignEditor
 							if (polyGon.Type == SceneryObjectType.PolyGon)
 							{
 								if (polyGon.IsDuplicateOf(component))
-									return;
+									goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -204,7 +203,7 @@ namespace WelnoVex.AirportDesignEditor
 							if (polyLine.Type == SceneryObjectType.Polyline)
 							{
 								if (polyLine.IsDuplicateOf(component))
-									return;
+									goto nextComponent;
 							}
 						}
 						FSEnvironment.CurrentAirport.Items.Add(component);
@@ -217,6 +216,7 @@ namespace WelnoVex.AirportDesignEditor
 						FSEnvironment.CurrentAirport.Items.Add(component);
 						break;
 				}
+			nextComponent:;
 			}
 		}
 		
