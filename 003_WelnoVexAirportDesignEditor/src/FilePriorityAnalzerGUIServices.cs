@@ -116,8 +116,8 @@ namespace WelnoVex.AirportDesignEditor
 						break;
 					case SceneryObjectType.AirportTaxiwayPath:
 						// The same first-match rule applies to taxiway paths, parking, closed
-						// taxiways and labels: the items are appended to the first container of
-						// that type, and the next component follows.
+						// taxiways, holding positions and labels: the items are appended to the
+						// first container of that type, and the next component follows.
 						foreach (SceneryBase asbf in FSEnvironment.CurrentAirport.Items)
 						{
 							if (asbf.Type == SceneryObjectType.AirportTaxiwayPath)
@@ -151,11 +151,9 @@ namespace WelnoVex.AirportDesignEditor
 						FSEnvironment.CurrentAirport.Items.Add(component);
 						break;
 					case SceneryObjectType.AirportTaxiwayHoldingPosition:
-						// Holding positions are appended to an existing closed-taxiway container,
-						// not a holding-position one.
 						foreach (SceneryBase astaHp in FSEnvironment.CurrentAirport.Items)
 						{
-							if (astaHp.Type == SceneryObjectType.AirportTaxiwayClosed)
+							if (astaHp.Type == SceneryObjectType.AirportTaxiwayHoldingPosition)
 							{
 								astaHp.Items.AddRange(component.Items);
 								goto nextComponent;
