@@ -479,9 +479,8 @@ namespace WelnoVex.AirportDesignEditor
         private void ProcessNonStockFile(FSSceneryInformationRecord record)
         {
             services.StripDisplayOnlyAirport();
-            // If an airport with a different ICAO appears in the file, processing stops here:
-            // later items are not read and the combined scenery file is not updated for this file.
-            // Exclusion rectangles met before that airport have already been applied.
+            // An airport with a different ICAO in the file has its delete record left alone; the
+            // file's other items are still read and merged.
             updaterFile = new WelnoVex.Flightsim.Scenery.SceneryFile.SceneryFile(record.FullPath, FileType.Bgl);
             updaterFile.Decompile(DecompileType.NoIncludes);
             foreach (SceneryBase sceneryBase in updaterFile.Items)
@@ -495,7 +494,7 @@ namespace WelnoVex.AirportDesignEditor
                         Airport airport = (Airport) sceneryBase;
                         // Both sides are upper-cased, so case does not matter.
                         if (airport.ICAO.ToUpper() != controller.Filter.ScanIdent.ToUpper())
-                            return;
+                            break;
                         services.ProcessAirportDeleteRecord(airport);
                         break;
                 }
