@@ -253,6 +253,12 @@ namespace SceneryFiles.Tests
         [Fact]
         public void LoadAllMergesTheActiveFilesIntoTheStockAirport()
         {
+            // A file that holds another airport ahead of this one (runway 200) is merged as well.
+            var two = new SceneryFile { ProjectName = "kfpa_two" };
+            foreach (string icao in new[] { "KSEA", "KFPA" })
+                two.Items.Add(new Airport { ICAO = icao, AirportName = icao, Altitude = 6, RegionID = "K1", Parent = two, Position = new FSPoint(47.53, -122.302) });
+            two.Items[1].Items.Add(new Runway { Length = 2000, Width = 45, Parent = two.Items[1], Position = new FSPoint(47.53, -122.302), Heading = 200 });
+            two.CompileBgl(Path.Combine(editor.VersionFolder, "bglcomp.exe"), Path.GetDirectoryName(Area("High", "x")), two.Code(FSVersion.FSX, FileType.Bgl), two.ProjectName);
             // With the airport open, the files of scenery objects about it are listed too.
             Scan();
             Select("kfpa_high.bgl");
@@ -265,7 +271,7 @@ namespace SceneryFiles.Tests
             Airport airport = FSEnvironment.CurrentAirport;
             // The stock airport, then the active, enabled files marked for Load All above layer 1.
             Assert.Equal(new object[] { "Stock Field", true, ProjectLoadType.FromStock }, new object[] { airport.AirportName, airport.AirportIsStock, G.ProjectLoadType });
-            Assert.Equal(new[] { 130.0, 180.0 }, airport.Items.OfType<Runway>().Select(r => Math.Round(r.Heading)));
+            Assert.Equal(new[] { 130.0, 180.0, 200.0 }, airport.Items.OfType<Runway>().Select(r => Math.Round(r.Heading)).OrderBy(h => h));
             Assert.Equal("Field VOR", FSEnvironment.SceneryFile.Items.OfType<Vor>().Single().VorName);
             Assert.True(G.ProjectIsDirty);
             Assert.All(airport.Items.OfType<Runway>(), r => Assert.NotNull(r.Tag));
