@@ -545,7 +545,8 @@ Partial Friend Class GPEditor
         End Try
       End Using
     End If
-    If Not pbData.Image Is Nothing Then pbData.Image.Dispose()
+    ' When nothing was drawn, bmpImage is still the image shown, so it is kept.
+    If Not pbData.Image Is Nothing AndAlso pbData.Image IsNot bmpImage Then pbData.Image.Dispose()
     pbData.Image = bmpImage
 
     pbData.Focus()
