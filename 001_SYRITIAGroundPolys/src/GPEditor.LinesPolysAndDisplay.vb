@@ -367,12 +367,12 @@ Partial Friend Class GPEditor
         If nDistance_Max > 0 Then
           nDeltaU = gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).U - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).U
           nDeltaV = gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).V - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).V
-          dX = gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).X - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).X
-          dY = -(gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).Y - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).Y)
-          ' dY is negated because Y grows the opposite way to latitude. Subtracting the geodetic
+          x2 = gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).X - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).X
+          y2 = -(gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).Y - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).Y)
+          ' y2 is negated because Y grows the opposite way to latitude. Subtracting the geodetic
           ' bearing of the same pair gives the rotation between the ground frame and the X/Y
-          ' frame. If dX and dY are both zero this is NaN, which falls back to LatLon2XY.
-          nBearing = Math.Asin(dX / Math.Sqrt(dX * dX + dY * dY))
+          ' frame. If x2 and y2 are both zero this is NaN, which falls back to LatLon2XY.
+          nBearing = Math.Asin(x2 / Math.Sqrt(x2 * x2 + y2 * y2))
           If Not (Double.IsNaN(nBearing) Or Double.IsInfinity(nBearing)) Then
             If nBearing > Math.PI Then nBearing -= Math.PI * 2
             nBearing -= nBearing_Max
@@ -385,7 +385,8 @@ Partial Friend Class GPEditor
             dY = gpObj.Poly.Item(0).Vertex.Item(iVertex_Last).Lat - gpObj.Poly.Item(0).Vertex.Item(iVertex_First).Lat
             ' Each vertex's ground offset from iVertex_First is rotated and then divided by the
             ' First-to-Last offset. First therefore maps to nU = nV = 0 and Last to 1, and U and V
-            ' are interpolated linearly from those two anchors.
+            ' are interpolated linearly from those two anchors, as X and Y are from the same
+            ' pair's X/Y offset x2, y2.
             nScaleU = dX * cos_rotate + dY * sin_rotate
             nScaleV = dY * cos_rotate - dX * sin_rotate
             For iVertex_PosnFromSYRITIA = 0 To gpObj.Poly.Item(0).Vertex.Count - 1
@@ -395,8 +396,8 @@ Partial Friend Class GPEditor
               nV = (dY * cos_rotate - dX * sin_rotate) / nScaleV
               gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).U = CSng(nDeltaU * nU) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).U
               gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).V = CSng(nDeltaV * nV) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).V
-              gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).X = CSng(dX * nU) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).X
-              gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).Y = -CSng(dY * nV) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).Y
+              gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).X = CSng(x2 * nU) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).X
+              gpObj.Poly.Item(0).Vertex.Item(iVertex_PosnFromSYRITIA).Y = -CSng(y2 * nV) + gpObj.Poly.Item(0).Vertex.Item(iVertex_First).Y
             Next iVertex_PosnFromSYRITIA
             ' Find the bounds of this line of texture:
             Common.GetLatLonExtremes(gpObj, -1)
