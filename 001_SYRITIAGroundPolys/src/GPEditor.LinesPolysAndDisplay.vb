@@ -422,11 +422,11 @@ Partial Friend Class GPEditor
     Dim dR As Double
     Dim b As Boolean
     Dim lstTriangle As New List(Of Common.Triangle)
-    ' Each edge from vertex 1 onward is tested against later edges that share no vertex with it,
-    ' including the closing edge through the wrap to 0. A crossing needs each edge's end points
-    ' strictly on opposite sides of the other edge, so touching or collinear contacts are not
-    ' reported.
-    For nVertex = 1 To vertices.Count - 2
+    ' Each edge from vertex 0 onward is tested against later edges that do not follow it
+    ' directly, including the closing edge through the wrap to 0. A crossing needs each edge's end
+    ' points strictly on opposite sides of the other edge, so touching or collinear contacts are
+    ' not reported, nor the closing edge against edge 0, with which it shares vertex 0.
+    For nVertex = 0 To vertices.Count - 2
       For nVertex_m = nVertex + 2 To vertices.Count - 1
         nVertex_p = (nVertex_m + 1) Mod vertices.Count
         d = Common.CrossProduct_LL(vertices.Item(nVertex), vertices.Item(nVertex + 1), vertices.Item(nVertex_m))

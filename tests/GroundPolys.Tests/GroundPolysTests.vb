@@ -83,6 +83,9 @@ Partial Public Class GroundPolysTests
         ' The texture turned a quarter: the east-west edge 0-1 now runs along V, not U.
         Assert.Equal(UV(d(14))(0), UV(d(15))(0), 4)
         Assert.NotEqual(UV(d(14))(1), UV(d(15))(1))
+        ' A polygon whose first side crosses its third is reported when the editor opens.
+        Assert.Contains(Run(EDITOR & "cbTexture_Main=ASPHALT,btnSave", "edit", "B1", "0", "30", "4", "0.8|0.1", "0.80001|0.10001", "0.8|0.10001", "0.80001|0.1"),
+                        Function(s) s.StartsWith("MsgBox") And s.Contains("sides of this poly intersect"))
     End Sub
 
     <Fact>
