@@ -106,7 +106,7 @@ Partial Friend Class GPEditor
             If IsUndimensionedLine(gpObj, iTexture) Then
               bUndimensionedLine = True
               If ldLine.UV.X >= 0 Then
-                uRight = CSng((gpObj.Poly.Item(0).Vertex.Item(3).X - gpObj.Poly.Item(0).Vertex.Item(0).X) * nLineLength_Max / gpObj.LineWidth_M)
+                uRight = CSng((gpObj.Poly.Item(0).Vertex.Item(0).X - gpObj.Poly.Item(0).Vertex.Item(3).X) * nLineLength_Max / gpObj.LineWidth_M)
                 gpObj.Poly.Item(0).Vertex.Item(0).Y -= (uRight - gpObj.Poly.Item(0).Vertex.Item(1).Y + gpObj.Poly.Item(0).Vertex.Item(0).Y) / 2
                 gpObj.Poly.Item(0).Vertex.Item(3).Y -= (uRight - gpObj.Poly.Item(0).Vertex.Item(2).Y + gpObj.Poly.Item(0).Vertex.Item(3).Y) / 2
                 gpObj.Poly.Item(0).Vertex.Item(1).Y = gpObj.Poly.Item(0).Vertex.Item(0).Y + uRight

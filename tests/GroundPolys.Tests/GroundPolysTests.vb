@@ -106,6 +106,11 @@ Partial Public Class GroundPolysTests
         Assert.Equal({"3", "0.8|0.1"}, d.Skip(11).Take(2))
         Assert.Equal("2", d(15))                        'one poly per segment
         Assert.Contains("GP_ConfirmEdit -1 L1", Run(EDITOR & "btnCancel", "edit", sLine))
+        ' With no size for LINES the line is undimensioned: its first quad, stretched to the whole
+        ' length, still runs forward along the texture's column.
+        File.WriteAllLines(Path.Combine(sDir, "Texture_Def.txt"), {"LINES|0M|0M|False"})
+        d = Data(Run(EDITOR & "tbLineWidth=4,cbTexture_Main=LINES,cbLineType=Centre,btnSave", "edit", sLine), "GP_ConfirmEdit 1")
+        Assert.True(UV(d(18))(1) > UV(d(17))(1))
     End Sub
 
     <Fact>
