@@ -260,9 +260,9 @@ Partial Friend Class GPEditor
                                             fSaved = 0
                                         End If
                                     Else
-                                        ' With And, both calls always run, validation first, even
-                                        ' when validation fails.
-                                        If ValidatePolyUVs(gpObj.Poly(0)) And UpdateLineUVs(iTexture) Then
+                                        ' As for a polygon, the updated polys are validated only
+                                        ' if the UV update succeeded.
+                                        If UpdateLineUVs(iTexture) AndAlso ValidatePolyUVs(gpObj.Poly(0)) Then
                                             fSaved = 1
                                         Else
                                             fSaved = 0
