@@ -169,7 +169,7 @@ Module Utilities
         Return WriteTextFile_List(sPath, listFile, bAppend, -1, Nothing)
     End Function
     Friend Function WriteTextFile_List(sPath As String, ByRef listFile As List(Of String), ByRef bAppend As Boolean, fBackup As Integer) As Boolean
-        Return WriteTextFile_List(sPath, listFile, False, fBackup, Nothing)
+        Return WriteTextFile_List(sPath, listFile, bAppend, fBackup, Nothing)
     End Function
     Friend Function WriteTextFile_List(sPath As String, ByRef listFile As List(Of String), ByRef bAppend As Boolean, fBackup As Integer, enc As System.Text.Encoding) As Boolean
         Dim objStreamWrite As StreamWriter = Nothing
