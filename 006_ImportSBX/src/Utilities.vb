@@ -689,7 +689,9 @@ Module Utilities
         ' Returns LAT/LONG Value as a number excluding type
         GetNumericPos = 0
         bHasMinus = sPos.StartsWith("-") Or sPos.StartsWith("S", StringComparison.OrdinalIgnoreCase) Or sPos.StartsWith("W", StringComparison.OrdinalIgnoreCase)
-        If bHasMinus Or Not IsNumeric(sPos) Then sPos = (sPos & " ").Substring(1)
+        ' The first character is cut off when it is a sign or a hemisphere letter, that is when the
+        ' first field is not a number; "45 30 15" keeps its first digit.
+        If bHasMinus Or Not IsNumeric(sPos.Split(" "c)(0)) Then sPos = (sPos & " ").Substring(1)
         RegDength = Len(sPos)
 
         For iCount = RegDength - 1 To 0 Step -1
