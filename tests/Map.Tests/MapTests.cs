@@ -100,6 +100,11 @@ namespace Map.Tests
             var runwayNodes = shapes.Single(s => s.ShapeType == ShapeType.Runway).AllNodes;
             Assert.Equal(2, runwayNodes.OfType<SYRITIARunwayReilLights>().Count());
             Assert.Equal(9, runwayNodes.OfType<SYRITIAGroundStrobe>().Count());
+            // Extra-huge centre lights are drawn larger than huge ones, whose dots are 2 m across.
+            Runway runway = FSEnvironment.CurrentAirport.Items.OfType<Runway>().Single();
+            runway.Lighting.CenterLights = WelnoVex.Flightsim.Enumerations.RunwayLightType.Xhuge;
+            shape(runway).Draw(DrawType.Normal);
+            Assert.All(shape(runway).AllNodes.OfType<SYRITIARunwayCenterLights>().Single().AllNodes.OfType<SYRITIAGroundLight>(), l => Assert.True(l.Width > 2, l.Width.ToString()));
             // The tower is 55.6 m north and 75.3 m west of the reference point, drawn at that offset.
             Assert.Equal(-75.28, shape(tower).OffsetX, 1);
             Assert.Equal(-55.57, shape(tower).OffsetY, 1);

@@ -36,7 +36,7 @@ namespace WelnoVex.AirportDesignEditor.Shapes
                 break;
 
                 case RunwayLightType.Xhuge:
-                lightSize = 0.025f;
+                lightSize = 1.25f;
                 break;
             }
 
