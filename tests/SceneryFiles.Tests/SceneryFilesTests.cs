@@ -95,9 +95,11 @@ namespace SceneryFiles.Tests
             return folder;
         }
 
-        private SceneryFile Compile(string root, string area, string name, string icao, string airportName, double heading, bool withVor = false)
+        private SceneryFile Compile(string root, string area, string name, string icao, string airportName, double heading, bool withVor = false, string otherFirst = null)
         {
             var file = new SceneryFile { ProjectName = name };
+            if (otherFirst != null)
+                file.Items.Add(new Airport { ICAO = otherFirst, AirportName = otherFirst, Altitude = 6, RegionID = "K1", Parent = file, Position = new FSPoint(47.53, -122.302) });
             var airport = new Airport { ICAO = icao, AirportName = airportName, Altitude = 6, RegionID = "K1", Parent = file, Position = new FSPoint(47.53, -122.302) };
             file.Items.Add(airport);
             var runway = new Runway { Length = 2000, Width = 45, RunwaySurface = RunwaySurface.Asphalt, Parent = airport, Position = new FSPoint(47.53, -122.302) };
@@ -254,11 +256,7 @@ namespace SceneryFiles.Tests
         public void LoadAllMergesTheActiveFilesIntoTheStockAirport()
         {
             // A file that holds another airport ahead of this one (runway 200) is merged as well.
-            var two = new SceneryFile { ProjectName = "kfpa_two" };
-            foreach (string icao in new[] { "KSEA", "KFPA" })
-                two.Items.Add(new Airport { ICAO = icao, AirportName = icao, Altitude = 6, RegionID = "K1", Parent = two, Position = new FSPoint(47.53, -122.302) });
-            two.Items[1].Items.Add(new Runway { Length = 2000, Width = 45, Parent = two.Items[1], Position = new FSPoint(47.53, -122.302), Heading = 200 });
-            two.CompileBgl(Path.Combine(editor.VersionFolder, "bglcomp.exe"), Path.GetDirectoryName(Area("High", "x")), two.Code(FSVersion.FSX, FileType.Bgl), two.ProjectName);
+            Compile(sim, "Addon Scenery\\High", "kfpa_two", "KFPA", "Two Field", 200, otherFirst: "KSEA");
             // With the airport open, the files of scenery objects about it are listed too.
             Scan();
             Select("kfpa_high.bgl");
