@@ -236,14 +236,12 @@ namespace WelnoVex.AirportDesignEditor
 						if (delete.DeleteApproaches)
 							RemoveAirportItem(item);
 						break;
-					// Apron polygons follow the apron-lights flag and apron lights follow the
-					// aprons flag.
 					case SceneryObjectType.ApronClosedPolygon:
-						if (delete.DeleteApronLights)
+						if (delete.DeleteAprons)
 							RemoveAirportItem(item);
 						break;
 					case SceneryObjectType.ApronLights:
-						if (delete.DeleteAprons)
+						if (delete.DeleteApronLights)
 							RemoveAirportItem(item);
 						break;
 					case SceneryObjectType.Frequency:
